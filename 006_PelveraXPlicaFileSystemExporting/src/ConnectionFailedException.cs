@@ -1,0 +1,24 @@
+using System;
+using System.Resources;
+using Pelvera.Application.IO;
+using Pelvera.Application.Logging;
+using Pelvera.Application.Tracing;
+using Pelvera.Common.Collections;
+using Pelvera.XPlica;
+using Pelvera.XPlica.Common;
+using Pelvera.XPlica.Data;
+
+namespace Pelvera.XPlica.FileSystem.Exporting
+{
+	/// <summary>The exception for failed connection.
+	/// </summary>
+	public class ConnectionFailedException : ApplicationException
+	{
+		/// <summary>Initializes a new instance of the ConnectionFailedException class with a specified error message.
+		/// </summary>
+		/// <param name="message">The error message that describes the exception.</param>
+		public ConnectionFailedException(string message) : base(message)
+		{
+		}
+	}
+}

@@ -1,0 +1,171 @@
+using System;
+using System.Xml.Serialization;
+using System.Collections;
+using System.Resources;
+using Microsoft.SharePoint;
+using Pelvera.Application.Data;
+using Pelvera.Application.Logging;
+
+namespace Pelvera.XPlica.FileSystem.Exporting
+{
+	/// <summary>
+	/// Describes one library column and the property name under which its value is looked up.
+	/// </summary>
+	public struct LibraryMetadataColumn
+	{
+		public bool DoesVersionAffect;
+		public bool IsCustomColumn;
+		public SPFieldType ColumnType;
+		public string PropertyName;
+		public object ColumnValue;
+
+		public LibraryMetadataColumn(bool doesVersionAffect, bool isCustomColumn, SPFieldType columnType, string propertyName, string columnName)
+		{
+			DoesVersionAffect = doesVersionAffect;
+			IsCustomColumn = isCustomColumn;
+			ColumnType = columnType;
+			PropertyName = propertyName;
+			// The five-argument overload stores its last argument as ColumnValue. No column name
+			// is kept.
+			ColumnValue = columnName;
+		}
+
+		public LibraryMetadataColumn(bool doesVersionAffect, bool isCustomColumn, SPFieldType columnType, string propertyName)
+		{
+			DoesVersionAffect = doesVersionAffect;
+			IsCustomColumn = isCustomColumn;
+			ColumnType = columnType;
+			PropertyName = propertyName;
+			ColumnValue = null;
+		}
+
+		/// <summary>
+		/// A null ColumnValue gives an empty string, so callers that use ToString never receive
+		/// null.
+		/// </summary>
+		public override string ToString()
+		{
+			if( null != ColumnValue )
+				return ColumnValue.ToString();
+			return "";
+		}
+	}
+
+	/// <summary>
+	/// Maps library columns to stored property names for one web. The tracker is null when the
+	/// two-argument constructor is used.
+	/// </summary>
+	public class LibraryMetadataTable : Hashtable
+	{
+		private IEnumerator metadataColumnList;
+		private Hashtable fileProperties;
+		private SPListItem listItemProperties;
+		private IErrorLogWriter errorLogWriter;
+		private IMetadataTracker tracker;
+		private SPWeb targetWeb;
+		private string _strRemarks;
+		private bool _turnOffUTCConversion;
+
+		public LibraryMetadataTable(SPWeb targetWeb, IErrorLogWriter errorLogWriter, IMetadataTracker tracker)
+		{
+			this.targetWeb = targetWeb;
+			this.errorLogWriter = errorLogWriter;
+			this.tracker = tracker;
+			_turnOffUTCConversion = false;
+		}
+
+		public LibraryMetadataTable(SPWeb targetWeb, IErrorLogWriter errorLogWriter)
+		{
+			this.targetWeb = targetWeb;
+			this.errorLogWriter = errorLogWriter;
+			this.tracker = null;
+			_turnOffUTCConversion = false;
+		}
+		public IEnumerator MetadataColumnListEnumerator
+		{
+			get { return metadataColumnList; }
+			set { metadataColumnList = value; }
+		}
+
+		public SPWeb Web
+		{
+			get { return targetWeb; }
+			set { targetWeb = value; }
+		}
+
+		public Hashtable FileProperties
+		{
+			get { return fileProperties; }
+			set { fileProperties = value; }
+		}
+
+		public SPListItem ListItemProperties
+		{
+			get { return listItemProperties; }
+			set { listItemProperties = value; }
+		}
+
+		protected internal string Remarks
+		{
+			get { return _strRemarks;}
+		}
+
+		protected internal bool TurnOffUTCConversion
+		{
+			get { return _turnOffUTCConversion; }
+			set { _turnOffUTCConversion = value; }
+		}
+
+		/// <summary>
+		/// Resets Remarks on every call. Non-custom columns that match a known name map to a vti_
+		/// property. Custom columns always have their first field set to true.
+		/// </summary>
+		private LibraryMetadataColumn GetLibraryMetadataColumn(MetadataColumn metadataColumn)
+		{
+			_strRemarks = "";
+			bool isContentColumn;
+			LibraryMetadataColumn libColumn = new LibraryMetadataColumn();
+			string columnName = ((MetadataColumn) metadataColumn).InternalName;
+			string propertyName;
+
+			if( ((MetadataColumn) metadataColumn).IsCustomColumn == false )
+			{
+				isContentColumn = true;
+				// Columns listed under this category are taken as the column headers in the SPListItemCollection. 
+				// They are not actually column names. This is done so that we can use content to validate the received metadata.
+				if( columnName.Equals( "Modified" ) )
+					propertyName = "vti_timelastmodified";
+				else if( columnName.Equals( "Editor" ) )
+					propertyName = "vti_modifiedby";
+				else if( columnName.Equals( "CheckedOutTitle" ) || columnName.Equals( "LinkCheckedOutTitle" ) )
+					propertyName = "vti_sourcecontrolcheckedoutby";
+				else if( columnName.Equals( "FileSizeDisplay" ) )
+					propertyName = "vti_filesize";
+				else if( columnName.Equals( Constants.SPBuiltInFields.CheckInComment ) )
+					propertyName = "vti_sourcecontrolcheckincomment";
+				else
+				{
+					// Columns with no known mapping fall back to their own internal name and are
+					// not marked as content columns.
+					isContentColumn = false;
+					propertyName = columnName;
+				}
+			}
+			else
+			{
+				isContentColumn = true;
+				if( columnName.Equals( "Title" ) )
+					propertyName = "vti_title";
+				else if( columnName.Equals( "Description" ) )
+					propertyName = "SPDescription";
+				else
+					propertyName = columnName;
+			}
+			// The first argument is isContentColumn, although the parameter it fills is named
+			// doesVersionAffect.
+			libColumn = new LibraryMetadataColumn(isContentColumn, ((MetadataColumn) metadataColumn).IsCustomColumn, 
+				((MetadataColumn) metadataColumn).ColumnType, propertyName);
+			return libColumn;
+		}
+	}
+}

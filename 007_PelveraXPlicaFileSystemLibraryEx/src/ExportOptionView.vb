@@ -1,0 +1,67 @@
+Imports Pelvera.XPlica.FileSystem.Exporting
+
+Public Class ExportOptionView
+    Inherits Pelvera.Windows.FormView
+    Implements Pelvera.Windows.IWizardViewTransition
+
+    Public Sub New(ByVal viewName As String, ByVal navigator As Pelvera.Windows.Application.INavigator)
+        MyBase.New(viewName, "Welcome to Export Task Wizard (To File System)", "This wizard will help you manage export task settings. Select an export option below.", navigator)
+
+        InitializeComponent()
+
+    End Sub
+
+    Public Overrides Sub Initialize()
+        ' The combined test must come first, because a model with both flags set would otherwise
+        ' match the physical-only branch.
+        If InternalModel.ExportPhysicalFile And InternalModel.CreateMetadataFile Then
+            Me.optPhysicalAndMetadata.Checked = True
+        ElseIf InternalModel.ExportPhysicalFile Then
+            Me.optPhysicalOnly.Checked = True
+        Else
+            ' Any model that doesn't export physical files ends up here, even when it doesn't
+            ' create a metadata file either.
+            Me.optMetadataOnly.Checked = True
+        End If
+        ' The navigator is marked dirty on every load, even if the user changes nothing.
+        Me.Navigator.IsDirty = True
+    End Sub
+
+    Public Function DoBack() As Boolean Implements Pelvera.Windows.IWizardViewTransition.DoBack
+        Return False
+    End Function
+
+    Public Function DoCancel() As Boolean Implements Pelvera.Windows.IWizardViewTransition.DoCancel
+        Return True
+    End Function
+
+    Public Function DoFinish() As Boolean Implements Pelvera.Windows.IWizardViewTransition.DoFinish
+        Return False
+    End Function
+
+    Public Function DoNext() As Boolean Implements Pelvera.Windows.IWizardViewTransition.DoNext
+        ' The choice is saved before Next succeeds. Back and Finish return False.
+        Save()
+        Return True
+    End Function
+
+    Public ReadOnly Property SupportsCancel() As Boolean Implements Pelvera.Windows.IWizardViewTransition.SupportsCancel
+        Get
+            Return True
+        End Get
+    End Property
+
+    Public ReadOnly Property SupportsFinish() As Boolean Implements Pelvera.Windows.IWizardViewTransition.SupportsFinish
+        Get
+            Return False
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Setting Checked in code also raises this, so Initialize can mark the view dirty.
+    ''' </summary>
+    Private Sub ExportOption_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optPhysicalAndMetadata.CheckedChanged, optMetadataOnly.CheckedChanged, optPhysicalOnly.CheckedChanged
+        Me.IsDirty = True
+    End Sub
+
+End Class
