@@ -1,12 +1,20 @@
 using System;
+using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
 using System.Management;
+using System.Text;
+using System.Text.RegularExpressions;
+using Mono.Data.Sqlite;
 
 namespace Pelvera.Application.Data
 {
 	#region AdoConnection
 	/// <summary>
 	/// Summary description for AdoConnection.
-	/// Wraps the built-in _Connection interface to Microsoft Active Data Objects (ADO)
+	/// Stands in for the _Connection interface of Microsoft Active Data Objects (ADO) over SQLite:
+	/// a .mdb path names a SQLite file, and the Jet text driver (a folder of CSV files) an
+	/// in-memory database loaded from the folder at Open.
 	/// </summary> 
 	public class AdoConnection
     {
@@ -15,14 +23,32 @@ namespace Pelvera.Application.Data
         private string _strDatabaseName = "";
 
         /// <summary>
-        /// Raw pointer to the native ADO connection interface; it is not reference counted or
-        /// released by this class, so its lifetime is managed outside it.
+        /// The open SQLite connection; null while closed.
         /// </summary>
-        unsafe internal _Connection *m_pCn;
+        internal SqliteConnection m_pCn;
+
+        /// <summary>
+        /// Opens the .mdb file (SQLite) of the given path, relative to the current directory or
+        /// absolute.
+        /// </summary>
+        public AdoConnection(string databaseName) : this("Microsoft.Jet.OLEDB.4.0", "", databaseName)
+        {
+        }
+
+        /// <summary>
+        /// With extended properties "text;HDR=YES;FMT=Delimited" databaseName is a folder whose
+        /// CSV files are the tables.
+        /// </summary>
+        public AdoConnection(string provider, string extendedProperties, string databaseName)
+        {
+            _strProvider = provider;
+            _strExtendedProperties = extendedProperties;
+            _strDatabaseName = databaseName;
+        }
 
         /// <summary>
         /// Provider and ExtendedProperties are plain stored strings; setting them does not touch
-        /// the native connection.
+        /// an open connection, Open reads them.
         /// </summary>
         public string Provider
         {
@@ -46,6 +72,273 @@ namespace Pelvera.Application.Data
             {
                 _strExtendedProperties = value;
             }
+        }
+
+        /// <summary>True between a successful Open and Close.</summary>
+        public bool IsConnectionStateOpened
+        {
+            get
+            {
+                return m_pCn != null;
+            }
+        }
+
+        /// <summary>
+        /// Opens the database with foreign keys on; it may be opened again after Close. A missing
+        /// .mdb file fails, as in Jet.
+        /// </summary>
+        /// <exception cref="AdoConnectionException">The database cannot be opened.</exception>
+        public bool Open()
+        {
+            bool isText = _strExtendedProperties.StartsWith("text;HDR=YES;FMT=Delimited", StringComparison.OrdinalIgnoreCase);
+            Close();
+            try
+            {
+                SqliteConnectionStringBuilder builder = new SqliteConnectionStringBuilder();
+                builder.DataSource = isText ? ":memory:" : _strDatabaseName;
+                builder.FailIfMissing = true;
+                m_pCn = new SqliteConnection(builder.ToString());
+                m_pCn.Open();
+                Execute("PRAGMA foreign_keys=ON");
+                if (isText)
+                {
+                    LoadTextFiles();
+                }
+                return true;
+            }
+            catch (Exception ex)
+            {
+                Close();
+                throw new AdoConnectionException(ex.Message);
+            }
+        }
+
+        public void Close()
+        {
+            if (m_pCn != null)
+            {
+                m_pCn.Dispose();
+                m_pCn = null;
+            }
+        }
+
+        /// <summary>Runs a statement written in the Jet dialect.</summary>
+        /// <exception cref="AdoConnectionException">The statement fails.</exception>
+        public void Execute(string sql)
+        {
+            try
+            {
+                using (SqliteCommand command = Command(Translate(sql)))
+                {
+                    command.ExecuteNonQuery();
+                }
+            }
+            catch (Exception ex)
+            {
+                throw new AdoConnectionException(ex.Message);
+            }
+        }
+
+        /// <summary>Tells whether the table exists; the name is matched without case.</summary>
+        public bool IsTableExists(string tableName)
+        {
+            try
+            {
+                using (SqliteCommand command = Command("SELECT COUNT(*) FROM sqlite_master WHERE type = 'table' AND name = @p0 COLLATE NOCASE", tableName))
+                {
+                    return Convert.ToInt32(command.ExecuteScalar()) > 0;
+                }
+            }
+            catch (Exception ex)
+            {
+                throw new AdoConnectionException(ex.Message);
+            }
+        }
+
+        /// <summary>The accessor form that C# callers use.</summary>
+        public bool get_IsTableExists(string tableName)
+        {
+            return IsTableExists(tableName);
+        }
+
+        /// <summary>A command on the open connection with the values bound to @p0, @p1...</summary>
+        internal SqliteCommand Command(string sql, params object[] values)
+        {
+            if (m_pCn == null)
+            {
+                throw new AdoConnectionException("Connection is not open");
+            }
+            SqliteCommand command = m_pCn.CreateCommand();
+            command.CommandText = sql;
+            for (int i = 0; i < values.Length; i++)
+            {
+                command.Parameters.Add(new SqliteParameter("@p" + i, values[i] ?? DBNull.Value));
+            }
+            return command;
+        }
+
+        /// <summary>
+        /// Rewrites the Jet forms of the given SQL for SQLite: "Delete * From", an ALTER TABLE
+        /// adding several columns, #date# literals (as ISO text, the way DateTime is stored;
+        /// LIKE #date# matches that date), unbracketed name.csv tables, and TEXT and MEMO columns,
+        /// which become text compared without case as in Jet.
+        /// </summary>
+        internal static string Translate(string sql)
+        {
+            Match alter = Regex.Match(sql, @"^\s*alter\s+table\s+(\[[^\]]*\]|\S+)\s+add\s+(.*)$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
+            if (alter.Success)
+            {
+                // Commas inside brackets or parentheses do not separate columns.
+                string[] columns = Regex.Split(alter.Groups[2].Value, @",(?![^\[(]*[\])])");
+                sql = string.Join("; ", Array.ConvertAll(columns, column => "ALTER TABLE " + alter.Groups[1].Value + " ADD " + column.Trim()));
+            }
+            bool isDdl = Regex.IsMatch(sql, @"^\s*(create|alter)\s", RegexOptions.IgnoreCase);
+            sql = Regex.Replace(sql, @"^\s*delete\s+\*\s+from\b", "DELETE FROM", RegexOptions.IgnoreCase);
+            // Quoted strings and bracketed names are kept; only the text between them is rewritten.
+            return Regex.Replace(sql, @"'(?:[^']|'')*'|\[[^\]]*\]|[^'\[]+", part =>
+            {
+                string text = part.Value;
+                if (text[0] == '\'' || text[0] == '[')
+                {
+                    return text;
+                }
+                text = Regex.Replace(text, @"(\blike\s+)?#([^#]*)#", literal =>
+                {
+                    DateTime date = DateTime.Parse(literal.Groups[2].Value, CultureInfo.InvariantCulture);
+                    string iso = date.ToString(date.TimeOfDay.Ticks == 0 ? "yyyy-MM-dd" : "yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture);
+                    return literal.Groups[1].Success ? literal.Groups[1].Value + "'" + iso + "%'" : "'" + iso + "'";
+                }, RegexOptions.IgnoreCase);
+                text = Regex.Replace(text, @"\b\w+\.csv\b", "[$0]", RegexOptions.IgnoreCase);
+                return isDdl ? Regex.Replace(text, @"\b(?:TEXT|MEMO)\b(\s*\(\s*\d+\s*\))?", "TEXT$1 COLLATE NOCASE", RegexOptions.IgnoreCase) : text;
+            });
+        }
+
+        /// <summary>
+        /// Loads each CSV file of the folder into a table named by the file name. The first line
+        /// holds the headers; a column whose values are all integers (or all numbers) is typed so,
+        /// the rest is text; an empty field is NULL.
+        /// </summary>
+        private void LoadTextFiles()
+        {
+            string[] types = { "INTEGER", "DOUBLE", "TEXT" };
+            foreach (string file in Directory.GetFiles(_strDatabaseName))
+            {
+                if (!file.EndsWith(".csv", StringComparison.OrdinalIgnoreCase))
+                {
+                    continue;
+                }
+                List<string[]> records;
+                using (StreamReader reader = new StreamReader(new FileStream(file, FileMode.Open, FileAccess.Read, FileShare.ReadWrite | FileShare.Delete)))
+                {
+                    records = ReadCsv(reader.ReadToEnd());
+                }
+                if (records.Count == 0)
+                {
+                    continue;
+                }
+                string[] headers = records[0];
+                int[] kinds = new int[headers.Length];
+                string[] columns = new string[headers.Length];
+                string[] parameters = new string[headers.Length];
+                for (int i = 0; i < headers.Length; i++)
+                {
+                    for (int row = 1; row < records.Count; row++)
+                    {
+                        kinds[i] = Math.Max(kinds[i], Kind(Cell(records[row], i)));
+                    }
+                    columns[i] = "[" + headers[i] + "] " + types[kinds[i]];
+                    parameters[i] = "@p" + i;
+                }
+                string table = "[" + Path.GetFileName(file) + "]";
+                Execute("CREATE TABLE " + table + " (" + string.Join(", ", columns) + ")");
+                for (int row = 1; row < records.Count; row++)
+                {
+                    object[] values = new object[headers.Length];
+                    for (int i = 0; i < headers.Length; i++)
+                    {
+                        string cell = Cell(records[row], i);
+                        values[i] = cell.Length == 0 ? DBNull.Value : kinds[i] == 0 ? (object)long.Parse(cell, CultureInfo.InvariantCulture)
+                            : kinds[i] == 1 ? (object)double.Parse(cell, CultureInfo.InvariantCulture) : cell;
+                    }
+                    using (SqliteCommand command = Command("INSERT INTO " + table + " VALUES (" + string.Join(", ", parameters) + ")", values))
+                    {
+                        command.ExecuteNonQuery();
+                    }
+                }
+            }
+        }
+
+        /// <summary>The field at the index, or "" beyond the end of a short record.</summary>
+        private static string Cell(string[] record, int index)
+        {
+            return index < record.Length ? record[index] : "";
+        }
+
+        /// <summary>0 for an integer or an empty field, 1 for another number, 2 for text.</summary>
+        private static int Kind(string cell)
+        {
+            long integer;
+            double number;
+            return cell.Length == 0 || long.TryParse(cell, NumberStyles.Integer, CultureInfo.InvariantCulture, out integer) ? 0
+                : double.TryParse(cell, NumberStyles.Float, CultureInfo.InvariantCulture, out number) ? 1 : 2;
+        }
+
+        /// <summary>
+        /// Splits CSV text into records. Fields are quoted or bare and separated by commas with any
+        /// spaces around them; a quoted field may hold commas, doubled quotes and line breaks.
+        /// Blank lines are skipped.
+        /// </summary>
+        private static List<string[]> ReadCsv(string text)
+        {
+            List<string[]> records = new List<string[]>();
+            List<string> fields = new List<string>();
+            StringBuilder field = new StringBuilder();
+            bool inQuotes = false, wasQuoted = false;
+            for (int i = 0; i <= text.Length; i++)
+            {
+                char c = i < text.Length ? text[i] : '\n';
+                if (inQuotes)
+                {
+                    if (c != '"')
+                    {
+                        field.Append(c);
+                    }
+                    else if (i + 1 < text.Length && text[i + 1] == '"')
+                    {
+                        field.Append(c);
+                        i++;
+                    }
+                    else
+                    {
+                        inQuotes = false;
+                    }
+                }
+                else if (c == '"')
+                {
+                    inQuotes = wasQuoted = true;
+                    field.Length = 0;
+                }
+                else if (c == ',' || c == '\r' || c == '\n')
+                {
+                    string value = wasQuoted ? field.ToString() : field.ToString().Trim();
+                    if (c == ',' || fields.Count > 0 || value.Length > 0 || wasQuoted)
+                    {
+                        fields.Add(value);
+                    }
+                    if (c != ',' && fields.Count > 0)
+                    {
+                        records.Add(fields.ToArray());
+                        fields.Clear();
+                    }
+                    field.Length = 0;
+                    wasQuoted = false;
+                }
+                else if (!wasQuoted)
+                {
+                    field.Append(c);
+                }
+            }
+            return records;
         }
 	}
 	#endregion

@@ -1,3 +1,4 @@
+using System.IO;
 using System.Management;
 using Pelvera.Application.Logging;
 
@@ -14,5 +15,16 @@ namespace Pelvera.Application.Data
 		{
 		}
 		#endregion
+
+		/// <summary>
+		/// Creates an empty database file; SQLite takes an empty file as an empty database. Fails
+		/// if the file exists.
+		/// </summary>
+		public static void CreateDatabase(string path)
+		{
+			using(new FileStream(path, FileMode.CreateNew))
+			{
+			}
+		}
 	}
 }
