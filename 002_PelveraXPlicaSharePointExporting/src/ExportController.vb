@@ -472,7 +472,7 @@ Public Class ExportController
 
 10:             ColumnList = New MetadataColumnList(ErrorLogger.ActiveErrorLogWriter, Me)
 
-30:             ColumnList.GenerateMetadataColumnList(MetadataColumnType.ExportAllColumns, mSPListDest.Fields)
+30:             ColumnList.GenerateMetadataColumnList(MetadataColumnType.AllColumns, mSPListDest.Fields)
 
 40:             For Each DestLibColumn In mobjDestinationLibrary.ColumnSetting.ColumnList
                 bImported = False
@@ -523,9 +523,9 @@ Public Class ExportController
             ' cleared, so ToArray must stay ahead of Clear. The list is rebuilt below from
             ' what GenerateMetadataColumnList returned.
             If mobjDestinationLibrary.ColumnSetting.IsExportAllColumns = True Then
-40:                 ColumnList.GenerateMetadataColumnList(MetadataColumnType.ExportAllColumns, mSPListSrc.Fields)
+40:                 ColumnList.GenerateMetadataColumnList(MetadataColumnType.AllColumns, mSPListSrc.Fields)
             Else
-50:                 ColumnList.GenerateMetadataColumnList(MetadataColumnType.ExportSelectedColumns, mSPListSrc.Fields, mobjDestinationLibrary.ColumnSetting.ColumnList.ToArray)
+50:                 ColumnList.GenerateMetadataColumnList(MetadataColumnType.SpecificColumns, mSPListSrc.Fields, mobjDestinationLibrary.ColumnSetting.ColumnList.ToArray)
                 mobjDestinationLibrary.ColumnSetting.ColumnList.Clear()
 
             End If
@@ -672,7 +672,7 @@ Public Class ExportController
 
         ' Checked before anything is written to the destination. UploadDocument updates the
         ' count and this flag after each counted upload.
-        If EvalRestrictor.CanAllowFileExport(TaskType.ExportFromSharePoint) = False Then
+        If EvalRestrictor.CanAllowFileExport(TaskType.SharePoint) = False Then
             mblnIsEvalLimitReached = True
             Exit Sub
         End If
@@ -1184,8 +1184,8 @@ Public Class ExportController
                         ' successful upload counts toward the evaluation limit, and the flag
                         ' is recomputed at once so the next ExportFile stops before writing
                         ' anything.
-                        EvalRestrictor.IncrementExportedFilesCount(TaskType.ExportFromSharePoint)
-                        mblnIsEvalLimitReached = Not EvalRestrictor.CanAllowFileExport(TaskType.ExportFromSharePoint)
+                        EvalRestrictor.IncrementExportedFilesCount(TaskType.SharePoint)
+                        mblnIsEvalLimitReached = Not EvalRestrictor.CanAllowFileExport(TaskType.SharePoint)
                     End If
 
                     strRemarksShort = strDefaultResult

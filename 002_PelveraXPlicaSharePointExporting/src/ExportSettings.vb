@@ -74,7 +74,7 @@ Public Class ExportSettings
  Public Sub New(ByVal AStrDataBase As String, ByVal AStrTaskName As String)
   mstrTaskName = AStrTaskName
   mstrDatabasePath = AStrDataBase
-  ScheduleSettings = New ScheduleTaskSettings(mstrTaskName, TaskType.ToSharePointLibrary)
+  ScheduleSettings = New ScheduleTaskSettings(mstrTaskName, TaskType.SharePoint)
   ScheduleSettings.ScheduleTaskDescription = "Export Task Wizard (To SharePoint Library)"
   mobjExistingFileOption = New FileSetting
   mobjExistingFileOption.SetAsLeaveAsIS()
@@ -86,7 +86,7 @@ Public Class ExportSettings
  ''' </summary>
  Private Sub New(ByVal AStrDataBase As String)
   mstrDatabasePath = AStrDataBase
-  ScheduleSettings = New ScheduleTaskSettings("", TaskType.ToSharePointLibrary)
+  ScheduleSettings = New ScheduleTaskSettings("", TaskType.SharePoint)
   ScheduleSettings.ScheduleTaskDescription = "Export Task Wizard (To SharePoint Library)"
   mobjExistingFileOption = New FileSetting
   mobjExistingFileOption.SetAsLeaveAsIS()
@@ -118,7 +118,7 @@ Public Class ExportSettings
    UpdateFileSettings(oAdoConnection)
    'Update schedule settings
    ScheduleSettings.ScheduleTaskName = mstrTaskName
-   ScheduleSettings.ScheduleTaskType = TaskType.ToSharePointLibrary
+   ScheduleSettings.ScheduleTaskType = TaskType.SharePoint
    ScheduleSettings.SaveScheduleSettings()
    'Update task file source items
    UpdateTaskSourceItems(oAdoConnection)
@@ -175,7 +175,7 @@ Public Class ExportSettings
     oRecordset.AddNew()
     oRecordset.Fields("Created On") = dtLocalTime
     oRecordset.Fields("Task Name") = mstrTaskName
-    oRecordset.Fields("Task Type") = TaskType.ToSharePointLibrary
+    oRecordset.Fields("Task Type") = TaskType.SharePoint
    End If
    oRecordset.Fields("Last Modified") = dtLocalTime
    oRecordset.Update()
@@ -235,7 +235,7 @@ Public Class ExportSettings
    oADORecordset.Close()
    'Get schedule values from database
    ScheduleSettings.ScheduleTaskName = mstrTaskName
-   ScheduleSettings.ScheduleTaskType = TaskType.ToSharePointLibrary
+   ScheduleSettings.ScheduleTaskType = TaskType.SharePoint
    ScheduleSettings.LoadScheduleSettings()
    'Fill destination library items from database
    oADORecordset.Open("Select * from LibraryDestinationLists_ToSharePoint Where [Task Name]=" & Pelvera.Application.Text.Quotes(mstrTaskName) & " Order By [Source SNo], [SNo]")

@@ -144,6 +144,12 @@ Public Class SPProcessStatusDialog
 
     ' The function invokes when the updatable object returns a status on the progress
     Private Sub updatableObject_ProcessStatusUpdate(ByVal sender As Object, ByVal e As ProcessStatusUpdateEventArgs) Handles updatableObject.ProcessStatusUpdate
+        ' Updates usually come from the worker thread; the label and the bar are changed on the
+        ' dialog's own thread, as the cancel button and the bar's visibility already are.
+        If Me.InvokeRequired Then
+            Me.Invoke(New IProcessStatusUpdatable.ProcessStatusUpdateEventHandler(AddressOf updatableObject_ProcessStatusUpdate), New Object() {sender, e})
+            Return
+        End If
         ' The label is rewritten only when the text changes. The progress value is always applied;
         ' the event source keeps it within 0 to 100.
         If Not (previousStatusText = e.StatusText) Then

@@ -39,6 +39,21 @@ Partial Public Class SPTreeNode
 
     End Sub
 
+    ''' <summary>
+    ''' For nodes that have no Guid and no Url of their own: the machine root and the
+    ''' Search placeholders.
+    ''' </summary>
+    Public Sub New(ByVal type As SPTreeNodeType, ByVal text As String)
+        Me.New(type, text, System.Guid.Empty)
+    End Sub
+
+    ''' <summary>
+    ''' For folders and files, which are known by their Url alone; Guid stays empty.
+    ''' </summary>
+    Public Sub New(ByVal type As SPTreeNodeType, ByVal text As String, ByVal url As String)
+        Me.New(type, text, System.Guid.Empty, url)
+    End Sub
+
 #End Region
 
 #Region " Public Methods "

@@ -147,6 +147,14 @@ Public Class SPTreeView
 #Region "Events"
     Private WithEvents processStatusUpdater As SPProcessStatusUpdater
     Private Sub processStatusUpdater_ProcessStart(ByVal sender As Object, ByVal e As Pelvera.SharePoint.Browsing.ProcessStartEventArgs) Handles processStatusUpdater.ProcessStart
+        ' The dialog raises this on its worker thread. Loading adds nodes and list items and
+        ' repaints both controls, which only the thread that owns them may do (Mono's controls
+        ' are not marshalled by the system as Win32 ones are), so the loading runs there while
+        ' the worker waits.
+        If Me.InvokeRequired Then
+            Me.Invoke(New SPProcessStatusDialog.ProcessStartEventHandler(AddressOf processStatusUpdater_ProcessStart), New Object() {sender, e})
+            Return
+        End If
         Try
             ' Repainting is suspended during bulk node and item adds. The Finally block
             ' resumes it even when loading throws, so the controls never stay frozen.
@@ -375,6 +383,258 @@ Public Class SPTreeView
                 web = Nothing
             End Try
         End If
+    End Sub
+
+    Private Sub LoadAllVirtualServers(ByVal rootNode As SPTreeNode)
+        Dim globalAdmin As SPGlobalAdmin = Nothing
+        Dim currentServer As SPVirtualServer
+        Dim currentNode As SPTreeNode
+        Dim portalSiteId As Guid
+        Dim stateText As String
+        If (Not rootNode Is Nothing AndAlso rootNode.Type = SPTreeNodeType.Root) Then
+            processStatusUpdater.OnProcessStatusUpdate("Searching virtual servers on '" & rootNode.Text & "'")
+            Try
+                globalAdmin = New SPGlobalAdmin
+                ' The collection has no count of its own, so it is walked once to size the
+                ' progress range.
+                totalProcessCount = 0
+                For Each currentServer In globalAdmin.VirtualServers
+                    totalProcessCount += 1
+                Next
+                startProcessIndex = 0
+                Dim processIndex As Integer = startProcessIndex
+                For Each currentServer In globalAdmin.VirtualServers
+                    processIndex += 1
+                    processStatusUpdater.OnProcessStatusUpdate("Loading virtual server '" & currentServer.Url.ToString() & "'", processIndex / (totalProcessCount) * 100)
+                    Select Case currentServer.State
+                        Case SPVirtualServerState.NeedExtend, SPVirtualServerState.NeedUpgrade, SPVirtualServerState.Unsupported, SPVirtualServerState.Invalid
+                            ' These servers cannot be opened at all (VirtualServer.GetVirtualServer
+                            ' skips them as well), so they are not listed.
+                        Case Else
+                            ' A server in another state is listed with its state text, but only a
+                            ' Ready server gets the placeholder that lets it be expanded.
+                            stateText = GetStateString(currentServer.State)
+                            portalSiteId = Guid.Empty
+                            If Me.IsPortalServer AndAlso currentServer.State = SPVirtualServerState.Ready Then
+                                Dim topologyPortalSite As Microsoft.SharePoint.Portal.Topology.PortalSite = CType(PortalSite.GetPortalSite(currentServer.VirtualServerId), Microsoft.SharePoint.Portal.Topology.PortalSite)
+                                If Not topologyPortalSite Is Nothing Then portalSiteId = topologyPortalSite.ID
+                            End If
+                            ' A portal's node carries the portal site id, which LoadPortalContent and
+                            ' LoadAreaContent open; any other server's node carries its virtual
+                            ' server id.
+                            If portalSiteId.Equals(Guid.Empty) Then
+                                currentNode = New SPTreeNode(SPTreeNodeType.VirtualServer, currentServer.Url.ToString(), currentServer.VirtualServerId, currentServer.Url.ToString())
+                            Else
+                                currentNode = New SPTreeNode(SPTreeNodeType.PortalSite, currentServer.Url.ToString(), portalSiteId, currentServer.Url.ToString())
+                            End If
+                            If stateText.Length > 0 Then
+                                currentNode.Text = currentNode.Text & " (" & stateText & ")"
+                            End If
+                            If currentServer.State = SPVirtualServerState.Ready Then
+                                currentNode.Nodes.Add(New SPTreeNode(SPTreeNodeType.Search, "Searching sites..."))
+                            End If
+                            AddNode(rootNode, currentNode)
+                    End Select
+                Next
+            Catch ex As Exception
+                ErrorLogger.ActiveErrorLogWriter.WriteToLog("SPTreeView", "LoadAllVirtualServers", ex.Message)
+            Finally
+                If Not globalAdmin Is Nothing Then
+                    globalAdmin.Close()
+                    globalAdmin.Dispose()
+                End If
+                globalAdmin = Nothing
+            End Try
+        End If
+    End Sub
+
+    Private Sub LoadAllSites(ByVal virtualServerNode As SPTreeNode)
+        Dim currentServer As SPVirtualServer = Nothing
+        Dim site As SPSite
+        Dim rootWeb As SPWeb = Nothing
+        Dim currentNode As SPTreeNode
+        If (Not virtualServerNode Is Nothing AndAlso (virtualServerNode.Type = SPTreeNodeType.VirtualServer Or virtualServerNode.Type = SPTreeNodeType.PortalSite)) Then
+            processStatusUpdater.OnProcessStatusUpdate("Loading sites in '" & virtualServerNode.Url & "'")
+            Try
+                ' A portal node carries the portal site id, which PortalSite resolves to its
+                ' virtual server. The lookups return the last server when nothing matches, so the
+                ' id is checked again.
+                If virtualServerNode.Type = SPTreeNodeType.PortalSite Then
+                    currentServer = PortalSite.GetVirtualServer(virtualServerNode.Guid)
+                Else
+                    currentServer = VirtualServer.GetVirtualServer(virtualServerNode.Guid)
+                    If Not currentServer Is Nothing AndAlso Not currentServer.VirtualServerId.Equals(virtualServerNode.Guid) Then
+                        currentServer = Nothing
+                    End If
+                End If
+                If Not currentServer Is Nothing Then
+                    totalProcessCount = currentServer.Sites.Count
+                    startProcessIndex = 0
+                    Dim processIndex As Integer = startProcessIndex
+                    For Each site In currentServer.Sites
+                        processIndex += 1
+                        Try
+                            ' A site collection opens on its top-level web.
+                            rootWeb = site.OpenWeb
+                            processStatusUpdater.OnProcessStatusUpdate("Loading site '" & rootWeb.Url & "'", processIndex / (totalProcessCount) * 100)
+                            ' On a portal the areas are webs of the portal site; they are listed
+                            ' under the portal's home area instead.
+                            If Web.IsValidWeb(rootWeb) AndAlso Not (Me.IsPortalServer AndAlso rootWeb.PortalMember) Then
+                                currentNode = New SPTreeNode(SPTreeNodeType.Site, GetNodeText(rootWeb), rootWeb.ID, rootWeb.Url)
+                                currentNode.SetImageInfo(rootWeb.WebTemplateId, rootWeb.Configuration)
+                                currentNode.Nodes.Add(New SPTreeNode(SPTreeNodeType.Search, "Searching..."))
+                                AddNode(virtualServerNode, currentNode)
+                            End If
+                        Catch ex As Exception
+                            ' One site that cannot be opened does not stop the others.
+                            ErrorLogger.ActiveErrorLogWriter.WriteToLog("SPTreeView", "LoadAllSites", ex.Message)
+                        Finally
+                            If Not rootWeb Is Nothing Then
+                                rootWeb.Close()
+                                rootWeb.Dispose()
+                            End If
+                            rootWeb = Nothing
+                        End Try
+                    Next
+                End If
+            Catch ex As Exception
+                ErrorLogger.ActiveErrorLogWriter.WriteToLog("SPTreeView", "LoadAllSites", ex.Message)
+            End Try
+        End If
+    End Sub
+
+    Private Sub LoadPortalContent(ByVal portalNode As SPTreeNode)
+        Dim portalWeb As SPWeb = Nothing
+        Dim currentNode As SPTreeNode
+        If (Not portalNode Is Nothing AndAlso portalNode.Type = SPTreeNodeType.PortalSite) Then
+            processStatusUpdater.OnProcessStatusUpdate("Loading '" & portalNode.Url & "'")
+            Try
+                ' The portal's home area is the top-level web of the portal site. Its node keeps
+                ' the portal site id, which LoadAreaContent needs for the portal context.
+                portalWeb = New SPSite(portalNode.Guid).OpenWeb
+                currentNode = New SPTreeNode(SPTreeNodeType.Area, GetNodeText(portalWeb), portalNode.Guid, portalWeb.Url)
+                currentNode.SetImageInfo(portalWeb.WebTemplateId)
+                currentNode.Nodes.Add(New SPTreeNode(SPTreeNodeType.Search, "Searching areas..."))
+                AddNode(portalNode, currentNode)
+            Catch ex As Exception
+                ErrorLogger.ActiveErrorLogWriter.WriteToLog("SPTreeView", "LoadPortalContent", ex.Message)
+            Finally
+                If Not portalWeb Is Nothing Then
+                    portalWeb.Close()
+                    portalWeb.Dispose()
+                End If
+                portalWeb = Nothing
+            End Try
+            ' The other site collections of the portal's virtual server follow the home area.
+            LoadAllSites(portalNode)
+        End If
+    End Sub
+
+    Private Sub LoadAllAreas(ByVal areaNode As SPTreeNode, ByVal portalWeb As SPWeb, ByVal parentArea As Area, ByVal areaWeb As SPWeb)
+        ' The members of an area are read late-bound: only the portal server defines them.
+        Dim subArea As Object
+        Dim subAreaWeb As SPWeb = Nothing
+        Dim currentNode As SPTreeNode
+        Dim processIndex As Integer = startProcessIndex
+        For Each subArea In parentArea.Areas
+            processIndex += 1
+            Try
+                ' An area is a web of the portal site. Its web URL may be server-relative, so it
+                ' is resolved against the portal web.
+                subAreaWeb = New SPSite(New Uri(New Uri(portalWeb.Url), CStr(subArea.WebUrl)).ToString()).OpenWeb
+                processStatusUpdater.OnProcessStatusUpdate("Loading area '" & subAreaWeb.Url & "'", processIndex / (totalProcessCount) * 100)
+                ' Area nodes keep the portal site id, which LoadAreaContent needs.
+                currentNode = New SPTreeNode(SPTreeNodeType.Area, GetNodeText(subAreaWeb), areaNode.Guid, subAreaWeb.Url)
+                currentNode.SetImageInfo(subAreaWeb.WebTemplateId)
+                currentNode.Nodes.Add(New SPTreeNode(SPTreeNodeType.Search, "Searching areas..."))
+                AddNode(areaNode, currentNode)
+            Catch ex As Exception
+                ErrorLogger.ActiveErrorLogWriter.WriteToLog("SPTreeView", "LoadAllAreas", ex.Message, areaWeb.Url)
+            Finally
+                If Not subAreaWeb Is Nothing Then
+                    subAreaWeb.Close()
+                    subAreaWeb.Dispose()
+                End If
+                subAreaWeb = Nothing
+            End Try
+        Next
+    End Sub
+
+    Private Sub LoadAllWebs(ByVal siteNode As SPTreeNode, ByVal targetWeb As SPWeb)
+        Dim subWeb As SPWeb
+        Dim currentNode As SPTreeNode
+        Dim processIndex As Integer = startProcessIndex
+        For Each subWeb In targetWeb.Webs
+            processIndex += 1
+            Try
+                processStatusUpdater.OnProcessStatusUpdate("Loading web '" & subWeb.Url & "'", processIndex / (totalProcessCount) * 100)
+                If Web.IsValidWeb(subWeb) Then
+                    currentNode = New SPTreeNode(SPTreeNodeType.Web, GetNodeText(subWeb), subWeb.ID, subWeb.Url)
+                    currentNode.SetImageInfo(subWeb.WebTemplateId, subWeb.Configuration)
+                    ' The placeholder lets the web be expanded; its sub-webs and libraries are read
+                    ' then.
+                    currentNode.Nodes.Add(New SPTreeNode(SPTreeNodeType.Search, "Searching..."))
+                    AddNode(siteNode, currentNode)
+                End If
+            Catch ex As Exception
+                ErrorLogger.ActiveErrorLogWriter.WriteToLog("SPTreeView", "LoadAllWebs", ex.Message)
+            Finally
+                subWeb.Close()
+                subWeb.Dispose()
+            End Try
+        Next
+    End Sub
+
+    Private Sub LoadAllLibraries(ByVal siteNode As SPTreeNode, ByVal targetWeb As SPWeb)
+        Dim rootFolder As SPFolder
+        Dim targetList As SPList
+        Dim currentNode As SPTreeNode
+        Dim processIndex As Integer = startProcessIndex
+        ' A library's root folder is a top-level folder of its web, and the folder knows its
+        ' library, as in LoadLibraryContent. Top-level folders of no library are passed over.
+        For Each rootFolder In targetWeb.Folders
+            processIndex += 1
+            Try
+                processStatusUpdater.OnProcessStatusUpdate("Loading library '" & rootFolder.Url & "'", processIndex / (totalProcessCount) * 100)
+                If Not rootFolder.ContainingDocumentLibrary.Equals(Guid.Empty) Then
+                    targetList = targetWeb.Lists.GetList(rootFolder.ContainingDocumentLibrary, True)
+                    ' Only document and picture libraries hold files; catalogs and other lists
+                    ' are left out.
+                    If Library.IsDocumentLibrary(targetList) OrElse Library.IsPictureLibrary(targetList) Then
+                        ' The absolute library URL is the parent web URL plus the root folder URL,
+                        ' which LoadLibraryContent opens again with GetFolder.
+                        currentNode = New SPTreeNode(SPTreeNodeType.Library, targetList.Title, rootFolder.ContainingDocumentLibrary, targetWeb.Url & "/" & targetList.RootFolder.Url)
+                        If EnumerationLevel >= SPTreeNodeType.Folder Then
+                            currentNode.Nodes.Add(New SPTreeNode(SPTreeNodeType.Search, "Searching folders..."))
+                        End If
+                        AddNode(siteNode, currentNode)
+                    End If
+                End If
+            Catch ex As Exception
+                ErrorLogger.ActiveErrorLogWriter.WriteToLog("SPTreeView", "LoadAllLibraries", ex.Message)
+            End Try
+        Next
+    End Sub
+
+    Private Sub LoadAllFolders(ByVal libraryNode As SPTreeNode, ByVal targetWeb As SPWeb, ByVal targetFolder As SPFolder)
+        Dim subFolder As SPFolder
+        Dim currentNode As SPTreeNode
+        Dim processIndex As Integer = startProcessIndex
+        For Each subFolder In targetFolder.SubFolders
+            processIndex += 1
+            Try
+                processStatusUpdater.OnProcessStatusUpdate("Loading folder '" & subFolder.Url & "'", processIndex / (totalProcessCount) * 100)
+                currentNode = New SPTreeNode(SPTreeNodeType.Folder, subFolder.Name, targetWeb.Url & "/" & subFolder.Url)
+                ' Only a folder with sub-folders can be expanded; its files are shown in the list
+                ' view, which reads them when the folder is selected.
+                If subFolder.SubFolders.Count > 0 Then
+                    currentNode.Nodes.Add(New SPTreeNode(SPTreeNodeType.Search, "Searching folders..."))
+                End If
+                AddNode(libraryNode, currentNode)
+            Catch ex As Exception
+                ErrorLogger.ActiveErrorLogWriter.WriteToLog("SPTreeView", "LoadAllFolders", ex.Message)
+            End Try
+        Next
     End Sub
 
     Private Sub LoadNodeContent(ByVal rootNode As SPTreeNode)
@@ -610,6 +870,32 @@ Public Class SPTreeView
             Return IsSubViewAttached And IsSubViewDirty
         End Get
     End Property
+
+    ''' <summary>
+    ''' While the list view shows the node being read, the new child is listed there as well, as
+    ''' LoadAllFiles does for files.
+    ''' </summary>
+    Private Sub AddNode(ByVal parentNode As SPTreeNode, ByVal childNode As SPTreeNode)
+        parentNode.Nodes.Add(childNode)
+        If HasSubView Then SubView.AddNodeAsItem(childNode)
+    End Sub
+
+    ''' <summary>
+    ''' Sites and webs are shown by title or by name as ShowByTitle says. A top-level web has no
+    ''' name, so its Url stands in.
+    ''' </summary>
+    Private Function GetNodeText(ByVal web As SPWeb) As String
+        Dim nodeText As String
+        If ShowByTitle Then
+            nodeText = web.Title
+        Else
+            nodeText = web.Name
+        End If
+        If nodeText Is Nothing OrElse nodeText.Length = 0 Then
+            nodeText = web.Url
+        End If
+        Return nodeText
+    End Function
 #End Region
 
 End Class

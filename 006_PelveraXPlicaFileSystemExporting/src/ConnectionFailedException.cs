@@ -1,12 +1,7 @@
 using System;
 using System.Resources;
-using Pelvera.Application.IO;
 using Pelvera.Application.Logging;
-using Pelvera.Application.Tracing;
-using Pelvera.Common.Collections;
 using Pelvera.XPlica;
-using Pelvera.XPlica.Common;
-using Pelvera.XPlica.Data;
 
 namespace Pelvera.XPlica.FileSystem.Exporting
 {

@@ -4,7 +4,6 @@ using System.IO;
 using Microsoft.SharePoint;
 
 using Pelvera.Application;
-using Pelvera.Application.Globalization;
 using Pelvera.Application.Logging;
 
 namespace Pelvera.XPlica.FileSystem.Exporting

@@ -5,14 +5,8 @@ using System.Resources;
 using System.Runtime.CompilerServices;
 using Microsoft.SharePoint;
 using Microsoft.SharePoint.Utilities;
-using Pelvera.Application.IO;
 using Pelvera.Application.Logging;
-using Pelvera.Application.Tracing;
-using Pelvera.Common.Collections;
 using Pelvera.XPlica;
-using Pelvera.XPlica.Common;
-using Pelvera.XPlica.Data;
-using Pelvera.XPlica.FileSystem.Exporting.Metadata;
 
 namespace Pelvera.XPlica.FileSystem.Exporting
 {
@@ -60,12 +54,12 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		private string _strMetadataRemarks;
 		private bool _enableSynchronize;
 
-		private protected abstract SPList GetList();
-		private protected abstract void GetListItem();
-		private protected abstract void PrepareExportProcess();
-		private protected abstract void ExportProcess();
-		private protected abstract void UpdateExportProcessUI();
-		private protected abstract void TrackExportProcess();
+		protected abstract SPList GetList();
+		protected abstract void GetListItem();
+		protected abstract void PrepareExportProcess();
+		protected abstract void ExportProcess();
+		protected abstract void UpdateExportProcessUI();
+		protected abstract void TrackExportProcess();
 
 		public ExportController(IErrorLogWriter errorLogWriter)
 		{
@@ -642,6 +636,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 							OnBeginExport();
 						}
 						ExportProcess();
+						FlushMetadataFile();
 					}
 					else
 					{
@@ -673,7 +668,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				{
 					exportResult = ExportResult.InCompleteByCancellation;
 				}
-				else if (!EvalRestrictor.get_CanAllowFileExport(TaskType.Exporting))
+				else if (!EvalRestrictor.get_CanAllowFileExport(TaskType.FileSystem))
 				{
 					exportResult = ExportResult.InCompleteByEvalLimit;
 				}
@@ -696,7 +691,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		/// null targetList or value is caught and logged, leaving the previous ListRelativeUrl in
 		/// place.
 		/// </summary>
-		protected string ServerRelativeUrl
+		protected virtual string ServerRelativeUrl
 		{
 			set
 			{

@@ -7,7 +7,7 @@ using System.IO;
 using System.Collections.Generic;
 using Microsoft.SharePoint;
 using Microsoft.SharePoint.Utilities;
-using Pelvera.Utilities.Logger;
+using Pelvera.Application.Logging;
 
 namespace Pelvera.XPlica.FileSystem.Exporting 
 {
@@ -40,6 +40,10 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		private SPFolder targetFolder;
 		private SPFile targetFile;
 
+
+		public LibraryExportController(IErrorLogWriter errorLogWriter) : base(errorLogWriter)
+		{
+		}
 
 		#region Data members, automatically implemeted properties
 
@@ -631,7 +635,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 						ProcessIndexMax = 1;
 						// Checked once up front. If the evaluation limit is already used up,
 						// nothing is exported at all.
-						if (EvalRestrictor.GetAllowedFilesCount(TaskType.others) > 0)
+						if (EvalRestrictor.GetAllowedFilesCount(TaskType.FileSystem) > 0)
 						{
  							ExportFile(targetFile, 1);
 						}
@@ -671,7 +675,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 						TrackExportProcess();
 						UpdateExportProcessUI();
 
-						if (EvalRestrictor.GetAllowedFilesCount(TaskType.others) > 0)
+						if (EvalRestrictor.GetAllowedFilesCount(TaskType.FileSystem) > 0)
 						{
 							ExportFolder(targetFolder, 1);
 						}
@@ -749,7 +753,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
                 IEnumerator enumFiles = rootFolder.Files.GetEnumerator();
                 // Each iteration re-checks the evaluation limit, cancellation and continue flags,
                 // so the export can stop between any two files.
-                while (EvalRestrictor.get_CanAllowFileExport(TaskType.others) && !CancelExport && CanContinueExport && enumFiles.MoveNext())
+                while (EvalRestrictor.get_CanAllowFileExport(TaskType.FileSystem) && !CancelExport && CanContinueExport && enumFiles.MoveNext())
 				{
                     targetFile = enumFiles.Current as SPFile;
                     if (null != targetFile)
@@ -760,7 +764,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				}
 
                 IEnumerator enumFolders = rootFolder.SubFolders.GetEnumerator();
-                while (EvalRestrictor.get_CanAllowFileExport(TaskType.others) && !CancelExport && CanContinueExport && enumFolders.MoveNext())
+                while (EvalRestrictor.get_CanAllowFileExport(TaskType.FileSystem) && !CancelExport && CanContinueExport && enumFolders.MoveNext())
 				{
                     SPFolder folder = enumFolders.Current as SPFolder;
 
@@ -940,7 +944,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
                             WriteFile(file);
                         }
 
-                        EvalRestrictor.IncrementExportedFilesCount(TaskType.others);
+                        EvalRestrictor.IncrementExportedFilesCount(TaskType.FileSystem);
                     }
 
 				}
@@ -1067,6 +1071,126 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				_metadataTable.MetadataColumnListEnumerator = GetMetadataColumnList().GetEnumerator();
 				_metadataTable.CreateMetadataTable();
 			}
+		}
+
+		/// <summary>
+		/// Gives the metadata file its default headers, the source URL, the path the file is
+		/// written to (when files are exported) and the version, then the headers of the column
+		/// list.
+		/// </summary>
+		private void WriteMetadataHeaders()
+		{
+			IMetadataFileWriter writer = GetMetadataFileWriter();
+			if (null == writer || null == GetMetadataColumnList())
+			{
+				return;
+			}
+			sourceUrlHeaderName = "Source URL";
+			destinationPathHeaderName = "Destination Path";
+			versionHeaderName = "Version ID";
+			writer.AddNewDefaultHeader(sourceUrlHeaderName);
+			if (ExportPhysicalFile)
+			{
+				writer.AddNewDefaultHeader(destinationPathHeaderName);
+			}
+			writer.AddNewDefaultHeader(versionHeaderName);
+			writer.WriteHeaders(GetMetadataColumnList().GetEnumerator());
+		}
+
+		/// <summary>
+		/// Writes the metadata row of the file or version being exported: its column values are
+		/// read from the list item and from the property bag of that version.
+		/// </summary>
+		private void ExportMetadata(SPListItem item, Hashtable properties)
+		{
+			IMetadataFileWriter writer = GetMetadataFileWriter();
+			if (null == writer || null == _metadataTable)
+			{
+				return;
+			}
+			ActionName = "Metadata Export";
+			_metadataTable.ListItemProperties = item;
+			_metadataTable.FileProperties = properties;
+			_metadataTable.FetchMetadata();
+			writer.SetDefaultHeaderValue(sourceUrlHeaderName, Source);
+			writer.SetDefaultHeaderValue(destinationPathHeaderName, DestinationFile);
+			writer.SetDefaultHeaderValue(versionHeaderName, _nFileVersionID.ToString());
+			ExportMetadata(_metadataTable);
+		}
+
+		private void WriteFile(SPFile file)
+		{
+			WriteFile(file.OpenBinary(), file.TimeCreated, file.TimeLastModified, false);
+		}
+
+		/// <summary>
+		/// A version keeps the created date of its file; its modified date is when the version
+		/// was made.
+		/// </summary>
+		private void WriteFile(SPFileVersion fileVersion)
+		{
+			WriteFile(fileVersion.OpenBinary(), fileVersion.File.TimeCreated, fileVersion.Created, true);
+		}
+
+		/// <summary>
+		/// Writes the bytes to DestinationFile. An existing file is replaced only when
+		/// OverwriteExisting is set, else it is left and counted as ignored. With
+		/// EnableSynchronize the file gets the source's created and modified dates (UTC), as
+		/// SynchronizeCreatedDate and SynchronizeModifiedDate ask. The outcome is tracked.
+		/// </summary>
+		private void WriteFile(byte[] content, DateTime created, DateTime modified, bool isVersion)
+		{
+			string path = DestinationFile;
+			_strDestination = path;
+			try
+			{
+				bool exists = File.Exists(path);
+				if (exists && !OverwriteExisting)
+				{
+					_nFilesIgnored++;
+					ActionResult = 1103;
+					_strRemarks = "File already exists";
+				}
+				else
+				{
+					File.WriteAllBytes(path, content);
+					if (EnableSynchronize && SynchronizeCreatedDate)
+					{
+						File.SetCreationTimeUtc(path, created);
+					}
+					if (EnableSynchronize && SynchronizeModifiedDate)
+					{
+						File.SetLastWriteTimeUtc(path, modified);
+					}
+					_nExportedSize += GetSizeFromBytesToKB(content.Length);
+					if (isVersion)
+					{
+						_nFileVersionsExported++;
+					}
+					else
+					{
+						_nFilesExported++;
+					}
+					if (exists)
+					{
+						_nFilesOverwritten++;
+						ActionResult = 1102;
+						_strRemarks = "File overwritten";
+					}
+					else
+					{
+						ActionResult = 1101;
+						_strRemarks = "File exported successfully";
+					}
+				}
+			}
+			catch (Exception exp)
+			{
+				ActionResult = -1101;
+				_strRemarks = "Could not write the file.";
+				errorLogWriter.WriteToLog("LibraryExportController", "WriteFile", string.Format("Could not write the file '{0}' - {1}", path, exp.Message));
+			}
+			CanTrackExportProcess = true;
 		}
 
 		private double GetSizeFromBytesToKB(int sizeInBytes)

@@ -13,6 +13,10 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		private string m_metadataMdbName;
 		private int m_nFieldIndex;
 
+		public MdbFileWriter(IErrorLogWriter errorLogWriter, IMetadataTracker tracker) : base(errorLogWriter, tracker)
+		{
+		}
+
 		public override MetadataFileType FileType
 		{
 			get { return MetadataFileType.MDB; }
@@ -47,7 +51,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 					catch( Exception e )
 					{
 						success = false;
-						CanWriteMetadata = false;
+						SetCanWriteMetadata(false);
 						tracker.MetadataRemarks = e.Message;
 						errorLogWriter.WriteToLog("MdbFileWriter", "Open", e.Message); 
 					}
@@ -58,7 +62,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 						success = TruncateTable();
 					else
 					{
-						CanWriteMetadata = false;
+						SetCanWriteMetadata(false);
 						tracker.MetadataRemarks = "File already exists";
 						tracker.TrackMetadata();
 						// Returning early skips the tracking at the end, so the remark is tracked
@@ -79,6 +83,47 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			// open, is tracked.
 			if( success == false || fileMode != FileMode.Append )
 				tracker.TrackMetadata();
+		}
+
+		/// <summary>
+		/// Creates tblContent with a column for each default header and then each given header
+		/// (a MetadataColumn gives its field type, others are text), under unique names, and opens
+		/// it for new rows.
+		/// </summary>
+		public override void WriteHeaders(System.Collections.IEnumerator headers)
+		{
+			bool success = false;
+			try
+			{
+				tracker.MetadataRemarks = "";
+				if( null == adoCnMetadataMdb || adoCnMetadataMdb.IsConnectionStateOpened == false )
+					errorLogWriter.WriteToLog("MdbFileWriter", "WriteHeaders", "Connection is not open");
+				else
+				{
+					System.Text.StringBuilder columns = new System.Text.StringBuilder();
+					if( null != defaultHeaders )
+						foreach( string header in defaultHeaders )
+							columns.AppendFormat("[{0}] {1}, ", AddNewUniqueHeader(header), GetAdoFieldType(SPFieldType.Text));
+					while( headers.MoveNext() )
+					{
+						SPFieldType columnType = headers.Current is MetadataColumn ? ((MetadataColumn) headers.Current).ColumnType : SPFieldType.Text;
+						columns.AppendFormat("[{0}] {1}, ", AddNewUniqueHeader(Convert.ToString(headers.Current)), GetAdoFieldType(columnType));
+					}
+					adoCnMetadataMdb.Execute(string.Format("CREATE TABLE tblContent ({0})", columns.ToString().TrimEnd(',', ' ')));
+					success = OpenTable();
+				}
+			}
+			catch( AdoConnectionException ce )
+			{
+				SetCanWriteMetadata(false);
+				tracker.MetadataRemarks = ce.Message;
+				errorLogWriter.WriteToLog("MdbFileWriter", "WriteHeaders", ce.Message);
+			}
+			finally
+			{
+				if( success == false )
+					tracker.TrackMetadata();
+			}
 		}
 
 		/// <summary>
@@ -279,7 +324,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			}
 			catch( AdoConnectionException ce )
 			{
-				CanWriteMetadata = false;
+				SetCanWriteMetadata(false);
 				tracker.MetadataRemarks = ce.Message;
 				errorLogWriter.WriteToLog("MdbFileWriter", "OpenDatabase", ce.Message);
 			}
@@ -297,14 +342,14 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 					success = adoRsMetadataMdb.Open("SELECT * FROM tblContent");
 					if( success == false )
 					{
-						CanWriteMetadata = false;
+						SetCanWriteMetadata(false);
 						tracker.MetadataRemarks = "Recordset could not be opened";
 						errorLogWriter.WriteToLog("MdbFileWriter", "OpenTable", "Recordset could not be opened");
 					}
 				}
 				catch(AdoRecordsetException re)
 				{
-					CanWriteMetadata = false;
+					SetCanWriteMetadata(false);
 					tracker.MetadataRemarks = re.Message;
 					errorLogWriter.WriteToLog("MdbFileWriter", "OpenTable", re.Message);
 				}
@@ -330,7 +375,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				}
 				catch(AdoConnectionException ce)
 				{
-					CanWriteMetadata = false;
+					SetCanWriteMetadata(false);
 					tracker.MetadataRemarks = "Access is denied";
 					errorLogWriter.WriteToLog("MdbFileWriter", "TruncateTable", ce.Message);
 				}

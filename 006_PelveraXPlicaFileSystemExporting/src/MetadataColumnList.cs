@@ -4,7 +4,6 @@ using System.Collections;
 using Microsoft.SharePoint;
 
 using Pelvera.Application;
-using Pelvera.Application.Globalization;
 using Pelvera.Application.Logging;
 
 namespace Pelvera.XPlica.FileSystem.Exporting
@@ -171,7 +170,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 						}
 						else
 						{
-							errorLogWriter.WriteToLog("MetadataColumnList", "GenerateMetadataColumnList2 - internal name is null ", null);
+							errorLogWriter.WriteToLog("MetadataColumnList", "GenerateMetadataColumnList2 - internal name is null ", (string)null);
 						}
 					}
 					// Sorted so that later Contains and BinarySearch calls rely on display-name

@@ -16,6 +16,10 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		/// <summary>
 		/// System metadata column(s)
 		/// </summary>
-		SystemColumns = 4
+		SystemColumns = 4,
+		/// <summary>
+		/// Custom and system metadata column(s)
+		/// </summary>
+		AllColumns = CustomColumns | SystemColumns
 	}
 }

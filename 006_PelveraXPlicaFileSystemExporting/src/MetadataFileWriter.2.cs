@@ -55,7 +55,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 	/// Maps library columns to stored property names for one web. The tracker is null when the
 	/// two-argument constructor is used.
 	/// </summary>
-	public class LibraryMetadataTable : Hashtable
+	public class LibraryMetadataTable : Hashtable, IDisposable
 	{
 		private IEnumerator metadataColumnList;
 		private Hashtable fileProperties;
@@ -114,6 +114,72 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		{
 			get { return _turnOffUTCConversion; }
 			set { _turnOffUTCConversion = value; }
+		}
+
+		/// <summary>
+		/// Makes one entry per column of MetadataColumnListEnumerator, keyed by its internal name,
+		/// naming the property its value is read from.
+		/// </summary>
+		public void CreateMetadataTable()
+		{
+			Clear();
+			if (null == metadataColumnList)
+				return;
+			while (metadataColumnList.MoveNext())
+			{
+				MetadataColumn column = (MetadataColumn) metadataColumnList.Current;
+				this[column.InternalName] = GetLibraryMetadataColumn(column);
+			}
+		}
+
+		/// <summary>
+		/// Reads each column's value into its ColumnValue: a content column from FileProperties
+		/// under its property name, so that a version gives its own value; any other column, or
+		/// one FileProperties lacks, from the list item. Dates are UTC, or the web's local time
+		/// with TurnOffUTCConversion. A value that cannot be read is left null and reported to the
+		/// tracker as MetadataFetchError.
+		/// </summary>
+		public void FetchMetadata()
+		{
+			foreach (string key in new ArrayList(Keys))
+			{
+				LibraryMetadataColumn column = (LibraryMetadataColumn) this[key];
+				column.ColumnValue = null;
+				try
+				{
+					if (column.DoesVersionAffect && null != fileProperties && fileProperties.ContainsKey(column.PropertyName))
+						column.ColumnValue = fileProperties[column.PropertyName];
+					else if (null != listItemProperties)
+						column.ColumnValue = listItemProperties[key];
+					if (column.ColumnValue is DateTime && _turnOffUTCConversion && null != targetWeb)
+						column.ColumnValue = targetWeb.RegionalSettings.TimeZone.UTCToLocalTime((DateTime) column.ColumnValue);
+				}
+				catch (Exception e)
+				{
+					_strRemarks = e.Message;
+					errorLogWriter.WriteToLog("LibraryMetadataTable", "FetchMetadata", string.Format("'{0}' - {1}", key, e.Message));
+					if (null != tracker)
+					{
+						tracker.ActionResult = (int) MetadataColumnResultCode.MetadataFetchError;
+						tracker.ColumnName = key;
+						tracker.MetadataRemarks = e.Message;
+						tracker.TrackMetadata();
+					}
+				}
+				this[key] = column;
+			}
+		}
+
+		/// <summary>
+		/// Empties the table and lets go of the web, the item and the property bag.
+		/// </summary>
+		public void Dispose()
+		{
+			Clear();
+			metadataColumnList = null;
+			fileProperties = null;
+			listItemProperties = null;
+			targetWeb = null;
 		}
 
 		/// <summary>

@@ -46,7 +46,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 						success = TruncateSheet();
 					else
 					{
-						CanWriteMetadata = false;
+						SetCanWriteMetadata(false);
 						tracker.MetadataRemarks = "File already exists";
 						tracker.TrackMetadata();
 						// Returning early skips the tracking at the end, so the remark is tracked
@@ -254,7 +254,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			}
 			catch( AdoConnectionException ce )
 			{
-				CanWriteMetadata = false;
+				SetCanWriteMetadata(false);
 				tracker.MetadataRemarks = ce.Message;
 				errorLogWriter.WriteToLog("XlsFileWriter", "OpenBook", ce.Message);
 			}
@@ -281,7 +281,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				}
 				catch(AdoConnectionException ce)
 				{
-					CanWriteMetadata = false;
+					SetCanWriteMetadata(false);
 					tracker.MetadataRemarks = "Access is denied";
 					errorLogWriter.WriteToLog("XlsFileWriter", "TruncateSheet", ce.Message);
 				}

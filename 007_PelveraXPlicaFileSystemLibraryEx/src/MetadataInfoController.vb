@@ -98,9 +98,9 @@ Public Class MetadataInfoController
                             metadataColumnsType = "All Columns"
                         Case Exporting.MetadataColumnType.SystemColumns
                             metadataColumnsType = "System Columns"
-                        Case Exporting.MetadataColumnType.UserDefinedColumns
+                        Case Exporting.MetadataColumnType.CustomColumns
                             metadataColumnsType = "Custom Columns"
-                        Case Exporting.MetadataColumnType.UserSelectedColumns
+                        Case Exporting.MetadataColumnType.SpecificColumns
                             metadataColumnsType = "Selected Columns"
                     End Select
                 End If
@@ -140,7 +140,7 @@ Public Class MetadataInfoController
             tempSrcList.MetadataColumnType = _libSourceList.MetadataColumnType
             ' The column selection is copied only for UserSelectedColumns. For other column
             ' types the target keeps its previous table.
-            If tempSrcList.MetadataColumnType = Pelvera.XPlica.FileSystem.Exporting.MetadataColumnType.UserSelectedColumns Then
+            If tempSrcList.MetadataColumnType = Pelvera.XPlica.FileSystem.Exporting.MetadataColumnType.SpecificColumns Then
                 tempSrcList.SelectedMetadataColumns = _libSourceList.SelectedMetadataColumns
             End If
             tempSrcList.EnableSynchronize = _libSourceList.EnableSynchronize
@@ -161,7 +161,7 @@ Public Class MetadataInfoController
             metadataFileDialog.SourceUrl = _libSourceList.LibraryUrl
             metadataFileDialog.MetadataFileType = _libSourceList.MetadataFileType
             metadataFileDialog.MetadataColumnType = _libSourceList.MetadataColumnType
-            If _libSourceList.MetadataColumnType = Pelvera.XPlica.FileSystem.Exporting.MetadataColumnType.UserSelectedColumns Then
+            If _libSourceList.MetadataColumnType = Pelvera.XPlica.FileSystem.Exporting.MetadataColumnType.SpecificColumns Then
                 metadataFileDialog.SelectedColumns = _libSourceList.SelectedMetadataColumns
             End If
             metadataFileDialog.chkSynchronizeCreated.Checked = _libSourceList.SynchronizeCreatedDate
@@ -169,7 +169,7 @@ Public Class MetadataInfoController
         Else
             _libSourceList.MetadataFileType = metadataFileDialog.MetadataFileType
             _libSourceList.MetadataColumnType = metadataFileDialog.MetadataColumnType
-            If _libSourceList.MetadataColumnType = Pelvera.XPlica.FileSystem.Exporting.MetadataColumnType.UserSelectedColumns Then
+            If _libSourceList.MetadataColumnType = Pelvera.XPlica.FileSystem.Exporting.MetadataColumnType.SpecificColumns Then
                 _libSourceList.SelectedMetadataColumns = metadataFileDialog.SelectedColumns
             End If
             _libSourceList.SynchronizeCreatedDate = metadataFileDialog.chkSynchronizeCreated.Checked

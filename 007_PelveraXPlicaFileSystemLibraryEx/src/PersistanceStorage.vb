@@ -33,13 +33,13 @@ Public Class PersistanceStorage
 
 #Region " Functions/Procedures "
 
-    Public Function CheckPersistance() As PersistanceCheckResult Implements Pelvera.XPlica.FileSystem.LibraryExportWizard.IPersistanceStorage.CheckPersistance
+    Public Function CheckPersistance() As PersistanceCheckResult Implements Pelvera.XPlica.IPersistanceStorage.CheckPersistance
         ' Always asks for the tables to be created, so CreatePersistance runs on every check.
         Return PersistanceCheckResult.CreateDatabaseTable
 
     End Function
 
-    Public Sub CreatePersistance() Implements Pelvera.XPlica.FileSystem.LibraryExportWizard.IPersistanceStorage.CreatePersistance
+    Public Sub CreatePersistance() Implements Pelvera.XPlica.IPersistanceStorage.CreatePersistance
         libWizardModel.CheckAndCreateTables()
         ' The model is released after the tables are made, so this instance cannot create them
         ' a second time.
@@ -50,7 +50,7 @@ Public Class PersistanceStorage
     ''' <summary>
     ''' Does nothing.
     ''' </summary>
-    Public Sub UpgradePersistance() Implements Pelvera.XPlica.FileSystem.LibraryExportWizard.IPersistanceStorage.UpgradePersistance
+    Public Sub UpgradePersistance() Implements Pelvera.XPlica.IPersistanceStorage.UpgradePersistance
     End Sub
 
 #End Region ' Functions/Procedures 

@@ -106,7 +106,7 @@ Public Class SummaryViewController
                             expMetaDataColumnType = "System Columns"
                         Case MetadataColumnType.CustomColumns
                             expMetaDataColumnType = "Custom Columns"
-                        Case MetadataColumnType.SelectedColumns
+                        Case MetadataColumnType.SpecificColumns
                             expMetaDataColumnType = "Selected Columns"
                     End Select
                     Return CType(expSource, LibrarySourceList).LibraryUrl
@@ -128,7 +128,7 @@ Public Class SummaryViewController
                     Case ExportVersionType.LatestVersion
                         exportVersionSetting = "Latest version only"
                         exportVersionFolder = ""
-                    Case ExportVersionType.VersionRange
+                    Case ExportVersionType.SpecificVersions
                         exportVersionSetting = "Version Range " & "[" & item.StartingVersionID & " - " & item.EndingVersionID & "]"
 
                         exportVersionFolder = item.VersionFolderName
@@ -231,7 +231,7 @@ Public Class SummaryViewController
                             expMetaDataColumnType = "System Columns"
                         Case MetadataColumnType.CustomColumns
                             expMetaDataColumnType = "Custom Columns"
-                        Case MetadataColumnType.SelectedColumns
+                        Case MetadataColumnType.SpecificColumns
                             expMetaDataColumnType = "Selected Columns"
                     End Select
 

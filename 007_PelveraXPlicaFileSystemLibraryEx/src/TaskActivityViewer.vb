@@ -303,7 +303,7 @@ Partial Public Class TaskActivityViewer
                                 ' An ErrorOccured status is replaced by a fixed message only
                                 ' when the summed error count is above zero. A count of 0, or
                                 ' a failed count of -1, keeps the logged remarks.
-                                If exportStatus = ExportResult.ErrorOccured AndAlso GetErrorCount(adoCnActivityLog, libraryIndexSummaryLog, -1) > 0 Then
+                                If exportStatus = ExportResult.Incomplete AndAlso GetErrorCount(adoCnActivityLog, libraryIndexSummaryLog, -1) > 0 Then
                                     metadataRemarks = "Some errors occurred while export"
                                 Else
                                     metadataRemarks = CStr(adoRsActivityLogSubtotals.Fields("Remarks"))

@@ -10,10 +10,10 @@ Imports Pelvera.Application
 'Class for handling the Tasks
 'Class for handling the creating of tasks
 Public Class TaskManager
-    Implements Pelvera.XPlica.FileSystem.Exporting.ITaskManager
+    Implements Pelvera.XPlica.ITaskManager
 
     'Create task for exporting documents of selected Document libraries
-    Function CreateTask() As String Implements Pelvera.XPlica.FileSystem.Exporting.ITaskManager.CreateTask
+    Function CreateTask() As String Implements Pelvera.XPlica.ITaskManager.CreateTask
         Dim Tasks As New WizardContainer()
         Dim Result As Integer = Tasks.ShowDialog()
         ' 1 is DialogResult.OK; any other way of closing the dialog yields an empty task name.
@@ -24,23 +24,23 @@ Public Class TaskManager
     End Function
 
     'Delete task for exporting documents of selected Document libraries
-    Function DeleteTask(ByVal taskName As String) As Boolean Implements Pelvera.XPlica.FileSystem.Exporting.ITaskManager.DeleteTask
-        Return Pelvera.XPlica.FileSystem.Exporting.TaskManagerBase.DeleteTask(taskName)
+    Function DeleteTask(ByVal taskName As String) As Boolean Implements Pelvera.XPlica.ITaskManager.DeleteTask
+        Return Pelvera.XPlica.TaskManagerBase.DeleteTask(taskName)
     End Function
 
     'Edit task for exporting documents of selected Document libraries
-    Function EditTask(ByVal taskName As String) As Boolean Implements Pelvera.XPlica.FileSystem.Exporting.ITaskManager.EditTask
+    Function EditTask(ByVal taskName As String) As Boolean Implements Pelvera.XPlica.ITaskManager.EditTask
         Dim Tasks As New WizardContainer()
         Tasks.LoadExportTaskDetails(taskName)
         Dim Result As Integer = Tasks.ShowDialog()
         ' The base edit runs only after the dialog returns OK; otherwise False is returned
         ' without calling it.
         If Result <> 1 Then Return False
-        Return Pelvera.XPlica.FileSystem.Exporting.TaskManagerBase.EditTask(taskName)
+        Return Pelvera.XPlica.TaskManagerBase.EditTask(taskName)
     End Function
 
     'Copy task for exporting documents of selected Document libraries with a new name
-    Function CopyTask(ByVal sourceTaskName As String, ByVal destinationTaskName As String, ByVal userName As String, ByVal password As String) As Boolean Implements Pelvera.XPlica.FileSystem.Exporting.ITaskManager.CopyTask
+    Function CopyTask(ByVal sourceTaskName As String, ByVal destinationTaskName As String, ByVal userName As String, ByVal password As String) As Boolean Implements Pelvera.XPlica.ITaskManager.CopyTask
         Dim Model As New WizardModel("XPlicaGlobalSettings.mdb")
         ' Settings are loaded under the source name, and then the model is renamed so the save
         ' writes them under the destination name.

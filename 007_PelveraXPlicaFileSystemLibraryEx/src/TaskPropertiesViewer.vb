@@ -54,7 +54,7 @@ Public Class TaskPropertiesViewer : Implements ITaskProperties
     ''' <summary>
     '''     Loads the properties of the task which is selected by the user.
     ''' </summary>
-    Public Sub LoadProperties()
+    Public Sub LoadProperties() Implements ITaskProperties.LoadProperties
         'Task Properties List
         Dim _scheduleInfo As Object
         Dim _scheduleHandle As Object

@@ -7,7 +7,7 @@ Imports Pelvera.Application
 
 'Class responsible for running a particular task
 Partial Public Class TaskRunner
-    Implements Pelvera.XPlica.FileSystem.Exporting.ITaskRunner
+    Implements Pelvera.XPlica.ITaskRunner
 
     'Private Variables
     Private WithEvents libExportController As LibraryExportController
@@ -63,7 +63,7 @@ Partial Public Class TaskRunner
         _bCancelTask = False
     End Sub
 
-    Public Function RunTask(ByVal taskName As String) As RunTaskResult Implements Pelvera.XPlica.FileSystem.Exporting.ITaskRunner.RunTask
+    Public Function RunTask(ByVal taskName As String) As RunTaskResult Implements Pelvera.XPlica.ITaskRunner.RunTask
         _eventSource.OnTaskRunnerStatusUpdate("Loading task settings...", "", "", 0, 0)
 
         'Load Existing or Create new Persistance File
@@ -85,7 +85,7 @@ Partial Public Class TaskRunner
         Return Run()
     End Function
 
-    Public ReadOnly Property TaskRunnerEventSource() As Pelvera.XPlica.FileSystem.Exporting.TaskRunnerStatusUpdateEventSource Implements Pelvera.XPlica.FileSystem.Exporting.ITaskRunner.TaskRunnerEventSource
+    Public ReadOnly Property TaskRunnerEventSource() As Pelvera.XPlica.TaskRunnerStatusUpdateEventSource Implements Pelvera.XPlica.ITaskRunner.TaskRunnerEventSource
         Get
             Return _eventSource
         End Get
@@ -96,7 +96,7 @@ Partial Public Class TaskRunner
     ''' created fresh on each call, because StreamWriter given a path overwrites an existing
     ''' file of that name.
     ''' </summary>
-    Public Function CreateTaskActivityPersistance(ByVal activityLogPath As String, ByVal activityLogBaseFile As String) As Boolean Implements Pelvera.XPlica.FileSystem.Exporting.ITaskRunner.CreateTaskActivityPersistance
+    Public Function CreateTaskActivityPersistance(ByVal activityLogPath As String, ByVal activityLogBaseFile As String) As Boolean Implements Pelvera.XPlica.ITaskRunner.CreateTaskActivityPersistance
         _activityLogPath = activityLogPath
         _activityLogBaseFile = activityLogBaseFile
         'Open Activity Log Database
@@ -144,7 +144,7 @@ Partial Public Class TaskRunner
     ''' writers are set to Nothing, so tracking events arriving afterwards skip their writes
     ''' instead of failing. Nothing is returned, so the result is False.
     ''' </summary>
-    Public Function CloseTaskActivityPersistance() As Boolean Implements Pelvera.XPlica.FileSystem.Exporting.ITaskRunner.CloseTaskActivityPersistance
+    Public Function CloseTaskActivityPersistance() As Boolean Implements Pelvera.XPlica.ITaskRunner.CloseTaskActivityPersistance
         fsErrorActivityLog.Flush()
         fsErrorActivityLog.Close()
         fsErrorActivityLog.Dispose()
@@ -169,7 +169,7 @@ Partial Public Class TaskRunner
     End Function
 
     Private _bCancelTask As Boolean
-    Public Function CancelTask() As Boolean Implements Pelvera.XPlica.FileSystem.Exporting.ITaskRunner.CancelTask
+    Public Function CancelTask() As Boolean Implements Pelvera.XPlica.ITaskRunner.CancelTask
         Try
             ' The flag is set even when no export has started. The controller is told to
             ' cancel only if one exists.

@@ -3,8 +3,8 @@ Imports Pelvera.XPlica.FileSystem.Exporting
 Imports Pelvera.SharePoint.Browsing
 
 Public Class TaskSummaryViewer
-    Inherits Pelvera.XPlica.FileSystem.Exporting.TaskViewerBase
-    Implements Pelvera.XPlica.FileSystem.Exporting.ITaskSummaryViewer
+    Inherits Pelvera.XPlica.TaskViewerBase
+    Implements Pelvera.XPlica.ITaskSummaryViewer
 
     Sub New(ByVal processStatusUpdater As SPProcessStatusUpdater)
         MyBase.New(processStatusUpdater)
@@ -13,7 +13,7 @@ Public Class TaskSummaryViewer
     Private Model As WizardModel
     Private Controller As SummaryViewController
     Private _taskName As String
-    Public Property TaskName() As String Implements Pelvera.XPlica.FileSystem.Exporting.ITaskSummaryViewer.TaskName
+    Public Property TaskName() As String Implements Pelvera.XPlica.ITaskSummaryViewer.TaskName
         Get
             Return _taskName
         End Get

@@ -50,7 +50,7 @@ Public Class VersionInfoController
                     Case ExportVersionType.LatestVersion
                         exportVersionSetting = "Latest version only"
                         exportVersionFolder = ""
-                    Case ExportVersionType.VersionRange
+                    Case ExportVersionType.SpecificVersions
                         ' Example: start 1 and end 5 are shown as "Version Range [1 - 5]".
                         exportVersionSetting = "Version Range " & "[" & item.StartingVersionID & " - " & item.EndingVersionID & "]"
                         exportVersionFolder = item.VersionFolderName
@@ -78,7 +78,7 @@ Public Class VersionInfoController
             If TypeOf expSource Is LibrarySourceListItem Then
                 Dim ls As LibrarySourceListItem = CType(expSource, LibrarySourceListItem)
                 ls.VersionType = _libSource.VersionType
-                If ls.VersionType = ExportVersionType.VersionRange Then
+                If ls.VersionType = ExportVersionType.SpecificVersions Then
                     ls.StartingVersionID = _libSource.StartingVersionID
                     ls.EndingVersionID = _libSource.EndingVersionID
                 End If
@@ -103,7 +103,7 @@ Public Class VersionInfoController
                 versionDialog.VersionFolderName = String.Empty
             Else
                 versionDialog.VersionType = _libSource.VersionType
-                If _libSource.VersionType = ExportVersionType.VersionRange Then
+                If _libSource.VersionType = ExportVersionType.SpecificVersions Then
                     versionDialog.StartingVersionID = _libSource.StartingVersionID
                     versionDialog.EndingVersionID = _libSource.EndingVersionID
                 End If
@@ -111,7 +111,7 @@ Public Class VersionInfoController
             End If
         Else
             _libSource.VersionType = versionDialog.VersionType
-            If versionDialog.VersionType = ExportVersionType.VersionRange Then
+            If versionDialog.VersionType = ExportVersionType.SpecificVersions Then
                 _libSource.StartingVersionID = versionDialog.StartingVersionID
                 _libSource.EndingVersionID = versionDialog.EndingVersionID
             End If

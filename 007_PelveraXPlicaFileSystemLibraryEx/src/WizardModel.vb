@@ -54,7 +54,7 @@ Partial Public Class WizardModel
         ExportSources = New ArrayList
         ExportSourceLists = New Hashtable
         ExportSourceItems = New Hashtable
-        ScheduleSettings = New ScheduleTaskSettings("", TaskType.LibraryFilesToFileSystemExport)
+        ScheduleSettings = New ScheduleTaskSettings("", TaskType.FileSystem)
         ScheduleSettings.ScheduleTaskDescription = "Export Task Wizard (To File System)"
         ExportTaskName = ""
         ExportPhysicalFile = True
@@ -128,8 +128,8 @@ Partial Public Class WizardModel
                 adoRsLibrarySourceLists.Fields("Metadata File Type") = Convert.ToByte(libSourceList.MetadataFileType)
                 adoRsLibrarySourceLists.Fields("Metadata Column Type") = Convert.ToByte(libSourceList.MetadataColumnType)
             Else
-                adoRsLibrarySourceLists.Fields("Metadata File Type") = Convert.ToByte(MetadataFileType.XmlFile)
-                adoRsLibrarySourceLists.Fields("Metadata Column Type") = Convert.ToByte(MetadataColumnType.BuiltInColumns)
+                adoRsLibrarySourceLists.Fields("Metadata File Type") = Convert.ToByte(MetadataFileType.CSV)
+                adoRsLibrarySourceLists.Fields("Metadata Column Type") = Convert.ToByte(MetadataColumnType.SystemColumns)
             End If
 
             adoRsLibrarySourceLists.Fields("Destination Path") = libSourceList.DestinationPath
@@ -152,7 +152,7 @@ Partial Public Class WizardModel
             ' Column rows are written only when the stored settings will be read back as
             ' SelectedColumns. If either condition is false, no column rows exist for this
             ' library.
-            If CreateMetadataFile And (libSourceList.MetadataColumnType = MetadataColumnType.SelectedColumns) Then
+            If CreateMetadataFile And (libSourceList.MetadataColumnType = MetadataColumnType.SpecificColumns) Then
                 AddSelectedMetadataColumns(adoRsMetadataColumns, libraryIndex, libSourceList)
             End If
         End If
@@ -184,7 +184,7 @@ Partial Public Class WizardModel
             libSourceList.MetadataFileType = CInt(adoRsLibrarySourceLists.Fields("Metadata File Type"))
             libSourceList.MetadataColumnType = CInt(adoRsLibrarySourceLists.Fields("Metadata Column Type"))
 
-            If libSourceList.MetadataColumnType = MetadataColumnType.SelectedColumns AndAlso Not adoRsMetadataColumns Is Nothing AndAlso adoRsMetadataColumns.IsRecordsetStateOpened Then
+            If libSourceList.MetadataColumnType = MetadataColumnType.SpecificColumns AndAlso Not adoRsMetadataColumns Is Nothing AndAlso adoRsMetadataColumns.IsRecordsetStateOpened Then
                 ' Limits the columns to the current library, for example "[Library Index] =
                 ' 2". The recordset already holds only this task's rows.
                 adoRsMetadataColumns.Filter = "[Library Index] = " & adoRsLibrarySourceLists.Fields("Library Index")
@@ -333,7 +333,7 @@ Partial Public Class WizardModel
                 ' The schedule is found by task name and type, so both must be set before
                 ' loading.
                 ScheduleSettings.ScheduleTaskName = ExportTaskName
-                ScheduleSettings.ScheduleTaskType = TaskType.LibraryFilesToFileSystemExport
+                ScheduleSettings.ScheduleTaskType = TaskType.FileSystem
                 ScheduleSettings.LoadScheduleSettings()
 
                 Try

@@ -457,7 +457,7 @@ Public Class TaskNamePage
                 optDay.Checked = True
                 InvalidateScheduleTaskMonthly()
                 nudMonthDay.Value = ExportSettings.ScheduleSettings.DayOfMonth
-            Case ScheduleTaskRunType.MonthlyDOW '(3)
+            Case ScheduleTaskRunType.MonthlyWeekDay '(3)
                 optWeekPart.Checked = True
                 InvalidateScheduleTaskMonthly()
                 cmbWeekPart.SelectedIndex = ExportSettings.ScheduleSettings.WeekPart
@@ -465,9 +465,9 @@ Public Class TaskNamePage
             Case ScheduleTaskRunType.Once '(4)
                 ' Once keeps its run date in StartDate, as written by SaveScheduleSettings.
                 dtpOnce.Value = CType(ExportSettings.ScheduleSettings.StartDate, Date)
-            Case ScheduleTaskRunType.OnAtSystemStart '(5)
-            Case ScheduleTaskRunType.OnAtLogOn '(6)
-            Case ScheduleTaskRunType.OnIdle '(7)
+            Case ScheduleTaskRunType.Startup '(5)
+            Case ScheduleTaskRunType.Logon '(6)
+            Case ScheduleTaskRunType.Idle '(7)
                 nudIdle.Value = ExportSettings.ScheduleSettings.IdleInterval
         End Select
     End Sub
@@ -507,7 +507,7 @@ Public Class TaskNamePage
                     ExportSettings.ScheduleSettings.ScheduleRunType = ScheduleTaskRunType.Monthly
                     ExportSettings.ScheduleSettings.DayOfMonth = Val(nudMonthDay.Value)
                 Else
-                    ExportSettings.ScheduleSettings.ScheduleRunType = ScheduleTaskRunType.MonthlyDOW
+                    ExportSettings.ScheduleSettings.ScheduleRunType = ScheduleTaskRunType.MonthlyWeekDay
                     ExportSettings.ScheduleSettings.WeekPart = cmbWeekPart.SelectedIndex
                     ExportSettings.ScheduleSettings.WeekDays = cmbDayOfWeek.SelectedIndex
                 End If
@@ -515,11 +515,11 @@ Public Class TaskNamePage
                 ExportSettings.ScheduleSettings.ScheduleRunType = ScheduleTaskRunType.Once
                 ExportSettings.ScheduleSettings.StartDate = dtpOnce.Value
             Case "At System startup"
-                ExportSettings.ScheduleSettings.ScheduleRunType = ScheduleTaskRunType.OnAtSystemStart
+                ExportSettings.ScheduleSettings.ScheduleRunType = ScheduleTaskRunType.Startup
             Case "At Logon"
-                ExportSettings.ScheduleSettings.ScheduleRunType = ScheduleTaskRunType.OnAtLogOn
+                ExportSettings.ScheduleSettings.ScheduleRunType = ScheduleTaskRunType.Logon
             Case "When idle"
-                ExportSettings.ScheduleSettings.ScheduleRunType = ScheduleTaskRunType.OnIdle
+                ExportSettings.ScheduleSettings.ScheduleRunType = ScheduleTaskRunType.Idle
                 ExportSettings.ScheduleSettings.IdleInterval = nudIdle.Value
         End Select
 

@@ -79,7 +79,7 @@ Public Class TaskPropertiesViewer
     ''' <summary>
     ''' This stays Nothing until LoadProperties has run.
     ''' </summary>
-    Public ReadOnly Property TaskPropertyList() As System.Collections.ArrayList Implements Pelvera.XPlica.SharePoint.LibraryExportWizard.ITaskProperties.TaskPropertyList
+    Public ReadOnly Property TaskPropertyList() As System.Collections.ArrayList Implements Pelvera.XPlica.ITaskProperties.TaskPropertyList
         Get
             Return mAListPropertyValues
         End Get

@@ -100,7 +100,7 @@ Public Class TaskRunner
             Dim LblnIsCancelled As Boolean = Ec.IsCancelled
             Ec = Nothing
             If LblnIsCancelled Then
-                Return RunTaskResult.Canceled
+                Return RunTaskResult.Cancelled
             Else
                 Return returnValue
             End If

@@ -280,7 +280,7 @@ Public Class frmColumnSettings
                 objList = objColumnController.SourceList
                 objColumnController.CloseSourceConnection()
                 TaskManagerBase.OnProcessStatusUpdate("Loading custom columns from source library...")
-                objMetadataColumnList.GenerateMetadataColumnList(MetadataColumnType.[Public], objList.Fields)
+                objMetadataColumnList.GenerateMetadataColumnList(MetadataColumnType.CustomColumns, objList.Fields)
                 For Each objMetadataColumn In objMetadataColumnList
                     Select Case objMetadataColumn.ColumnType
                         ' Only these field types are offered, and fields of other types never

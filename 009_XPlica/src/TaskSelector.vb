@@ -25,10 +25,10 @@ Public Class TaskSelector : Inherits System.Windows.Forms.Form
         ' DescriptionLabel.
         item = TaskView.Items.Add("Export to a SharePoint Library", 1)
         item.SubItems.Add("Exports library contents to another library in the same or different web site")
-        item.Tag = TaskType.ExportToSharePointTask
+        item.Tag = TaskType.SharePoint
         item = TaskView.Items.Add("Export to File System", 0)
         item.SubItems.Add("Exports a library and its contents to local / network drive")
-        item.Tag = TaskType.ExportToFileSystemTask
+        item.Tag = TaskType.FileSystem
     End Sub
 #Region "Event Handlers"
     Private Sub TaskView_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TaskView.SelectedIndexChanged

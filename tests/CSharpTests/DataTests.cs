@@ -5,6 +5,9 @@ using Pelvera.Application;
 using Pelvera.Application.Data;
 using Xunit;
 
+// Test classes share process-wide state (the current directory, XPLICA_SHAREPOINT_FARM, the licence).
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 // The data layer (004) over SQLite, driven the way the VB and C# callers drive it.
 public class DataTests : IDisposable
 {

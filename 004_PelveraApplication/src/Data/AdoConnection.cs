@@ -6,6 +6,8 @@ using System.Management;
 using System.Text;
 using System.Text.RegularExpressions;
 using Mono.Data.Sqlite;
+using NPOI.HSSF.UserModel;
+using NPOI.SS.UserModel;
 
 namespace Pelvera.Application.Data
 {
@@ -14,7 +16,8 @@ namespace Pelvera.Application.Data
 	/// Summary description for AdoConnection.
 	/// Stands in for the _Connection interface of Microsoft Active Data Objects (ADO) over SQLite:
 	/// a .mdb path names a SQLite file, and the Jet text driver (a folder of CSV files) an
-	/// in-memory database loaded from the folder at Open.
+	/// in-memory database loaded from the folder at Open, and "Excel 8.0" a .xls workbook, whose
+	/// sheets are loaded at Open into an in-memory database and written back at Close after a change.
 	/// </summary> 
 	public class AdoConnection
     {
@@ -26,6 +29,10 @@ namespace Pelvera.Application.Data
         /// The open SQLite connection; null while closed.
         /// </summary>
         internal SqliteConnection m_pCn;
+
+        /// <summary>The workbook an open "Excel 8.0" connection writes to; null otherwise.</summary>
+        private string workbookPath;
+        private bool workbookChanged;
 
         /// <summary>
         /// Opens the .mdb file (SQLite) of the given path, relative to the current directory or
@@ -91,11 +98,12 @@ namespace Pelvera.Application.Data
         public bool Open()
         {
             bool isText = _strExtendedProperties.StartsWith("text;HDR=YES;FMT=Delimited", StringComparison.OrdinalIgnoreCase);
+            bool isExcel = _strExtendedProperties.StartsWith("Excel 8.0", StringComparison.OrdinalIgnoreCase);
             Close();
             try
             {
                 SqliteConnectionStringBuilder builder = new SqliteConnectionStringBuilder();
-                builder.DataSource = isText ? ":memory:" : _strDatabaseName;
+                builder.DataSource = isText || isExcel ? ":memory:" : _strDatabaseName;
                 builder.FailIfMissing = true;
                 m_pCn = new SqliteConnection(builder.ToString());
                 m_pCn.Open();
@@ -103,6 +111,10 @@ namespace Pelvera.Application.Data
                 if (isText)
                 {
                     LoadTextFiles();
+                }
+                if (isExcel)
+                {
+                    LoadWorkbook();
                 }
                 return true;
             }
@@ -113,25 +125,44 @@ namespace Pelvera.Application.Data
             }
         }
 
+        /// <summary>An "Excel 8.0" connection that changed a table writes the workbook first.</summary>
+        /// <exception cref="AdoConnectionException">The workbook cannot be written.</exception>
         public void Close()
-        {
-            if (m_pCn != null)
-            {
-                m_pCn.Dispose();
-                m_pCn = null;
-            }
-        }
-
-        /// <summary>Runs a statement written in the Jet dialect.</summary>
-        /// <exception cref="AdoConnectionException">The statement fails.</exception>
-        public void Execute(string sql)
         {
             try
             {
-                using (SqliteCommand command = Command(Translate(sql)))
+                if (workbookChanged)
+                {
+                    SaveWorkbook();
+                }
+            }
+            catch (Exception ex)
+            {
+                throw new AdoConnectionException(ex.Message);
+            }
+            finally
+            {
+                workbookPath = null;
+                workbookChanged = false;
+                if (m_pCn != null)
+                {
+                    m_pCn.Dispose();
+                    m_pCn = null;
+                }
+            }
+        }
+
+        /// <summary>Runs a statement written in the Jet dialect, with any values bound to @p0, @p1...</summary>
+        /// <exception cref="AdoConnectionException">The statement fails.</exception>
+        public void Execute(string sql, params object[] values)
+        {
+            try
+            {
+                using (SqliteCommand command = Command(Translate(sql), values))
                 {
                     command.ExecuteNonQuery();
                 }
+                MarkChanged();
             }
             catch (Exception ex)
             {
@@ -265,6 +296,154 @@ namespace Pelvera.Application.Data
                         command.ExecuteNonQuery();
                     }
                 }
+            }
+        }
+
+        /// <summary>
+        /// Loads each sheet of the workbook, when the file exists, into a table of the sheet's
+        /// name: the first row holds the column names; a column whose values are all dates, all
+        /// numbers or all yes/no is typed so, the rest is text; an empty cell is NULL.
+        /// </summary>
+        private void LoadWorkbook()
+        {
+            if (File.Exists(_strDatabaseName))
+            {
+                IWorkbook workbook;
+                using (FileStream stream = new FileStream(_strDatabaseName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+                {
+                    workbook = new HSSFWorkbook(stream);
+                }
+                for (int s = 0; s < workbook.NumberOfSheets; s++)
+                {
+                    ISheet sheet = workbook.GetSheetAt(s);
+                    IRow header = sheet.GetRow(0);
+                    if (header == null || header.LastCellNum <= 0)
+                    {
+                        continue;
+                    }
+                    List<object[]> rows = new List<object[]>();
+                    for (int r = 1; r <= sheet.LastRowNum; r++)
+                    {
+                        object[] values = new object[header.LastCellNum];
+                        for (int i = 0; i < values.Length; i++)
+                        {
+                            values[i] = CellValue(sheet.GetRow(r) == null ? null : sheet.GetRow(r).GetCell(i));
+                        }
+                        rows.Add(values);
+                    }
+                    string[] columns = new string[header.LastCellNum];
+                    string[] parameters = new string[columns.Length];
+                    for (int i = 0; i < columns.Length; i++)
+                    {
+                        Type type = null;
+                        foreach (object[] values in rows)
+                        {
+                            type = values[i] is DBNull ? type : type == null || type == values[i].GetType() ? values[i].GetType() : typeof(string);
+                        }
+                        columns[i] = "[" + CellValue(header.GetCell(i)) + "] " + (type == typeof(DateTime) ? "DATETIME" : type == typeof(double) ? "DOUBLE" : type == typeof(bool) ? "YESNO" : "TEXT");
+                        parameters[i] = "@p" + i;
+                    }
+                    using (SqliteCommand command = Command("CREATE TABLE [" + sheet.SheetName + "] (" + string.Join(", ", columns) + ")"))
+                    {
+                        command.ExecuteNonQuery();
+                    }
+                    foreach (object[] values in rows)
+                    {
+                        using (SqliteCommand command = Command("INSERT INTO [" + sheet.SheetName + "] VALUES (" + string.Join(", ", parameters) + ")", values))
+                        {
+                            command.ExecuteNonQuery();
+                        }
+                    }
+                }
+            }
+            workbookPath = _strDatabaseName;
+        }
+
+        /// <summary>A date, number, yes/no or text; DBNull for an empty cell.</summary>
+        private static object CellValue(ICell cell)
+        {
+            switch (cell == null ? CellType.Blank : cell.CellType == CellType.Formula ? cell.CachedFormulaResultType : cell.CellType)
+            {
+                case CellType.Numeric:
+                    return DateUtil.IsCellDateFormatted(cell) ? (object)cell.DateCellValue ?? DBNull.Value : cell.NumericCellValue;
+                case CellType.Boolean:
+                    return cell.BooleanCellValue;
+                case CellType.String:
+                    return cell.StringCellValue;
+            }
+            return DBNull.Value;
+        }
+
+        /// <summary>Notes a change of an "Excel 8.0" connection's tables, for Close to write.</summary>
+        internal void MarkChanged()
+        {
+            workbookChanged = workbookChanged || workbookPath != null;
+        }
+
+        /// <summary>
+        /// Writes every table as a sheet of its name into the workbook, which it replaces: the
+        /// column names in the first row, then the rows, dates as date cells.
+        /// </summary>
+        private void SaveWorkbook()
+        {
+            HSSFWorkbook workbook = new HSSFWorkbook();
+            ICellStyle dateStyle = workbook.CreateCellStyle();
+            dateStyle.DataFormat = HSSFDataFormat.GetBuiltinFormat("m/d/yy h:mm");
+            List<string> tables = new List<string>();
+            using (SqliteCommand command = Command("SELECT name FROM sqlite_master WHERE type = 'table' ORDER BY rowid"))
+            using (SqliteDataReader reader = command.ExecuteReader())
+            {
+                while (reader.Read())
+                {
+                    tables.Add(reader.GetString(0));
+                }
+            }
+            foreach (string table in tables)
+            {
+                ISheet sheet = workbook.CreateSheet(table);
+                using (SqliteCommand command = Command("SELECT * FROM [" + table + "]"))
+                using (SqliteDataReader reader = command.ExecuteReader())
+                {
+                    IRow row = sheet.CreateRow(0);
+                    for (int i = 0; i < reader.FieldCount; i++)
+                    {
+                        row.CreateCell(i).SetCellValue(reader.GetName(i));
+                    }
+                    while (reader.Read())
+                    {
+                        row = sheet.CreateRow(row.RowNum + 1);
+                        for (int i = 0; i < reader.FieldCount; i++)
+                        {
+                            object value = reader.GetValue(i);
+                            if (value is DBNull)
+                            {
+                                continue;
+                            }
+                            ICell cell = row.CreateCell(i);
+                            if (value is bool)
+                            {
+                                cell.SetCellValue((bool)value);
+                            }
+                            else if (value is DateTime)
+                            {
+                                cell.SetCellValue((DateTime)value);
+                                cell.CellStyle = dateStyle;
+                            }
+                            else if (value is string || value is byte[])
+                            {
+                                cell.SetCellValue(Convert.ToString(value));
+                            }
+                            else
+                            {
+                                cell.SetCellValue(Convert.ToDouble(value, CultureInfo.InvariantCulture));
+                            }
+                        }
+                    }
+                }
+            }
+            using (FileStream stream = new FileStream(workbookPath, FileMode.Create))
+            {
+                workbook.Write(stream);
             }
         }
 

@@ -267,6 +267,7 @@ namespace Pelvera.Application.Data
 						command.ExecuteNonQuery();
 					}
 				}
+				connection.MarkChanged();
 			}
 			catch (Exception ex)
 			{

@@ -1,0 +1,94 @@
+Imports System.IO
+Imports Pelvera.XPlica
+Imports Pelvera.Application.Data
+Imports Pelvera.Application.Logging
+Imports Pelvera.SharePoint.Administration
+
+''' <summary>
+''' The program's start: error log, the data and SharePoint layers, the splash and the licence
+''' gate, the settings database, then the main window.
+''' </summary>
+Public Module modStartup
+
+    ''' <summary>The settings database, opened by relative path from the program's folder.</summary>
+    Public Const GlobalSettingsFile As String = "XPlicaGlobalSettings.mdb"
+
+    <STAThread()> Public Sub Main()
+        ' Settings, licence and readme files are all opened by relative path.
+        Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
+        Application.EnableVisualStyles()
+
+        Pelvera.Application.Data.Initializer.Initialize()
+        Pelvera.SharePoint.Initializer.Initialize()
+        CreateErrorLogWriter()
+
+        Dim splash As New SplashScreen
+        splash.LoadDetails()
+        splash.Show()
+        splash.Refresh()
+        AddHandler TaskManagerBase.ProcessStatusUpdate, AddressOf splash.OnProcessStatusUpdate
+
+        Try
+            TaskManagerBase.OnProcessStatusUpdate("Checking the settings database...")
+            CreateSettingsDatabase()
+            RemoveHandler TaskManagerBase.ProcessStatusUpdate, AddressOf splash.OnProcessStatusUpdate
+            splash.Close()
+
+            ' The licence gate: without a valid licence the program ends when the dialog closes.
+            Dim about As New AboutDialog(True)
+            If about.ShowDialog() <> DialogResult.OK OrElse Not IsLicensed() Then
+                Return
+            End If
+
+            Application.Run(New MainWindow)
+        Finally
+            splash.Dispose()
+            ErrorLogger.CloseErrorLogWriter(ErrorLogger.ActiveErrorLogWriter)
+            Pelvera.SharePoint.Initializer.Terminate()
+            Pelvera.Application.Data.Initializer.Terminate()
+        End Try
+    End Sub
+
+    ''' <summary>The same test that turns AboutDialog's Close into Start.</summary>
+    Private Function IsLicensed() As Boolean
+        Return Not Common.Product.IsEvalPeriodExpired AndAlso _
+               Not (Common.Product.LicenseType Is Nothing OrElse Common.Product.LicenseType.Trim = "")
+    End Function
+
+    ''' <summary>Writes the error log into Log/ of the program's folder.</summary>
+    Private Sub CreateErrorLogWriter()
+        Dim writer As IErrorLogWriter = ErrorLogger.CreateErrorLogWriter()
+        Dim headers As New ArrayList
+
+        writer.ErrorLogPath = Path.Combine(Directory.GetCurrentDirectory(), "Log")
+        writer.ProductName = Common.Product.ShortName
+        writer.ProductLongName = Common.Product.FullName
+        writer.Version = Common.Product.Version
+        headers.Add(New LogHeader("SharePoint Type", VirtualServer.SPType))
+        headers.Add(New LogHeader("SharePoint Version", VirtualServer.SPVersion))
+        headers.Add(New LogHeader("SharePoint Server Language", VirtualServer.SPServerLanguage))
+        writer.LogHeaders = headers
+    End Sub
+
+    ''' <summary>
+    ''' Creates the settings database and its tables when they are missing: the parts' own tables
+    ''' through their PersistanceStorage, and the TaskHistory table of the runs.
+    ''' </summary>
+    Public Sub CreateSettingsDatabase()
+        If Not File.Exists(GlobalSettingsFile) Then
+            PersistanceProvider.CreateDatabase(GlobalSettingsFile)
+        End If
+
+        Dim connection As New AdoConnection(GlobalSettingsFile)
+        connection.Open()
+        Try
+            If Not connection.IsTableExists("TaskHistory") Then
+                connection.Execute("CREATE TABLE TaskHistory ([Task Name] TEXT(255) NOT NULL, [Start Time] DATETIME NOT NULL, " & _
+                                   "[End Time] DATETIME, [Remarks] MEMO, [Activity Log Path] MEMO, [Unread] YESNO, [Unlock] YESNO)")
+            End If
+        Finally
+            connection.Close()
+        End Try
+    End Sub
+
+End Module

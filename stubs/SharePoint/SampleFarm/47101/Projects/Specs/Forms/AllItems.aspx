@@ -1,0 +1,1 @@
+<%-- list view page of the library --%>
