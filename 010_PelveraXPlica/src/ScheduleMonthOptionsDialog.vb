@@ -20,6 +20,10 @@ Public Class ScheduleMonthOptionsDialog
             Throw New ArgumentNullException("settings")
         End If
         _settings = settings
+        ' The callers drop the dialog without Dispose. Under Mono a form's finalizer detaches
+        ' it from its owner and lays the owner out on the finalizer thread, where fonts may
+        ' already be gone; ShowDialog has destroyed the window, so nothing is left to finalize.
+        GC.SuppressFinalize(Me)
     End Sub
 
     ''' <summary>
@@ -57,6 +61,11 @@ Public Class ScheduleMonthOptionsDialog
     ''' </summary>
     Protected Overridable Sub ShowWarning(ByVal message As String)
         MessageBox.Show(Me, message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        ' Mono leaves the closed message box owned by the dialog; detached here, its finalizer
+        ' does not lay the dialog out on the finalizer thread.
+        For Each ownedForm As Form In Me.OwnedForms
+            ownedForm.Owner = Nothing
+        Next
     End Sub
 
     ''' <summary>The English name of a month (1 to 12) in capitals, as SelectedMonths holds it.</summary>

@@ -22,6 +22,10 @@ Public Class SchedulePasswordDialog
             Throw New ArgumentNullException("settings")
         End If
         _settings = settings
+        ' The callers drop the dialog without Dispose. Under Mono a form's finalizer detaches
+        ' it from its owner and lays the owner out on the finalizer thread, where fonts may
+        ' already be gone; ShowDialog has destroyed the window, so nothing is left to finalize.
+        GC.SuppressFinalize(Me)
         ' The callers show the dialog without loading it first, so it loads itself here.
         DoDataExchange(True)
     End Sub
@@ -48,6 +52,11 @@ Public Class SchedulePasswordDialog
     ''' </summary>
     Protected Overridable Sub ShowWarning(ByVal message As String)
         MessageBox.Show(Me, message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        ' Mono leaves the closed message box owned by the dialog; detached here, its finalizer
+        ' does not lay the dialog out on the finalizer thread.
+        For Each ownedForm As Form In Me.OwnedForms
+            ownedForm.Owner = Nothing
+        Next
     End Sub
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click

@@ -264,6 +264,25 @@ public class ExportTests : IDisposable
 	}
 
 	[Fact]
+	public void SourcesOfOneLibraryShareItsMetadataFile()
+	{
+		LibraryExportController controller = Controller(Library + "/Welcome.txt", ExportVersionType.LatestVersion);
+		controller.CreateMetadataFile = true;
+		controller.MetadataFileFormat = MetadataFileType.XLS;
+		controller.MetadataColumns = MetadataColumnType.AllColumns;
+		controller.Export();
+		controller.SourceUrl = Library + "/Reports";
+		controller.Export();
+
+		using (FileStream stream = File.OpenRead(Path.Combine(export, "Shared Documents.Xls")))
+		{
+			ISheet sheet = new HSSFWorkbook(stream).GetSheet("ContentSheet");
+			Assert.Equal(3, sheet.LastRowNum);
+			Assert.Equal(Library + "/Reports/2024/q1.txt", sheet.GetRow(3).GetCell(0).StringCellValue);
+		}
+	}
+
+	[Fact]
 	public void AnExistingMetadataFileIsReplacedWhenOverwriting()
 	{
 		ExportMetadata(MetadataFileType.XLS, ExportVersionType.AllVersions);
