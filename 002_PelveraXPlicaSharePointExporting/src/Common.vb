@@ -311,6 +311,7 @@ Public Class DocumentUploader
             Dim retStream As IO.Stream = response.GetResponseStream()
             Dim sr As IO.StreamReader = New IO.StreamReader(retStream)
             Dim strResult As String = sr.ReadToEnd()
+            response.Close()
 
             ' If the reply has a "msg=" field, the version stays empty. Otherwise the four
             ' parts are joined, e.g. 6, 0, 2, 5523 gives "6.0.2.5523".

@@ -379,6 +379,15 @@ Public Class FileSetting : Implements ICloneable
         CancelCheckOutIfCheckedOutBySameUser
     End Enum
 
+    ''' <summary>
+    ''' The values of DifferentUserAction: 0 leaves the file as it is, 1 cancels the other user's
+    ''' checkout.
+    ''' </summary>
+    Enum CheckedOutByDifferentUserSetting
+        LeaveAsIsIfCheckedOutByADifferentUser
+        CancelCheckOutIfCheckedOutByADifferentUser
+    End Enum
+
     Private mblnOverWrite As Boolean
     Private mblnNewVersion As Boolean
     Private mEnCheckedOutBySameUserSetting As CheckedOutBySameUserSetting

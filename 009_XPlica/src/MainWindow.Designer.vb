@@ -133,7 +133,7 @@ Partial Class MainWindow
         Me.colTaskName.Text = "Task Name"
         Me.colTaskName.Width = 200
         Me.colTaskType.Text = "Task Type"
-        Me.colTaskType.Width = 170
+        Me.colTaskType.Width = 190
         Me.colCreatedOn.Text = "Created On"
         Me.colCreatedOn.Width = 140
         Me.colLastModified.Text = "Last Modified"

@@ -182,7 +182,7 @@ Public Class CoreTests
             Sub(connection)
                 SaveTaskRow(connection, taskName, TaskType.FileSystem)
                 SaveTaskRow(connection, "Kept", TaskType.SharePoint)
-                connection.Execute("INSERT INTO ExportSources_ToFileSystem ([Task Name], [Export Physical File], [Overwrite Existing], [Create Metadata File]) VALUES (" & Pelvera.Application.Text.Quotes(taskName) & ", TRUE, FALSE, TRUE)")
+                connection.Execute("INSERT INTO ExportSources_ToFileSystem ([Task Name], [Export Physical File], [Overwrite Existing], [Create Metadata File]) VALUES (@p0, TRUE, FALSE, TRUE)", taskName)
                 Dim schedule As New ScheduleTaskSettings(taskName, TaskType.FileSystem)
                 schedule.EnableSchedule = True
                 schedule.SaveScheduleSettings()
