@@ -1,10 +1,10 @@
 Imports Pelvera.XPlica.FileSystem.Exporting
 
 Public Class ExportOptionView
-    Inherits Pelvera.Windows.FormView
-    Implements Pelvera.Windows.IWizardViewTransition
+    Inherits FormView
+    Implements IWizardViewTransition
 
-    Public Sub New(ByVal viewName As String, ByVal navigator As Pelvera.Windows.Application.INavigator)
+    Public Sub New(ByVal viewName As String, ByVal navigator As INavigator)
         MyBase.New(viewName, "Welcome to Export Task Wizard (To File System)", "This wizard will help you manage export task settings. Select an export option below.", navigator)
 
         InitializeComponent()
@@ -27,31 +27,43 @@ Public Class ExportOptionView
         Me.Navigator.IsDirty = True
     End Sub
 
-    Public Function DoBack() As Boolean Implements Pelvera.Windows.IWizardViewTransition.DoBack
+    ''' <summary>
+    ''' Writes the chosen option back to the model, which the later views read.
+    ''' </summary>
+    Public Overrides Sub Save()
+        InternalModel.ExportPhysicalFile = Not Me.optMetadataOnly.Checked
+        InternalModel.CreateMetadataFile = Not Me.optPhysicalOnly.Checked
+        If IsDirty Then
+            Navigator.IsDirty = True
+            IsDirty = False
+        End If
+    End Sub
+
+    Public Function DoBack() As Boolean Implements IWizardViewTransition.DoBack
         Return False
     End Function
 
-    Public Function DoCancel() As Boolean Implements Pelvera.Windows.IWizardViewTransition.DoCancel
+    Public Function DoCancel() As Boolean Implements IWizardViewTransition.DoCancel
         Return True
     End Function
 
-    Public Function DoFinish() As Boolean Implements Pelvera.Windows.IWizardViewTransition.DoFinish
+    Public Function DoFinish() As Boolean Implements IWizardViewTransition.DoFinish
         Return False
     End Function
 
-    Public Function DoNext() As Boolean Implements Pelvera.Windows.IWizardViewTransition.DoNext
+    Public Function DoNext() As Boolean Implements IWizardViewTransition.DoNext
         ' The choice is saved before Next succeeds. Back and Finish return False.
         Save()
         Return True
     End Function
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements Pelvera.Windows.IWizardViewTransition.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements IWizardViewTransition.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements Pelvera.Windows.IWizardViewTransition.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements IWizardViewTransition.SupportsFinish
         Get
             Return False
         End Get

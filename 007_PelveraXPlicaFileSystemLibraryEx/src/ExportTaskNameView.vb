@@ -227,7 +227,7 @@ Partial Public Class ExportTaskNameView
                     Dim passwordDialog As SchedulePasswordDialog = _
                                         New SchedulePasswordDialog(InternalModel.ScheduleSettings)
 
-                    If passwordDialog.ShowDialog(FindForm()) = Windows.Forms.DialogResult.OK Then
+                    If passwordDialog.ShowDialog(FindForm()) = System.Windows.Forms.DialogResult.OK Then
                         IsDirty = True
                         ' Clearing the flag here, unlike cmdPassword_Click, keeps the next DoNext
                         ' from prompting again for the same entry.
@@ -337,7 +337,7 @@ Partial Public Class ExportTaskNameView
         Dim passwordDialog As SchedulePasswordDialog = _
                             New SchedulePasswordDialog(InternalModel.ScheduleSettings)
 
-        If passwordDialog.ShowDialog(FindForm()) = Windows.Forms.DialogResult.OK Then
+        If passwordDialog.ShowDialog(FindForm()) = System.Windows.Forms.DialogResult.OK Then
             Me.Refresh()
             IsDirty = True
             ' Flags the new password so DoNext checks it before moving on.
@@ -359,7 +359,7 @@ Partial Public Class ExportTaskNameView
         ' with OK.
         scheduleAdvanceOptionsDialog.DoDataExchange(True)
 
-        If scheduleAdvanceOptionsDialog.ShowDialog(FindForm()) = Windows.Forms.DialogResult.OK Then
+        If scheduleAdvanceOptionsDialog.ShowDialog(FindForm()) = System.Windows.Forms.DialogResult.OK Then
             Me.Refresh()
             IsDirty = True
             scheduleAdvanceOptionsDialog.DoDataExchange(False)
@@ -378,7 +378,7 @@ Partial Public Class ExportTaskNameView
         ' Same load-then-write-on-OK exchange as the advanced options dialog.
         monthOptionsDialog.DoDataExchange(True)
 
-        If monthOptionsDialog.ShowDialog(FindForm()) = Windows.Forms.DialogResult.OK Then
+        If monthOptionsDialog.ShowDialog(FindForm()) = System.Windows.Forms.DialogResult.OK Then
             IsDirty = True
             monthOptionsDialog.DoDataExchange(False)
             DisplayScheduleDescription()
@@ -660,9 +660,9 @@ Partial Public Class ExportTaskNameView
             cmbScheduledTask.SelectedIndex = CType(InternalModel.ScheduleSettings.ScheduleRunType, Integer)
         End If
 
-        ' StartTime is stored as "HH:mm" by SaveScheduleSettings and read back through the
-        ' picker's text.
-        dtpStartTime.Text = InternalModel.ScheduleSettings.StartTime
+        ' StartTime is stored as "HH:mm" by SaveScheduleSettings. Mono parses a picker's text
+        ' only in the picker's own custom format, so the time goes in as a value of today.
+        dtpStartTime.Value = Today + CDate(InternalModel.ScheduleSettings.StartTime).TimeOfDay
         Select Case InternalModel.ScheduleSettings.ScheduleRunType
             Case ScheduleTaskRunType.Daily
                 nudDay.Value = InternalModel.ScheduleSettings.DaysInterval

@@ -1,6 +1,5 @@
 Imports Pelvera.XPlica.FileSystem.Exporting
 Imports Pelvera.Application.Logging
-Imports AxVSFlex7U
 Imports Pelvera.XPlica.FileSystem.LibraryExportWizard.Dialogs
 
 Partial Public Class GridViewControllerBase

@@ -81,6 +81,22 @@ Public Interface IGridViewController
     Sub OnRemove(ByVal sender As Object, ByVal e As System.EventArgs)
 
     ReadOnly Property LoadStyle() As LoadStyleType
+
+    WriteOnly Property View() As IView
+
+    WriteOnly Property Model() As WizardModel
+
+    Property OptionBox() As Boolean
+
+    ReadOnly Property OptionBoxText() As String
+
+    ReadOnly Property CanAdd() As Boolean
+
+    ReadOnly Property CanEdit() As Boolean
+
+    ReadOnly Property CanRemove() As Boolean
+
+    ReadOnly Property SupportsOption() As Boolean
 End Interface
 
 Public Interface IApplier
@@ -132,7 +148,7 @@ Partial Public Class GridViewControllerBase
         End Sub
     End Structure
 
-    Public WriteOnly Property View() As IView
+    Public WriteOnly Property View() As IView Implements IGridViewController.View
         Set(ByVal Value As IView)
             _view = Value
         End Set
@@ -144,13 +160,13 @@ Partial Public Class GridViewControllerBase
         End Set
     End Property
 
-    Public WriteOnly Property Model() As WizardModel
+    Public WriteOnly Property Model() As WizardModel Implements IGridViewController.Model
         Set(ByVal Value As WizardModel)
             _model = Value
         End Set
     End Property
 
-    Public Property OptionBox() As Boolean
+    Public Property OptionBox() As Boolean Implements IGridViewController.OptionBox
         Get
             Return _optionBox
         End Get
@@ -159,7 +175,7 @@ Partial Public Class GridViewControllerBase
         End Set
     End Property
 
-    Public Overridable ReadOnly Property OptionBoxText() As String
+    Public Overridable ReadOnly Property OptionBoxText() As String Implements IGridViewController.OptionBoxText
         Get
             Return String.Empty
         End Get
@@ -226,25 +242,25 @@ Partial Public Class GridViewControllerBase
     ''' By default a page can only edit. Subclasses override these flags to allow add, remove or
     ''' the option box.
     ''' </summary>
-    Public Overridable ReadOnly Property CanAdd() As Boolean
+    Public Overridable ReadOnly Property CanAdd() As Boolean Implements IGridViewController.CanAdd
         Get
             Return False
         End Get
     End Property
 
-    Public Overridable ReadOnly Property CanEdit() As Boolean
+    Public Overridable ReadOnly Property CanEdit() As Boolean Implements IGridViewController.CanEdit
         Get
             Return True
         End Get
     End Property
 
-    Public Overridable ReadOnly Property CanRemove() As Boolean
+    Public Overridable ReadOnly Property CanRemove() As Boolean Implements IGridViewController.CanRemove
         Get
             Return False
         End Get
     End Property
 
-    Public Overridable ReadOnly Property SupportsOption() As Boolean
+    Public Overridable ReadOnly Property SupportsOption() As Boolean Implements IGridViewController.SupportsOption
         Get
             Return False
         End Get
@@ -275,25 +291,25 @@ Partial Public Class GridViewControllerBase
 
     End Sub
 
-    Public WriteOnly Property ActionName() As String
+    Public WriteOnly Property ActionName() As String Implements Exporting.IMetadataTracker.ActionName
         Set(ByVal Value As String)
             _actionName = Value
         End Set
     End Property
 
-    Public WriteOnly Property ActionResult() As Integer
+    Public WriteOnly Property ActionResult() As Integer Implements Exporting.IMetadataTracker.ActionResult
         Set(ByVal Value As Integer)
             _actionResult = Value
         End Set
     End Property
 
-    Public WriteOnly Property ColumnName() As String
+    Public WriteOnly Property ColumnName() As String Implements Exporting.IMetadataTracker.ColumnName
         Set(ByVal Value As String)
             _columnName = Value
         End Set
     End Property
 
-    Public WriteOnly Property MetadataRemarks() As String
+    Public WriteOnly Property MetadataRemarks() As String Implements Exporting.IMetadataTracker.MetadataRemarks
         Set(ByVal Value As String)
             _metadataRemarks = Value
         End Set

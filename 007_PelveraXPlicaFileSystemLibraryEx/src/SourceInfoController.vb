@@ -99,6 +99,65 @@ Public Class SourceInfoController
         End Get
     End Property
 
+    ''' <summary>
+    ''' Opens the source browser on the current entries. On OK the model follows its list:
+    ''' entries taken out lose their settings, kept ones keep theirs, and new ones get the
+    ''' defaults (latest version only; all columns to a CSV file in a folder named after the
+    ''' library).
+    ''' </summary>
+    Public Overloads Overrides Sub OnAdd(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim sourceDialog As New Dialogs.SourceEntryDialog
+        Dim lists As New Hashtable
+        Dim items As New Hashtable
+
+        Try
+            sourceDialog.ExportSourceEntryList = _model.ExportSources
+            If sourceDialog.ShowDialog(_contentGrid.FindForm()) = DialogResult.OK Then
+                For Each entry As ExportSource In sourceDialog.ExportSourceEntryList
+                    If Not lists.ContainsKey(entry.ListUrl) Then
+                        If _model.ExportSourceLists.ContainsKey(entry.ListUrl) Then
+                            lists.Add(entry.ListUrl, _model.ExportSourceLists(entry.ListUrl))
+                        Else
+                            Dim srcList As New LibrarySourceList
+                            srcList.LibraryUrl = entry.ListUrl
+                            srcList.MetadataFileType = MetadataFileType.CSV
+                            srcList.MetadataColumnType = MetadataColumnType.AllColumns
+                            srcList.DestinationPath = ""
+                            srcList.CreateParentFolder = True
+                            lists.Add(entry.ListUrl, srcList)
+                        End If
+                    End If
+                    If _model.ExportSourceItems.ContainsKey(entry.SourceUrl) Then
+                        items(entry.SourceUrl) = _model.ExportSourceItems(entry.SourceUrl)
+                    Else
+                        Dim srcListItem As New LibrarySourceListItem
+                        srcListItem.LibraryUrl = entry.ListUrl
+                        srcListItem.SourceUrl = entry.SourceUrl
+                        srcListItem.VersionType = ExportVersionType.LatestVersion
+                        srcListItem.VersionFolderName = ""
+                        items(entry.SourceUrl) = srcListItem
+                    End If
+                Next
+
+                _model.ExportSources.Clear()
+                _model.ExportSources.AddRange(sourceDialog.ExportSourceEntryList)
+                _model.ExportSourceLists.Clear()
+                For Each list As DictionaryEntry In lists
+                    _model.ExportSourceLists.Add(list.Key, list.Value)
+                Next
+                _model.ExportSourceItems.Clear()
+                For Each item As DictionaryEntry In items
+                    _model.ExportSourceItems.Add(item.Key, item.Value)
+                Next
+
+                _view.IsDirty = True
+                Load()
+            End If
+        Finally
+            sourceDialog.Dispose()
+        End Try
+    End Sub
+
     Public Overloads Overrides Sub OnRemove(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim selRow As Integer = _contentGrid.Row
 

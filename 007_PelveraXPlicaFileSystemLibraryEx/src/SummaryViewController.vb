@@ -59,7 +59,7 @@ Public Class SummaryViewController
         MyBase.Initialize(contentGrid)
         _contentGrid.Cols = 4
         _contentGrid.AddItem("Source URL" & ControlChars.Tab & "Items to export" & ControlChars.Tab & "Version Settings" & ControlChars.Tab & "Version Folder Name")
-        Me.LoadStyle = LoadStyleType.LoadListItemLevel Or LoadStyleType.LoadSettings
+        Me.LoadStyle = LoadStyleType.LoadListItemLevel Or LoadStyleType.IncludeListSettings
         _contentGrid.FixedRows = 1
 
     End Function
@@ -149,7 +149,7 @@ Public Class SummaryViewController
     ''' per enabled option. Each Rows - 1 refers to the row just added, so every formatting call
     ''' must directly follow its AddItem.
     ''' </summary>
-    Private Sub LoadSettings(ByVal expSource As Object)
+    Protected Overrides Sub LoadSettings(ByVal expSource As Object)
 
         If expSource Is Nothing = False Then
             Grid.AddSubtotaledItem(_contentGrid, "Settings", True, False)

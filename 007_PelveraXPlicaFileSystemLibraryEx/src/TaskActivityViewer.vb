@@ -255,7 +255,7 @@ Partial Public Class TaskActivityViewer
         End If
 
         Try
-            Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
+            System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
             adoCnActivityLog = New Application.Data.AdoConnection(ActivityLogBaseFile)
             adoCnCSV = New Application.Data.AdoConnection("Microsoft.Jet.OLEDB.4.0", "text;HDR=YES;FMT=Delimited", ActivityLogPath) 'Do not change the Oledb provider - see document for more info.
             If adoCnActivityLog.Open() AndAlso adoCnCSV.Open() Then
@@ -427,7 +427,7 @@ Partial Public Class TaskActivityViewer
                 adoCnCSV = Nothing
             End If
             processStatusUpdater.OnProcessStatusUpdate("Loading...", 100)
-            Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+            System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         End Try
     End Sub
 
@@ -486,7 +486,7 @@ Partial Public Class TaskActivityViewer
         End If
 
         Try
-            Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
+            System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
             adoCnActivityLog = New Application.Data.AdoConnection(ActivityLogBaseFile)
             adoCnCSV = New Application.Data.AdoConnection("Microsoft.Jet.OLEDB.4.0", "text;HDR=YES;FMT=Delimited", ActivityLogPath)
             If adoCnActivityLog.Open() AndAlso adoCnCSV.Open() Then
@@ -670,7 +670,7 @@ Partial Public Class TaskActivityViewer
             Grid.OnEndGridLoad(detailedActivityView.ContentGrid, True)
             detailedActivityView.ContentGrid.Outline(3)
             detailedActivityView.ContentGrid.Outline(2)
-            Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
+            System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         End Try
     End Sub
 
@@ -712,7 +712,7 @@ Partial Public Class TaskActivityViewer
         Try
             adoCnActivityLog = New Application.Data.AdoConnection(ActivityLogBaseFile)
             adoCnCSV = New Application.Data.AdoConnection("Microsoft.Jet.OLEDB.4.0", "text;HDR=YES;FMT=Delimited", ActivityLogPath)
-            Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
+            System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
             ' And opens the CSV connection even when the first Open fails. The Finally block
             ' closes whichever connection is open.
             If adoCnActivityLog.Open() And adoCnCSV.Open() Then
@@ -803,7 +803,7 @@ Partial Public Class TaskActivityViewer
                 adoCnActivityLog = Nothing
             End If
             processStatusUpdater.OnProcessStatusUpdate("Loading...", 100)
-            Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+            System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         End Try
     End Sub
 

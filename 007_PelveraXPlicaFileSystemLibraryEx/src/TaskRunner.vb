@@ -103,6 +103,13 @@ Partial Public Class TaskRunner
         adoCnActivityLog = New AdoConnection(_activityLogBaseFile)
         adoCnActivityLog.Open()
 
+        ' The snapshot of the task's settings (RunTask) goes into tables whose foreign keys
+        ' reference Tasks, so the activity database gets the same Tasks table as the settings
+        ' database.
+        If Not adoCnActivityLog.IsTableExists("Tasks") Then
+            adoCnActivityLog.Execute("Create Table Tasks ([Task Name] TEXT(255) Constraint Tasks_TaskName_PK Primary Key, [Created On] DATETIME Constraint Tasks_CreatedOn_NN Not NULL, [Last Modified] DATETIME Constraint Tasks_LastModified_NN Not NULL,[Task Type] BYTE)")
+        End If
+
         'Create Table ListItemProcessCountLog if it is not existing
         If Not adoCnActivityLog.IsTableExists("ListItemProcessCountLog") Then
             ' These column names are the field names TrackListItemProcessCount writes, so a

@@ -1,6 +1,5 @@
 Imports Pelvera.Application.Text
 Imports Pelvera.Application.Data
-Imports Pelvera.Application.Logging
 Imports Pelvera.XPlica.FileSystem.Exporting
 
 Partial Public Class WizardModel

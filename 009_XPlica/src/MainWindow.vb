@@ -36,6 +36,24 @@ Public Class MainWindow
         Return Nothing
     End Function
 
+    ''' <summary>The type of the task as Tasks keeps it; TreeViewPopulateTask when there is no such task.</summary>
+    Friend Shared Function GetTaskType(ByVal taskName As String) As TaskType
+        Dim connection As New AdoConnection(modStartup.GlobalSettingsFile)
+        Dim type As TaskType = TaskType.TreeViewPopulateTask
+
+        If Not File.Exists(modStartup.GlobalSettingsFile) OrElse Not connection.Open() Then Return type
+        Try
+            Dim tasks As New AdoRecordset(connection)
+            tasks.Open("SELECT * FROM Tasks")
+            tasks.Filter = "[Task Name] = " & Pelvera.Application.Text.Quotes(taskName)
+            If Not tasks.EOF Then type = CType(tasks.Fields("Task Type"), TaskType)
+            tasks.Close()
+        Finally
+            connection.Close()
+        End Try
+        Return type
+    End Function
+
     Private Shared Function GetTaskTypeName(ByVal type As TaskType) As String
         Select Case type
             Case TaskType.SharePoint
@@ -197,18 +215,27 @@ Public Class MainWindow
 
     ''' <summary>Runs the task on a worker thread; the window shows its progress and can cancel it.</summary>
     Private Sub StartRun(ByVal taskName As String, ByVal type As TaskType)
-        If _runner IsNot Nothing Then
+        If RunPanel.Visible Then
             MessageBox.Show(Me, "A task is running already.", Common.Product.ShortName, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return
         End If
-        _runner = GetTaskRunner(type)
-        _runnerEvents = _runner.TaskRunnerEventSource
+        Dim run As Func(Of String)
+        If type = TaskType.SharePoint Then
+            ' The SharePoint runner reads its task from the command line, so the task runs in a
+            ' process of the program's own, which the window waits for.
+            lblRunAction.Text = "Running '" & taskName & "'..."
+            run = Function() RunTaskProcess(taskName)
+        Else
+            _runner = GetTaskRunner(type)
+            _runnerEvents = _runner.TaskRunnerEventSource
+            mnuCancel.Enabled = True
+            run = Function() RunTask(_runner, taskName).ToString()
+        End If
         mnuRun.Enabled = False
-        mnuCancel.Enabled = True
         RunPanel.Visible = True
 
         Dim worker As New Thread(Sub()
-                                     Dim result As RunTaskResult = RunTask(_runner, taskName)
+                                     Dim result As String = run()
                                      BeginInvoke(New MethodInvoker(Sub() EndRun(taskName, result)))
                                  End Sub)
         worker.SetApartmentState(ApartmentState.STA)
@@ -216,14 +243,24 @@ Public Class MainWindow
         worker.Start()
     End Sub
 
-    Private Sub EndRun(ByVal taskName As String, ByVal result As RunTaskResult)
+    Private Sub EndRun(ByVal taskName As String, ByVal result As String)
         _runnerEvents = Nothing
         _runner = Nothing
         mnuRun.Enabled = True
         mnuCancel.Enabled = False
         RunPanel.Visible = False
-        OnProcessStatusUpdate("Task '" & taskName & "': " & result.ToString())
+        OnProcessStatusUpdate("Task '" & taskName & "': " & result)
     End Sub
+
+    ''' <summary>Runs XPlica.exe "task name" from the program's folder and waits for it to end.</summary>
+    Private Shared Function RunTaskProcess(ByVal taskName As String) As String
+        Dim start As New ProcessStartInfo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "XPlica.exe"), ControlChars.Quote & taskName & ControlChars.Quote)
+        start.UseShellExecute = False
+        Using program As Process = Process.Start(start)
+            program.WaitForExit()
+        End Using
+        Return "finished"
+    End Function
 
     Private Sub _runnerEvents_TaskRunnerStatusUpdate(ByVal action As String, ByVal source As String, ByVal destination As String, ByVal currentPercentage As Integer, ByVal overallPercentage As Integer) Handles _runnerEvents.TaskRunnerStatusUpdate
         BeginInvoke(New MethodInvoker(Sub()

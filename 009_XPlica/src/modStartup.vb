@@ -14,6 +14,11 @@ Public Module modStartup
     Public Const GlobalSettingsFile As String = "XPlicaGlobalSettings.mdb"
 
     <STAThread()> Public Sub Main()
+        Start(Environment.GetCommandLineArgs())
+    End Sub
+
+    ''' <summary>The start for the given command line, whose first entry is the program.</summary>
+    Public Sub Start(ByVal args() As String)
         ' Settings, licence and readme files are all opened by relative path.
         Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
         Application.EnableVisualStyles()
@@ -21,6 +26,16 @@ Public Module modStartup
         Pelvera.Application.Data.Initializer.Initialize()
         Pelvera.SharePoint.Initializer.Initialize()
         CreateErrorLogWriter()
+
+        ' XPlica.exe "<task name>" runs that task unattended, with no window, as a schedule does.
+        If args.Length > 1 Then
+            Try
+                RunTaskUnattended(args(1))
+            Finally
+                CloseLayers()
+            End Try
+            Return
+        End If
 
         Dim splash As New SplashScreen
         splash.LoadDetails()
@@ -43,10 +58,25 @@ Public Module modStartup
             Application.Run(New MainWindow)
         Finally
             splash.Dispose()
-            ErrorLogger.CloseErrorLogWriter(ErrorLogger.ActiveErrorLogWriter)
-            Pelvera.SharePoint.Initializer.Terminate()
-            Pelvera.Application.Data.Initializer.Terminate()
+            CloseLayers()
         End Try
+    End Sub
+
+    Private Sub CloseLayers()
+        ErrorLogger.CloseErrorLogWriter(ErrorLogger.ActiveErrorLogWriter)
+        Pelvera.SharePoint.Initializer.Terminate()
+        Pelvera.Application.Data.Initializer.Terminate()
+    End Sub
+
+    ''' <summary>Runs the named task through the runner of its type, the same run as the main window's.</summary>
+    Private Sub RunTaskUnattended(ByVal taskName As String)
+        Dim runner As ITaskRunner = MainWindow.GetTaskRunner(MainWindow.GetTaskType(taskName))
+
+        If runner Is Nothing Then
+            ErrorLogger.ActiveErrorLogWriter.WriteToLog("modStartup", "RunTaskUnattended", taskName, "No task of this name or type can be run.")
+        Else
+            MainWindow.RunTask(runner, taskName)
+        End If
     End Sub
 
     ''' <summary>The same test that turns AboutDialog's Close into Start.</summary>

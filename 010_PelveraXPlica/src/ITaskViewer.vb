@@ -18,5 +18,6 @@ End Interface
 ''' The details of a task.
 ''' </summary>
 Public Interface ITaskDetailsViewer
+    Inherits ITaskViewer
     Property TaskName() As String
 End Interface

@@ -89,7 +89,7 @@ Public Class StartTests
         Dim programFolder As String = AppDomain.CurrentDomain.BaseDirectory
         File.Delete(Path.Combine(programFolder, "XPlicaGlobalSettings.mdb"))
         Using closer As New DialogCloser
-            XPlica.modStartup.Main()
+            XPlica.modStartup.Start({"XPlica.exe"})
             Assert.Equal({"AboutDialog"}, closer.Opened.ToArray())
         End Using
         Try

@@ -97,9 +97,9 @@ Public Class ApplyOptionDialog
 
         If (IsCheckedByUser) Then
             Dim selectedCount As Integer = Me.ContentView.CheckedItems.Count
-            If e.NewValue = Windows.Forms.CheckState.Checked Then
+            If e.NewValue = System.Windows.Forms.CheckState.Checked Then
                 selectedCount = selectedCount + 1
-            ElseIf e.NewValue = Windows.Forms.CheckState.Unchecked Then
+            ElseIf e.NewValue = System.Windows.Forms.CheckState.Unchecked Then
                 selectedCount = selectedCount - 1
             End If
             cmdOK.Enabled = Not (selectedCount = 0)

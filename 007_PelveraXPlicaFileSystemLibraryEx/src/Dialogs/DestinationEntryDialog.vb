@@ -51,7 +51,7 @@ Public Class DestinationEntryDialog
             End If
         End If
 
-        If Me.BrowserDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
+        If Me.BrowserDialog.ShowDialog = System.Windows.Forms.DialogResult.OK Then
             Me.DestinationPath = Me.BrowserDialog.SelectedPath
         End If
     End Sub

@@ -75,7 +75,17 @@ Namespace Dialogs
             End Set
         End Property
 
-        Public WriteOnly Property SelectedColumns() As System.Collections.Hashtable
+        Public Property SelectedColumns() As System.Collections.Hashtable
+            Get
+                ' The ticked columns, internal name to display name, once the list is loaded.
+                If IsMetadataColumnLoaded Then
+                    _selectedColumns = New System.Collections.Hashtable
+                    For Each metadataColumn As MetadataColumn In lstMetadataColumns.CheckedItems
+                        _selectedColumns(metadataColumn.InternalName) = metadataColumn.DisplayName
+                    Next
+                End If
+                Return _selectedColumns
+            End Get
             Set(ByVal Value As System.Collections.Hashtable)
                 _selectedColumns = Value
 

@@ -132,7 +132,7 @@ Partial Class SourceEntryDialog
         'ExplorerView
         '
         Me.ExplorerView.Dock = System.Windows.Forms.DockStyle.Left
-        Me.ExplorerView.EnumerationLevel = Pelvera.SharePoint.Browsing.SPTreeNodeType.SPSite
+        Me.ExplorerView.EnumerationLevel = Pelvera.SharePoint.Browsing.SPTreeNodeType.[File]
         Me.ExplorerView.HideSelection = False
         Me.ExplorerView.HotTracking = True
         Me.ExplorerView.Location = New System.Drawing.Point(0, 0)

@@ -101,9 +101,9 @@ Namespace Dialogs
                     Dim node As SPTreeNode = CType(ExplorerView.SelectedNode, SPTreeNode)
                     If node IsNot Nothing Then
                         Select Case node.Type
-                            Case SPTreeNodeType.SPList
+                            Case SPTreeNodeType.Library
                                 Me.AddEntry(node.Url, node.Url)
-                            Case SPTreeNodeType.SPFolder
+                            Case SPTreeNodeType.Folder
                                 ' Folder entries are keyed by the current list's web URL plus its
                                 ' root folder URL. This needs currentList, set by ListChange, to
                                 ' match the selected node.
