@@ -33,8 +33,8 @@ Public Class ColumnSettings
         ' The grid is rebuilt only when it holds no data rows (row 0 is the header) or the data
         ' has changed. Otherwise earlier edits on this page are kept.
         If GrdDetails.Rows < 2 Or HasDataChanged = True Then
-            InitializeGrid(GrdDetails, False, True)
-            FillData(ExportSettings, GrdDetails, "Column")
+            ExportManager.InitializeGrid(GrdDetails, False, True)
+            ExportManager.FillData(ExportSettings, GrdDetails, "Column")
             If GrdDetails.Rows > 1 Then
                 GrdDetails.Row = 1
             End If
@@ -130,9 +130,9 @@ Public Class ColumnSettings
                     ' If neither failure option is checked, the library keeps its previous
                     ' UserNameFailureCase.
                     If lfrmColumnSettings.optDoNotExportFile.Checked Then
-                        ldstLibrary.ColumnSetting.UserNameFailureCase = ColumnSetting.UserNameFailureCaseOption.DoNotExport
+                        ldstLibrary.ColumnSetting.UserNameFailureCase = ColumnSetting.UserNameFailureCaseOption.DoNotExportFile
                     ElseIf lfrmColumnSettings.optCurrentlyLoggedOnUser.Checked Then
-                        ldstLibrary.ColumnSetting.UserNameFailureCase = ColumnSetting.UserNameFailureCaseOption.ExportWithCurrentlyLoggedOnUser
+                        ldstLibrary.ColumnSetting.UserNameFailureCase = ColumnSetting.UserNameFailureCaseOption.CurrentlyLoggedOnUser
                     End If
 
                     ' Refreshes the summary column from the updated setting.

@@ -83,7 +83,7 @@ Partial Public Class CustomMessageBoxdlg
 		'Show the dialog in the center of the screen
 		Me.CenterToScreen()
 		'Show the dialog to the user
-		If MyBase.ShowDialog(Owner) = Windows.Forms.DialogResult.Cancel Then
+		If MyBase.ShowDialog(Owner) = System.Windows.Forms.DialogResult.Cancel Then
 			' Any Cancel result, such as the close box, returns the cancel index. Indexes are
 			' 1-based, so -1 maps to the last button.
 			Return CancelButtonIndex
@@ -94,7 +94,7 @@ Partial Public Class CustomMessageBoxdlg
 	'set the return value to the index of the button clicked
 	Private Sub OnButtonClick(ByVal Sender As Object, ByVal e As System.EventArgs)
 		mintSelectedButtonIndex = Sender.tag
-		Me.DialogResult = Windows.Forms.DialogResult.OK
+		Me.DialogResult = System.Windows.Forms.DialogResult.OK
 	End Sub
 	Private Sub AddButtons(ByVal ButtonTexts() As String, ByVal DefaultButtonIndex As Integer, ByVal CancelButtonIndex As Integer)
 		' Shadows the class constant with the same value, so the width summed here matches the

@@ -1,5 +1,5 @@
 Partial Class FileSettings
-    Inherits Pelvera.Application.WizardPage
+    Inherits WizardPage
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing AndAlso components IsNot Nothing Then

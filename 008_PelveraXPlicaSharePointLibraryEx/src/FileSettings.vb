@@ -33,11 +33,11 @@ Public Class FileSettings
             ' The checked-out options are loaded only for a new version. In the other modes the
             ' controls keep their designer defaults of "Leave as is".
             Select Case (ExportSettings.FileSetting.CheckedOutBySameUserAction)
-                Case CheckedOutBySameUserSetting.LeaveAsIs
+                Case CheckedOutBySameUserSetting.LeaveAsIsIfCheckedOutBySameUser
                     optCULeaveAsIs.Checked = True
-                Case CheckedOutBySameUserSetting.CheckIn
+                Case CheckedOutBySameUserSetting.CheckInIfCheckedOutBySameUser
                     optCUCheckIn.Checked = True
-                Case CheckedOutBySameUserSetting.CancelCheckOut
+                Case CheckedOutBySameUserSetting.CancelCheckOutIfCheckedOutBySameUser
                     optCUCancelCheckout.Checked = True
             End Select
             If (ExportSettings.FileSetting.CancelCheckOutIfCheckedOutByDifferentUser) Then
@@ -61,11 +61,11 @@ Public Class FileSettings
         Else
             Dim option_checkedBySameUser As CheckedOutBySameUserSetting
             If (optCUCheckIn.Checked) Then
-                option_checkedBySameUser = CheckedOutBySameUserSetting.CheckIn
+                option_checkedBySameUser = CheckedOutBySameUserSetting.CheckInIfCheckedOutBySameUser
             ElseIf (optCUCancelCheckout.Checked) Then
-                option_checkedBySameUser = CheckedOutBySameUserSetting.CancelCheckOut
+                option_checkedBySameUser = CheckedOutBySameUserSetting.CancelCheckOutIfCheckedOutBySameUser
             Else
-                option_checkedBySameUser = CheckedOutBySameUserSetting.LeaveAsIs
+                option_checkedBySameUser = CheckedOutBySameUserSetting.LeaveAsIsIfCheckedOutBySameUser
             End If
             ExportSettings.FileSetting.SetAsNewVersion(option_checkedBySameUser, optAUCancelCheckout.Checked)
         End If

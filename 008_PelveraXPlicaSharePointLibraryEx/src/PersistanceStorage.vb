@@ -12,7 +12,7 @@ Public Class PersistanceStorage
     Public Sub CreatePersistance() Implements Pelvera.XPlica.IPersistanceStorage.CreatePersistance
         ' The file is resolved against the current working directory, which may differ from
         ' the executable's folder.
-        Dim _expMgr As New Pelvera.XPlica.SharePoint.Exporting.ExportManager(System.Environment.CurrentDirectory, "XPlicaGlobalSettings.mdb")
+        Dim _expMgr As New ExportManager(System.Environment.CurrentDirectory, "XPlicaGlobalSettings.mdb")
         _expMgr.VerifyDatabase()
 
         _expMgr = Nothing

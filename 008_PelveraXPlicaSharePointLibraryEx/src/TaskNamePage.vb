@@ -435,7 +435,7 @@ Public Class TaskNamePage
             cmbScheduledTask.SelectedIndex = CType(ExportSettings.ScheduleSettings.ScheduleRunType, Integer)
         End If
         ' StartTime is stored as "HH:mm" by SaveScheduleSettings.
-        dtpStartTime.Text = ExportSettings.ScheduleSettings.StartTime
+        dtpStartTime.Value = DateTime.Parse(ExportSettings.ScheduleSettings.StartTime)
         Select Case ExportSettings.ScheduleSettings.ScheduleRunType
             Case ScheduleTaskRunType.Daily '(0)
                 nudDay.Value = ExportSettings.ScheduleSettings.DaysInterval

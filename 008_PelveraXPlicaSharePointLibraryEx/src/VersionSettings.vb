@@ -50,7 +50,7 @@ Partial Public Class VersionSettings
             End If
 
             .parentPage = Me
-            If .ShowDialog = Windows.Forms.DialogResult.OK Then
+            If .ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 If .HasDataChanged Then
                     Me.IsDirty = True
                     ' Every row in ApplyToRows is updated, not just the selected one, in both the

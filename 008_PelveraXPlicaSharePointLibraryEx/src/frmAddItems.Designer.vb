@@ -185,7 +185,7 @@ Partial Class frmAddItems
         'tvSource
         '
         Me.tvSource.Dock = System.Windows.Forms.DockStyle.Left
-        Me.tvSource.EnumerationLevel = Pelvera.SharePoint.Browsing.SPTreeNodeType.SPTreeNodeTypeLibraryTypes
+        Me.tvSource.EnumerationLevel = Pelvera.SharePoint.Browsing.SPTreeNodeType.[File]
         Me.tvSource.HideSelection = False
         Me.tvSource.Location = New System.Drawing.Point(2, 2)
         Me.tvSource.Name = "tvSource"
@@ -306,7 +306,7 @@ Partial Class frmAddItems
         'tvDestination
         '
         Me.tvDestination.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.tvDestination.EnumerationLevel = Pelvera.SharePoint.Browsing.SPTreeNodeType.SPTreeNodeTypeFolder
+        Me.tvDestination.EnumerationLevel = Pelvera.SharePoint.Browsing.SPTreeNodeType.Folder
         Me.tvDestination.HideSelection = False
         Me.tvDestination.Indent = 19
         Me.tvDestination.Location = New System.Drawing.Point(0, 0)

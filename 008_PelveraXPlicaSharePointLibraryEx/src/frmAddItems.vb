@@ -361,7 +361,7 @@ Public Class frmAddItems
             ' The node-type check applies only when the lowercased text equals the selected node's
             ' URL. A URL typed by hand skips it and is judged by GetListForURL alone.
             If LCase(strDestinationURL) = objDestinationNode.Url Then
-                If ((objDestinationNode.Type = SPTreeNodeType.SPTreeNodeTypeLibrary) = False) And ((objDestinationNode.Type = SPTreeNodeType.SPTreeNodeTypeFolder) = False) Then
+                If ((objDestinationNode.Type = SPTreeNodeType.Library) = False) And ((objDestinationNode.Type = SPTreeNodeType.Folder) = False) Then
                     MessageBox.Show(Me, "Items cannot be added to this level." & ControlChars.CrLf & ControlChars.CrLf & "Enter / select a valid SharePoint library or folder.", mcstrMessageBoxTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Return Nothing
                 End If
@@ -555,7 +555,7 @@ Public Class frmAddItems
         'Selection in treeview
         With CType(Me.tvSource.SelectedNode, SPTreeNode)
             ' Only folder nodes are accepted from the tree; library and higher levels are refused.
-            If .Type <> SPTreeNodeType.SPTreeNodeTypeFolder Then
+            If .Type <> SPTreeNodeType.Folder Then
                 MessageBox.Show(Me, Common.Product.ShortName & " doesn't support export of an entire library." & ControlChars.CrLf & ControlChars.CrLf & "Select a folder to export.", mcstrMessageBoxTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Me.tvSource.Focus()
                 Exit Sub
@@ -1089,12 +1089,12 @@ Public Class frmAddItems
 
     Private Sub SetSourceURL(ByVal ANode As SPTreeNode)
         ' Virtual category nodes have no usable URL, so the text keeps its previous value.
-        If (ANode.Type = SPTreeNodeType.SPTreeNodeTypeVirtualCategory) Then Exit Sub
+        If (ANode.Type = SPTreeNodeType.Root) Then Exit Sub
         Me.txtSourceURL.Text = ANode.Url
     End Sub
 
     Private Sub SetDestinationURL(ByVal ANode As SPTreeNode)
-        If (ANode.Type = SPTreeNodeType.SPTreeNodeTypeVirtualCategory) Then Exit Sub
+        If (ANode.Type = SPTreeNodeType.Root) Then Exit Sub
         Me.txtDestinationURL.Text = ANode.Url
     End Sub
 

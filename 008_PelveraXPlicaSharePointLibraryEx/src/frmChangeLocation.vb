@@ -13,7 +13,6 @@ Public Class frmChangeLocation
 
     Private Sub cmdBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBrowse.Click
         Dim dlgBrowse As New Pelvera.SharePoint.Browsing.SPBrowserDialog
-        dlgBrowse.BrowseUpto = Pelvera.SharePoint.Browsing.SPTreeNodeType.Folder
         dlgBrowse.BrowseFor = Pelvera.SharePoint.Browsing.SPTreeNodeType.Library Or Pelvera.SharePoint.Browsing.SPTreeNodeType.Folder
         If dlgBrowse.ShowDialog(Me) = DialogResult.OK Then
             txtNewDestination.Text = dlgBrowse.Url

@@ -241,11 +241,11 @@ Partial Public Class frmLibraryExportWizard
             Dim intCheckedOutBySameUserSetting As FileSetting.CheckedOutBySameUserSetting
 
             If objFileSettings.optCULeaveAsIs.Checked = True Then
-                intCheckedOutBySameUserSetting = FileSetting.CheckedOutBySameUserSetting.LeaveAsIs
+                intCheckedOutBySameUserSetting = FileSetting.CheckedOutBySameUserSetting.LeaveAsIsIfCheckedOutBySameUser
             ElseIf objFileSettings.optCUCheckIn.Checked = True Then
-                intCheckedOutBySameUserSetting = FileSetting.CheckedOutBySameUserSetting.CheckIn
+                intCheckedOutBySameUserSetting = FileSetting.CheckedOutBySameUserSetting.CheckInIfCheckedOutBySameUser
             Else
-                intCheckedOutBySameUserSetting = FileSetting.CheckedOutBySameUserSetting.CancelCheckout
+                intCheckedOutBySameUserSetting = FileSetting.CheckedOutBySameUserSetting.CancelCheckOutIfCheckedOutBySameUser
             End If
 
             ' Otherwise new version. The second argument comes from the cancel-checkout choice on
@@ -314,7 +314,7 @@ Partial Public Class frmLibraryExportWizard
         ' TaskName returns the saved task's name on OK, including a name given through SaveAs. On
         ' any other result it returns an empty string.
         TaskName = ""
-        If dlgShowReturn = Windows.Forms.DialogResult.OK Then
+        If dlgShowReturn = System.Windows.Forms.DialogResult.OK Then
             TaskName = mobjExportSettings.TaskName
         End If
 

@@ -316,7 +316,7 @@ Partial Class frmLibraryMaintenance
         'tvSource
         '
         Me.tvSource.Dock = System.Windows.Forms.DockStyle.Left
-        Me.tvSource.EnumerationLevel = Pelvera.SharePoint.Browsing.SPTreeNodeType.Site
+        Me.tvSource.EnumerationLevel = Pelvera.SharePoint.Browsing.SPTreeNodeType.Web
         Me.tvSource.HideSelection = False
         Me.tvSource.Location = New System.Drawing.Point(0, 0)
         Me.tvSource.Name = "tvSource"

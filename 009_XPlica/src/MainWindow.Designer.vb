@@ -39,6 +39,14 @@ Partial Class MainWindow
     Friend WithEvents lblRunAction As System.Windows.Forms.Label
     Friend WithEvents prgRun As System.Windows.Forms.ProgressBar
     Friend WithEvents sbStatus As System.Windows.Forms.StatusBar
+    Friend WithEvents DetailsSplitter As System.Windows.Forms.Splitter
+    Friend WithEvents tabDetails As System.Windows.Forms.TabControl
+    Friend WithEvents pageDetails As System.Windows.Forms.TabPage
+    Friend WithEvents pageProperties As System.Windows.Forms.TabPage
+    Friend WithEvents DetailsGrid As AxVSFlex7U.AxVSFlexGrid
+    Friend WithEvents lvwProperties As System.Windows.Forms.ListView
+    Friend WithEvents colPropertyName As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colPropertyValue As System.Windows.Forms.ColumnHeader
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
@@ -78,6 +86,15 @@ Partial Class MainWindow
         Me.lblRunAction = New System.Windows.Forms.Label
         Me.prgRun = New System.Windows.Forms.ProgressBar
         Me.sbStatus = New System.Windows.Forms.StatusBar
+        Me.DetailsSplitter = New System.Windows.Forms.Splitter
+        Me.tabDetails = New System.Windows.Forms.TabControl
+        Me.pageDetails = New System.Windows.Forms.TabPage
+        Me.pageProperties = New System.Windows.Forms.TabPage
+        Me.DetailsGrid = New AxVSFlex7U.AxVSFlexGrid
+        Me.lvwProperties = New System.Windows.Forms.ListView
+        Me.colPropertyName = New System.Windows.Forms.ColumnHeader
+        Me.colPropertyValue = New System.Windows.Forms.ColumnHeader
+        CType(Me.DetailsGrid, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.RunPanel.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -155,6 +172,37 @@ Partial Class MainWindow
         Me.prgRun.Name = "prgRun"
         Me.prgRun.Size = New System.Drawing.Size(664, 16)
         '
+        'DetailsSplitter
+        '
+        Me.DetailsSplitter.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.DetailsSplitter.Name = "DetailsSplitter"
+        '
+        'tabDetails
+        '
+        Me.tabDetails.Controls.Add(Me.pageDetails)
+        Me.tabDetails.Controls.Add(Me.pageProperties)
+        Me.tabDetails.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.tabDetails.Name = "tabDetails"
+        Me.tabDetails.Size = New System.Drawing.Size(680, 180)
+        Me.tabDetails.TabIndex = 1
+        Me.pageDetails.Controls.Add(Me.DetailsGrid)
+        Me.pageDetails.Name = "pageDetails"
+        Me.pageDetails.Text = "Details"
+        Me.pageProperties.Controls.Add(Me.lvwProperties)
+        Me.pageProperties.Name = "pageProperties"
+        Me.pageProperties.Text = "Properties"
+        Me.DetailsGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.DetailsGrid.Name = "DetailsGrid"
+        Me.lvwProperties.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colPropertyName, Me.colPropertyValue})
+        Me.lvwProperties.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.lvwProperties.FullRowSelect = True
+        Me.lvwProperties.Name = "lvwProperties"
+        Me.lvwProperties.View = System.Windows.Forms.View.Details
+        Me.colPropertyName.Text = "Property"
+        Me.colPropertyName.Width = 180
+        Me.colPropertyValue.Text = "Value"
+        Me.colPropertyValue.Width = 440
+        '
         'sbStatus
         '
         Me.sbStatus.Name = "sbStatus"
@@ -163,14 +211,17 @@ Partial Class MainWindow
         'MainWindow
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-        Me.ClientSize = New System.Drawing.Size(680, 400)
+        Me.ClientSize = New System.Drawing.Size(680, 520)
         Me.Controls.Add(Me.lvwTasks)
+        Me.Controls.Add(Me.DetailsSplitter)
+        Me.Controls.Add(Me.tabDetails)
         Me.Controls.Add(Me.RunPanel)
         Me.Controls.Add(Me.sbStatus)
         Me.Menu = Me.MainMenu
         Me.Name = "MainWindow"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "XPlica"
+        CType(Me.DetailsGrid, System.ComponentModel.ISupportInitialize).EndInit()
         Me.RunPanel.ResumeLayout(False)
         Me.ResumeLayout(False)
 

@@ -3,6 +3,7 @@ Imports System.Threading
 Imports Pelvera.XPlica
 Imports Pelvera.Application.Data
 Imports Pelvera.Application.Logging
+Imports Pelvera.SharePoint.Browsing
 
 ''' <summary>
 ''' The main window: the tasks of the settings database and the commands that create, edit,
@@ -26,13 +27,25 @@ Public Class MainWindow
 
 #Region " Task types "
 
-    ''' <summary>The task manager of the part that keeps tasks of the type; Nothing until that part is joined.</summary>
+    ''' <summary>The task manager of the part that keeps tasks of the type.</summary>
     Friend Shared Function GetTaskManager(ByVal type As TaskType) As ITaskManager
+        Select Case type
+            Case TaskType.SharePoint
+                Return New Pelvera.XPlica.SharePoint.LibraryExportWizard.TaskManager
+            Case TaskType.FileSystem
+                Return New Pelvera.XPlica.FileSystem.LibraryExportWizard.TaskManager
+        End Select
         Return Nothing
     End Function
 
-    ''' <summary>The task runner of the part that keeps tasks of the type; Nothing until that part is joined.</summary>
+    ''' <summary>The task runner of the part that keeps tasks of the type.</summary>
     Friend Shared Function GetTaskRunner(ByVal type As TaskType) As ITaskRunner
+        Select Case type
+            Case TaskType.SharePoint
+                Return New Pelvera.XPlica.SharePoint.LibraryExportWizard.TaskRunner
+            Case TaskType.FileSystem
+                Return New Pelvera.XPlica.FileSystem.LibraryExportWizard.TaskRunner(ErrorLogger.ActiveErrorLogWriter)
+        End Select
         Return Nothing
     End Function
 
@@ -52,6 +65,37 @@ Public Class MainWindow
             connection.Close()
         End Try
         Return type
+    End Function
+
+    ''' <summary>The viewers of the part that keeps tasks of the type: details, properties and summary.</summary>
+    Friend Shared Function GetTaskDetailsViewer(ByVal type As TaskType) As ITaskDetailsViewer
+        Select Case type
+            Case TaskType.SharePoint
+                Return New Pelvera.XPlica.SharePoint.LibraryExportWizard.TaskDetailsViewer(Nothing)
+            Case TaskType.FileSystem
+                Return New Pelvera.XPlica.FileSystem.LibraryExportWizard.TaskDetailsViewer(Nothing)
+        End Select
+        Return Nothing
+    End Function
+
+    Friend Shared Function GetTaskProperties(ByVal type As TaskType) As ITaskProperties
+        Select Case type
+            Case TaskType.SharePoint
+                Return New Pelvera.XPlica.SharePoint.LibraryExportWizard.TaskPropertiesViewer
+            Case TaskType.FileSystem
+                Return New Pelvera.XPlica.FileSystem.LibraryExportWizard.TaskPropertiesViewer
+        End Select
+        Return Nothing
+    End Function
+
+    Friend Shared Function GetTaskSummaryViewer(ByVal type As TaskType) As ITaskSummaryViewer
+        Select Case type
+            Case TaskType.SharePoint
+                Return New Pelvera.XPlica.SharePoint.LibraryExportWizard.TaskSummaryViewer(New SPProcessStatusUpdater)
+            Case TaskType.FileSystem
+                Return New Pelvera.XPlica.FileSystem.LibraryExportWizard.TaskSummaryViewer(New SPProcessStatusUpdater)
+        End Select
+        Return Nothing
     End Function
 
     Private Shared Function GetTaskTypeName(ByVal type As TaskType) As String
@@ -99,6 +143,35 @@ Public Class MainWindow
             End If
         Finally
             connection.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Shows the details and properties of the selected task below the list.</summary>
+    Private Sub lvwTasks_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lvwTasks.SelectedIndexChanged
+        DetailsGrid.Rows = 0
+        lvwProperties.Items.Clear()
+        If lvwTasks.SelectedItems.Count = 0 Then Return
+
+        Dim taskName As String = lvwTasks.SelectedItems(0).Text
+        Dim type As TaskType = CType(lvwTasks.SelectedItems(0).Tag, TaskType)
+        Try
+            Dim details As ITaskDetailsViewer = GetTaskDetailsViewer(type)
+            If details IsNot Nothing Then
+                details.TaskName = taskName
+                details.Initialize(DetailsGrid)
+                details.Load()
+            End If
+            Dim properties As ITaskProperties = GetTaskProperties(type)
+            If properties IsNot Nothing Then
+                properties.TaskName = taskName
+                properties.LoadProperties()
+                For Each info As PropertyInfo In properties.TaskPropertyList
+                    lvwProperties.Items.Add(info.Name).SubItems.Add(CStr(info.Value))
+                Next
+            End If
+        Catch ex As Exception
+            ' A task whose settings cannot be read still stays in the list.
+            ErrorLogger.ActiveErrorLogWriter.WriteToLog("MainWindow", "lvwTasks_SelectedIndexChanged", taskName, ex.Message)
         End Try
     End Sub
 
@@ -180,8 +253,21 @@ Public Class MainWindow
         If cleaner.IsDirty Then LoadTasks()
     End Sub
 
-    Private Sub mnuTaskStatus_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuTaskStatus.Click, mnuSummary.Click
-        MessageBox.Show(Me, "This view is not available yet.", Common.Product.ShortName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+    Private Sub mnuSummary_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSummary.Click
+        Dim item As ListViewItem = SelectedTask()
+        If item Is Nothing OrElse Not IsTypeAvailable(CType(item.Tag, TaskType)) Then Return
+
+        Dim summary As ITaskSummaryViewer = GetTaskSummaryViewer(CType(item.Tag, TaskType))
+        Dim viewer As New TaskSummaryViewer
+        summary.TaskName = item.Text
+        viewer.SummaryViewer = summary
+        viewer.ShowDialog(Me)
+    End Sub
+
+    Private Sub mnuTaskStatus_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuTaskStatus.Click
+        Dim viewer As New Dialogs.TaskHistoryViewer
+        viewer.ShowDialog(Me)
+        If viewer.IsDirty Then LoadTasks()
     End Sub
 
     Private Sub mnuUserSid_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuUserSid.Click

@@ -105,9 +105,11 @@ Public Module modStartup
     ''' through their PersistanceStorage, and the TaskHistory table of the runs.
     ''' </summary>
     Public Sub CreateSettingsDatabase()
-        If Not File.Exists(GlobalSettingsFile) Then
-            PersistanceProvider.CreateDatabase(GlobalSettingsFile)
-        End If
+        ' The SharePoint part creates the Tasks table that the file-system part's tables refer to.
+        Dim storage As IPersistanceStorage = New Pelvera.XPlica.SharePoint.LibraryExportWizard.PersistanceStorage
+        storage.CreatePersistance()
+        storage = New Pelvera.XPlica.FileSystem.LibraryExportWizard.PersistanceStorage(GlobalSettingsFile)
+        storage.CreatePersistance()
 
         Dim connection As New AdoConnection(GlobalSettingsFile)
         connection.Open()

@@ -123,8 +123,8 @@ Namespace AxVSFlex7U
                      ControlStyles.ResizeRedraw Or ControlStyles.Selectable, True)
             TabStop = True
             BackColor = SystemColors.Window
-            _rows.Add(NewRow())
             _cols.Add(New GridCol)
+            _rows.Add(NewRow())
             For Each bar As ScrollBar In New ScrollBar() {_vbar, _hbar}
                 bar.Visible = False
                 bar.TabStop = False
@@ -862,7 +862,7 @@ Namespace AxVSFlex7U
                 Return
             End If
             view = Math.Max(1, view)
-            bar.Maximum = content - 1
+            bar.Maximum = Math.Max(0, content - 1)
             bar.LargeChange = view
             bar.SmallChange = small
             bar.Value = Math.Max(0, Math.Min(bar.Value, content - view))

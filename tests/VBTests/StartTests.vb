@@ -10,8 +10,6 @@ Imports Xunit
 Public Class StartTests
     Implements IDisposable
 
-    Private Const CreateTasks As String = "Create Table Tasks ([Task Name] TEXT(255) Constraint Tasks_TaskName_PK Primary Key, [Created On] DATETIME Constraint Tasks_CreatedOn_NN Not NULL, [Last Modified] DATETIME Constraint Tasks_LastModified_NN Not NULL,[Task Type] BYTE)"
-
     Private ReadOnly _previousFolder As String = Environment.CurrentDirectory
     Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "StartTests-" & Guid.NewGuid().ToString("N"))
 
@@ -25,41 +23,6 @@ Public Class StartTests
         Directory.Delete(_folder, True)
     End Sub
 
-    ''' <summary>Closes each form that opens while it runs and keeps its type name.</summary>
-    Private Class DialogCloser
-        Implements IDisposable
-
-        Private WithEvents _timer As New Timer With {.Interval = 50}
-        Private ReadOnly _seen As New HashSet(Of Form)
-        Public ReadOnly Opened As New List(Of String)
-        Public Shown As Action(Of Form)
-
-        Public Sub New()
-            For Each form As Form In Application.OpenForms
-                _seen.Add(form)
-            Next
-            _timer.Start()
-        End Sub
-
-        Private Sub OnTick(ByVal sender As Object, ByVal e As EventArgs) Handles _timer.Tick
-            For Each form As Form In Application.OpenForms.Cast(Of Form).ToList()
-                If form.Visible AndAlso _seen.Add(form) Then
-                    Opened.Add(form.GetType().Name)
-                    If Shown IsNot Nothing Then Shown(form)
-                    form.Close()
-                End If
-            Next
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _timer.Dispose()
-        End Sub
-    End Class
-
-    Private Shared Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
-        Return CType(form.Controls.Find(name, True)(0), T)
-    End Function
-
     Private Shared Sub AddTask(ByVal connection As AdoConnection, ByVal taskName As String, ByVal type As TaskType)
         Dim rs As New AdoRecordset(connection)
         rs.Open("Select * from Tasks where 1=2")
@@ -72,12 +35,11 @@ Public Class StartTests
         rs.Close()
     End Sub
 
-    ''' <summary>A settings database as the start makes it, with the Tasks table and the given tasks.</summary>
+    ''' <summary>A settings database as the start makes it, with the given tasks.</summary>
     Private Shared Function NewSettings(ByVal ParamArray tasks As String()) As AdoConnection
         XPlica.modStartup.CreateSettingsDatabase()
         Dim connection As New AdoConnection(XPlica.modStartup.GlobalSettingsFile)
         connection.Open()
-        connection.Execute(CreateTasks)
         For Each taskName As String In tasks
             AddTask(connection, taskName, TaskType.SharePoint)
         Next
@@ -88,7 +50,7 @@ Public Class StartTests
     Public Sub StartShowsTheLicenceGateAndEndsWithoutALicence()
         Dim programFolder As String = AppDomain.CurrentDomain.BaseDirectory
         File.Delete(Path.Combine(programFolder, "XPlicaGlobalSettings.mdb"))
-        Using closer As New DialogCloser
+        Using closer As New FormDriver
             XPlica.modStartup.Start({"XPlica.exe"})
             Assert.Equal({"AboutDialog"}, closer.Opened.ToArray())
         End Using
@@ -109,16 +71,15 @@ Public Class StartTests
         NewSettings("Task B", "Task A").Close()
         File.WriteAllText("Readme.txt", "readme")
         Dim window As New XPlica.MainWindow
-        Dim list As ListView = Find(Of ListView)(window, "lvwTasks")
+        Dim list As ListView = FormDriver.Find(Of ListView)(window, "lvwTasks")
         Assert.Equal({"Task A", "Task B"}, list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
         Assert.Equal("Export to a SharePoint Library", list.Items(0).SubItems(1).Text)
 
         window.Show()
-        list.Items(0).Selected = True
         Dim opened As New List(Of String)
         For Each command As MenuItem In window.Menu.MenuItems.Cast(Of MenuItem).SelectMany(Function(m) m.MenuItems.Cast(Of MenuItem))
             If command.Text <> "-" AndAlso command.Text <> "E&xit" AndAlso command.Enabled Then
-                Using closer As New DialogCloser
+                Using closer As New FormDriver
                     command.PerformClick()
                     Application.DoEvents()
                     opened.Add(command.Text & ":" & String.Join(",", closer.Opened))
@@ -126,9 +87,9 @@ Public Class StartTests
             End If
         Next
         window.Close()
-        ' Commands on the SharePoint task say its type is not available until part 008 joins.
+        ' With no task selected, the commands on a task ask for one.
         Assert.Equal({"&New Task...:TaskSelector", "&Edit...:MessageBoxForm", "&Delete:MessageBoxForm", "&Copy...:MessageBoxForm", _
-                      "&Run:MessageBoxForm", "Task &Status...:MessageBoxForm", "Clean&up History...:TaskHistoryCleaner", _
+                      "&Run:MessageBoxForm", "Task &Status...:TaskHistoryViewer,SPProcessStatusDialog", "Clean&up History...:TaskHistoryCleaner", _
                       "Su&mmary...:MessageBoxForm", "Get User &SID...:UserSidDialog", "&Readme:LicenseViewer", "&About...:AboutDialog"}, opened.ToArray())
     End Sub
 
@@ -136,16 +97,16 @@ Public Class StartTests
     Public Sub UserSidDialogShowsTheSidOfThisMachinesUserAndRefusesANameWithoutBackslash()
         Dim dialog As New XPlica.Dialogs.UserSidDialog
         dialog.Show()
-        Find(Of TextBox)(dialog, "txtUserName").Text = Environment.MachineName & "\" & Environment.UserName
-        Find(Of Button)(dialog, "cmdGetUserSid").PerformClick()
-        Assert.Matches("^S-1-5-21-\d+-\d+-\d+-\d+$", Find(Of Label)(dialog, "lblUserSidString").Text)
+        FormDriver.Find(Of TextBox)(dialog, "txtUserName").Text = Environment.MachineName & "\" & Environment.UserName
+        FormDriver.Find(Of Button)(dialog, "cmdGetUserSid").PerformClick()
+        Assert.Matches("^S-1-5-21-\d+-\d+-\d+-\d+$", FormDriver.Find(Of Label)(dialog, "lblUserSidString").Text)
 
-        Find(Of TextBox)(dialog, "txtUserName").Text = Environment.UserName
-        Using closer As New DialogCloser
-            Find(Of Button)(dialog, "cmdGetUserSid").PerformClick()
+        FormDriver.Find(Of TextBox)(dialog, "txtUserName").Text = Environment.UserName
+        Using closer As New FormDriver
+            FormDriver.Find(Of Button)(dialog, "cmdGetUserSid").PerformClick()
             Assert.Equal({"MessageBoxForm"}, closer.Opened.ToArray())
         End Using
-        Assert.Equal("", Find(Of Label)(dialog, "lblUserSidString").Text)
+        Assert.Equal("", FormDriver.Find(Of Label)(dialog, "lblUserSidString").Text)
         dialog.Close()
     End Sub
 
@@ -172,15 +133,11 @@ Public Class StartTests
 
         Dim cleaner As New XPlica.Dialogs.TaskHistoryCleaner
         cleaner.Show()
-        Find(Of CheckBox)(cleaner, "chkRetainByRuns").Checked = True
-        Find(Of CheckBox)(cleaner, "chkRetainByDays").Checked = False
-        Find(Of TextBox)(cleaner, "txtRetainByRuns").Text = "1"
-        Find(Of Button)(cleaner, "cmdCleanup").PerformClick()
-        Dim until As Date = Now.AddSeconds(20)
-        Do
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop Until Find(Of Button)(cleaner, "cmdClose").Enabled OrElse Now > until
+        FormDriver.Find(Of CheckBox)(cleaner, "chkRetainByRuns").Checked = True
+        FormDriver.Find(Of CheckBox)(cleaner, "chkRetainByDays").Checked = False
+        FormDriver.Find(Of TextBox)(cleaner, "txtRetainByRuns").Text = "1"
+        FormDriver.Find(Of Button)(cleaner, "cmdCleanup").PerformClick()
+        FormDriver.WaitUntil(Function() FormDriver.Find(Of Button)(cleaner, "cmdClose").Enabled)
         cleaner.Close()
 
         Assert.True(cleaner.IsDirty)
@@ -199,9 +156,9 @@ Public Class StartTests
         Dim copier As New XPlica.ExportTaskCopier("Task A", Nothing)
         copier.Show()
         For Each name As String In {"  ", "task b"}
-            Find(Of TextBox)(copier, "txtDestinationName").Text = name
-            Using closer As New DialogCloser
-                Find(Of Button)(copier, "cmdOK").PerformClick()
+            FormDriver.Find(Of TextBox)(copier, "txtDestinationName").Text = name
+            Using closer As New FormDriver
+                FormDriver.Find(Of Button)(copier, "cmdOK").PerformClick()
                 Assert.Equal({"MessageBoxForm"}, closer.Opened.ToArray())
             End Using
             Assert.Equal(DialogResult.None, copier.DialogResult)
