@@ -6,19 +6,19 @@ cd "$(dirname "$0")/.."
 dotnet build XPlica.sln -nologo -v q -clp:ErrorsOnly || exit 1
 export MONO_IOMAP=all
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-status=0
+# The results file decides: Mono 6.8 now and then aborts while it unloads, after the runner has
+# written all its results.
 for name in CSharpTests VBTests; do
   rm -f "tests/bin/$name.xml"
-  xvfb-run -a mono "$runner" "tests/bin/$name/$name.dll" -noshadow -xml "tests/bin/$name.xml" || status=1
+  xvfb-run -a mono "$runner" "tests/bin/$name/$name.dll" -noshadow -xml "tests/bin/$name.xml"
 done
-python3 - <<'PY' || status=1
-import glob, xml.etree.ElementTree as ET
+python3 - <<'PY'
+import xml.etree.ElementTree as ET
 passed = failed = 0
-for path in glob.glob('tests/bin/*.xml'):
-    for a in ET.parse(path).getroot().iter('assembly'):
+for name in ('CSharpTests', 'VBTests'):
+    for a in ET.parse(f'tests/bin/{name}.xml').getroot().iter('assembly'):
         passed += int(a.get('passed', 0))
         failed += int(a.get('failed', 0)) + int(a.get('errors', 0))
 print(f'{passed} passed, {failed} failed')
 raise SystemExit(1 if failed or not passed else 0)
 PY
-exit $status

@@ -123,6 +123,8 @@ Public Class SPProcessStatusDialog
     ''' OnClosing would otherwise cancel.
     ''' </summary>
     Private Sub CloseMe(ByVal sender As Object, ByVal e As EventArgs)
+        ' The updater outlives this dialog: its later processes must not reach a closed window.
+        updatableObject = Nothing
         CanCloseUpdater = True
         DialogResult = DialogResult.OK
     End Sub

@@ -1142,6 +1142,9 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		{
 			string path = DestinationFile;
 			_strDestination = path;
+			// CreateFolder cleared the version and size that the file's tracked row reports.
+			_nFileVersionID = nDestinationFileVersionID;
+			_nFileSize = content.Length;
 			try
 			{
 				bool exists = File.Exists(path);
