@@ -10,7 +10,7 @@ runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tool
 # written all its results.
 for name in CSharpTests VBTests; do
   rm -f "tests/bin/$name.xml"
-  xvfb-run -a mono "$runner" "tests/bin/$name/$name.dll" -noshadow -xml "tests/bin/$name.xml"
+  timeout 1800 xvfb-run -a mono "$runner" "tests/bin/$name/$name.dll" -noshadow -xml "tests/bin/$name.xml"
 done
 python3 - <<'PY'
 import xml.etree.ElementTree as ET

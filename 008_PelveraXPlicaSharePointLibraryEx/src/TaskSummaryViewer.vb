@@ -53,6 +53,9 @@ Public Class TaskSummaryViewer
 
     Public Overrides Sub Initialize(ByVal ContentGrid As AxVSFlex7U.AxVSFlexGrid)
         MyBase.Initialize(ContentGrid)
+        ' Columns and headers for source, destination, version and column settings, as the
+        ' details viewer sets them; FillData's tab-separated rows need them.
+        ExportManager.InitializeGrid(ContentGrid, True, True)
         LObjExportSettings = New Exporting.ExportSettings("XPlicaGlobalSettings.mdb", Me._taskName)
     End Sub
 

@@ -947,6 +947,17 @@ Namespace AxVSFlex7U
 #Region " Painting "
 
         Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+            ' Rows may change under a paint (a process updater's work fills the grid while the
+            ' window repaints); such a paint is dropped and the grid painted again.
+            Try
+                PaintGrid(e)
+            Catch ex As ArgumentOutOfRangeException
+                _dirty = True
+                Invalidate()
+            End Try
+        End Sub
+
+        Private Sub PaintGrid(ByVal e As PaintEventArgs)
             EnsureLayout()
             Dim g As Graphics = e.Graphics
             Dim viewH As Integer = _headerHeight + BodyHeight
@@ -963,7 +974,7 @@ Namespace AxVSFlex7U
             End While
             g.SetClip(New Rectangle(0, 0, ViewWidth, _headerHeight))
             Dim y As Integer = 0
-            For r As Integer = 0 To _fixedRows - 1
+            For r As Integer = 0 To Math.Min(_fixedRows, _rows.Count) - 1
                 If _rows(r).Hidden Then Continue For
                 PaintRow(g, r, y, False)
                 y += RowPixels(r)
