@@ -44,16 +44,6 @@ Public Class BrowsingTests
         Directory.Delete(farm, True)
     End Sub
 
-    Private Shared Sub CopyFolder(ByVal source As String, ByVal target As String)
-        Directory.CreateDirectory(target)
-        For Each file As String In Directory.GetFiles(source)
-            System.IO.File.Copy(file, Path.Combine(target, Path.GetFileName(file)))
-        Next
-        For Each folder As String In Directory.GetDirectories(source)
-            CopyFolder(folder, Path.Combine(target, Path.GetFileName(folder)))
-        Next
-    End Sub
-
     ''' <summary>A tree and its list view on a shown form, as 007's SourceEntryDialog holds them.</summary>
     Private Function ShowExplorer(ByVal showByTitle As Boolean) As SPTreeView
         Dim tree As New SPTreeView()

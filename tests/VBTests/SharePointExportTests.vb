@@ -82,16 +82,6 @@ Public Class SharePointExportTests
 
 #Region " Helpers "
 
-    Private Shared Sub CopyFolder(ByVal source As String, ByVal target As String)
-        Directory.CreateDirectory(target)
-        For Each file As String In Directory.GetFiles(source)
-            System.IO.File.Copy(file, Path.Combine(target, Path.GetFileName(file)))
-        Next
-        For Each folder As String In Directory.GetDirectories(source)
-            CopyFolder(folder, Path.Combine(target, Path.GetFileName(folder)))
-        Next
-    End Sub
-
     Private Shared Sub CreateDatabase(ByVal path As String, ByVal ParamArray sqlGroups()() As String)
         If Not File.Exists(path) Then PersistanceProvider.CreateDatabase(path)
         Dim connection As New AdoConnection(path)

@@ -19,6 +19,7 @@ Imports Xunit
 ' Log live there for these tests and are removed afterwards.
 <Collection("Process-wide state")>
 Public Class SharePointTaskTests
+    Inherits FormScript
     Implements IDisposable
 
     Private Const Docs As String = "http://localhost:47101/Shared Documents"
@@ -34,10 +35,6 @@ Public Class SharePointTaskTests
     Private ReadOnly log As IErrorLogWriter
     Private window As XPlica.MainWindow
 
-    ' What the person does with each form that opens, by its type name; the messages shown.
-    Private ReadOnly handlers As New Dictionary(Of String, Action(Of Form))
-    Private ReadOnly messages As New List(Of String)
-    Private failure As Exception
 
     Public Sub New()
         Dim dir As String = Path.GetDirectoryName(New Uri(GetType(SharePointTaskTests).Assembly.CodeBase).LocalPath)
@@ -77,69 +74,13 @@ Public Class SharePointTaskTests
         If Directory.Exists(Path.Combine(program, "History")) Then Directory.Delete(Path.Combine(program, "History"), True)
     End Sub
 
-    Private Shared Sub CopyFolder(ByVal source As String, ByVal target As String)
-        Directory.CreateDirectory(target)
-        For Each file As String In Directory.GetFiles(source)
-            System.IO.File.Copy(file, Path.Combine(target, Path.GetFileName(file)))
-        Next
-        For Each folder As String In Directory.GetDirectories(source)
-            CopyFolder(folder, Path.Combine(target, Path.GetFileName(folder)))
-        Next
-    End Sub
-
 #Region " Driving "
-
-    ''' <summary>Runs the action while the handlers work the forms it opens; rethrows what went wrong in them.</summary>
-    Private Sub Work(ByVal action As Action)
-        Using driver As New FormDriver(AddressOf Handle)
-            action()
-        End Using
-        If failure IsNot Nothing Then Throw New Exception("While driving a form: " & failure.ToString(), failure)
-    End Sub
-
-    Private Sub Handle(ByVal form As Form)
-        Dim name As String = form.GetType().Name
-        Try
-            If name = "MessageBoxForm" Then
-                messages.Add(CStr(form.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form)))
-                Dim buttons As Button() = form.Controls.OfType(Of Button)().ToArray()
-                Dim answer As Button = buttons.FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes)
-                If answer Is Nothing Then answer = buttons.First()
-                answer.PerformClick()
-            ElseIf handlers.ContainsKey(name) Then
-                handlers(name)(form)
-            ElseIf name <> "SPProcessStatusDialog" Then
-                form.Close()
-            End If
-        Catch ex As Exception
-            If failure Is Nothing Then failure = ex
-            form.Close()
-        End Try
-    End Sub
-
-    Private Shared Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
-        Return FormDriver.Find(Of T)(form, name)
-    End Function
-
-    ''' <summary>Clicks the button as the mouse does, which gives it the focus first.</summary>
-    Private Shared Sub Click(ByVal form As Control, ByVal name As String)
-        Dim button As Button = Find(Of Button)(form, name)
-        button.Select()
-        button.PerformClick()
-    End Sub
 
     Private Shared Sub Check(ByVal form As Control, ByVal ParamArray names As String())
         For Each name As String In names
             Dim box As Control = Find(Of Control)(form, name)
             If TypeOf box Is RadioButton Then CType(box, RadioButton).PerformClick() Else CType(box, CheckBox).Checked = True
         Next
-    End Sub
-
-    ''' <summary>Clicks the toolbar button with this tag, as the mouse does.</summary>
-    Private Shared Sub ClickTool(ByVal form As Control, ByVal toolBar As String, ByVal tag As String)
-        Dim tools As ToolBar = Find(Of ToolBar)(form, toolBar)
-        Dim button As ToolBarButton = tools.Buttons.Cast(Of ToolBarButton)().Single(Function(b) CStr(If(b.Tag, b.Text)) = tag)
-        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tools, New Object() {New ToolBarButtonClickEventArgs(button)})
     End Sub
 
     Private Shared Function Rows(ByVal grid As AxVSFlexGrid) As String()
