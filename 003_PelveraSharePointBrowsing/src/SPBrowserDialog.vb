@@ -125,9 +125,13 @@ Public Class SPBrowserDialog
         End If
     End Sub
 
+    ' Mono forgets the tree's selection when ShowDialog returns; the properties read this then.
+    Dim _lastSelectedNode As SPTreeNode = Nothing
+
     Private Sub ExplorerView_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles ExplorerView.AfterSelect
         ' Only SPTreeNode selections update OK; any other node leaves it as it was.
         If Not e.Node Is Nothing AndAlso TypeOf e.Node Is SPTreeNode Then
+            _lastSelectedNode = CType(e.Node, SPTreeNode)
             EnableButtons(CType(e.Node, SPTreeNode))
         End If
     End Sub
@@ -156,8 +160,8 @@ Public Class SPBrowserDialog
     Private Function GetSelectedNode() As SPTreeNode
         Dim oSelectedNode As Object = Nothing
         Dim oSelectedEntry As SPTreeNode = Nothing
-        ' Any failure reading the selection counts as no selection, and so does a node that is
-        ' not an SPTreeNode.
+        ' Any failure reading the selection counts as no selection, which answers the node last
+        ' selected; a selected node that is not an SPTreeNode counts as nothing selected.
         Try
             oSelectedNode = ExplorerView.SelectedNode
         Catch exp As System.Exception
@@ -165,6 +169,8 @@ Public Class SPBrowserDialog
         Finally
             If Not oSelectedNode Is Nothing AndAlso TypeOf oSelectedNode Is SPTreeNode Then
                 oSelectedEntry = CType(oSelectedNode, SPTreeNode)
+            ElseIf oSelectedNode Is Nothing Then
+                oSelectedEntry = _lastSelectedNode
             End If
         End Try
         Return oSelectedEntry

@@ -14,6 +14,7 @@ Public Class frmChangeLocation
     Private Sub cmdBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBrowse.Click
         Dim dlgBrowse As New Pelvera.SharePoint.Browsing.SPBrowserDialog
         dlgBrowse.BrowseFor = Pelvera.SharePoint.Browsing.SPTreeNodeType.Library Or Pelvera.SharePoint.Browsing.SPTreeNodeType.Folder
+        dlgBrowse.BannerText = "Select the library or folder to which the items are copied or moved."
         If dlgBrowse.ShowDialog(Me) = DialogResult.OK Then
             txtNewDestination.Text = dlgBrowse.Url
         End If

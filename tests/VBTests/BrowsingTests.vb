@@ -14,6 +14,7 @@ Imports Xunit
 ' variable, so these tests run alone.
 <Collection("Process-wide state")>
 Public Class BrowsingTests
+    Inherits FormScript
     Implements IDisposable
 
     Private Shared ReadOnly SharedDocumentsId As New Guid("1b1d0000-0000-4000-8000-000000000001")
@@ -169,16 +170,21 @@ Public Class BrowsingTests
     Public Sub BrowserDialogHandsBackThePickedLibrary()
         Using dialog As New SPBrowserDialog()
             dialog.BrowseFor = SPTreeNodeType.Library
-            Dim tree As SPTreeView = ShowBrowser(dialog)
+            ' Picked and closed through OK, then read after ShowDialog, as its callers do.
+            handlers("SPBrowserDialog") = Sub(form)
+                                              Dim tree As SPTreeView = ShowBrowser(dialog)
+                                              Dim server As SPTreeNode = SelectChild(tree, dialog.RootNode, "http://localhost:47101/")
+                                              SelectChild(tree, SelectChild(tree, server, "Team Site"), "Shared Documents")
+                                              Assert.True(OKButton(dialog).Enabled)
+                                              Click(form, "cmdOK")
+                                          End Sub
+            Dim result As DialogResult
+            Work(Sub() result = dialog.ShowDialog())
 
-            Dim server As SPTreeNode = SelectChild(tree, dialog.RootNode, "http://localhost:47101/")
-            Dim site As SPTreeNode = SelectChild(tree, server, "Team Site")
-            SelectChild(tree, site, "Shared Documents")
-
+            Assert.Equal(DialogResult.OK, result)
             Assert.Equal("http://localhost:47101/Shared Documents", dialog.Url)
             Assert.Equal(SharedDocumentsId, dialog.Guid)
             Assert.Equal(SPTreeNodeType.Library, dialog.UrlType)
-            Assert.True(OKButton(dialog).Enabled)
         End Using
     End Sub
 
@@ -266,7 +272,7 @@ Public Class BrowsingTests
 
     ''' <summary>The dialog reads the virtual servers when it is first activated.</summary>
     Private Shared Function ShowBrowser(ByVal dialog As SPBrowserDialog) As SPTreeView
-        dialog.Show()
+        If Not dialog.Visible Then dialog.Show()
         WaitUntil(Function() dialog.RootNode.Nodes.Count > 0 AndAlso CType(dialog.RootNode.Nodes(0), SPTreeNode).Type <> SPTreeNodeType.Search)
         Return dialog.Controls.OfType(Of SPTreeView)().Single()
     End Function
