@@ -90,7 +90,6 @@ Public Module modStartup
         Dim writer As IErrorLogWriter = ErrorLogger.CreateErrorLogWriter()
         Dim headers As New ArrayList
 
-        writer.ErrorLogPath = Path.Combine(Directory.GetCurrentDirectory(), "Log")
         writer.ProductName = Common.Product.ShortName
         writer.ProductLongName = Common.Product.FullName
         writer.Version = Common.Product.Version
@@ -98,6 +97,8 @@ Public Module modStartup
         headers.Add(New LogHeader("SharePoint Version", VirtualServer.SPVersion))
         headers.Add(New LogHeader("SharePoint Server Language", VirtualServer.SPServerLanguage))
         writer.LogHeaders = headers
+        ' Setting the path creates the log file, so it comes last, when the header is known.
+        writer.ErrorLogPath = Path.Combine(Directory.GetCurrentDirectory(), "Log")
     End Sub
 
     ''' <summary>

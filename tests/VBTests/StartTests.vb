@@ -50,6 +50,7 @@ Public Class StartTests
     Public Sub StartShowsTheLicenceGateAndEndsWithoutALicence()
         Dim programFolder As String = AppDomain.CurrentDomain.BaseDirectory
         File.Delete(Path.Combine(programFolder, "XPlicaGlobalSettings.mdb"))
+        If Directory.Exists(Path.Combine(programFolder, "Log")) Then Directory.Delete(Path.Combine(programFolder, "Log"), True)
         Using closer As New FormDriver
             XPlica.modStartup.Start({"XPlica.exe"})
             Assert.Equal({"AboutDialog"}, closer.Opened.ToArray())
@@ -59,7 +60,11 @@ Public Class StartTests
             connection.Open()
             Assert.True(connection.IsTableExists("TaskHistory"))
             connection.Close()
-            Assert.True(Directory.Exists(Path.Combine(programFolder, "Log")))
+            ' The start creates the program's error log, with its whole header, and no other file.
+            Assert.Equal({"XPlicaErrorLog.txt"}, Directory.GetFiles(Path.Combine(programFolder, "Log")).Select(Function(f) Path.GetFileName(f)).ToArray())
+            Dim header As String = File.ReadAllText(Path.Combine(programFolder, "Log", "XPlicaErrorLog.txt"))
+            Assert.Contains("Product Name: XPlica" & Environment.NewLine & "Product Long Name: Pelvera XPlica" & Environment.NewLine & "Version: " & Common.Product.Version, header)
+            Assert.Contains("SharePoint Server Language: ", header)
             Assert.True(Application.OpenForms.Count = 0)
         Finally
             File.Delete(Path.Combine(programFolder, "XPlicaGlobalSettings.mdb"))
