@@ -4,6 +4,8 @@
 ' (node) rows that collapse and expand, hidden rows and columns, per-cell bold, underline and
 ' colours, spill of long text into empty cells, auto-sizing, column resizing and sorting by
 ' header click, and the grid events. Sizes given in twips use 15 twips to the pixel.
+' As the real control's apartment does, a member called from another thread than the grid's own
+' (the process dialogs' worker) runs on the grid's thread through Invoke, one call at a time.
 Imports System.ComponentModel
 Imports VSFlex7U
 
@@ -152,9 +154,11 @@ Namespace AxVSFlex7U
 
         Public Property Rows As Integer
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.Rows), Integer)
                 Return _rows.Count
             End Get
             Set(ByVal value As Integer)
+                If InvokeRequired Then Invoke(Sub() Me.Rows = value) : Return
                 If value < 0 Then Throw New ArgumentOutOfRangeException("Rows")
                 If value < _rows.Count Then _rows.RemoveRange(value, _rows.Count - value)
                 While _rows.Count < value
@@ -167,9 +171,11 @@ Namespace AxVSFlex7U
 
         Public Property Cols As Integer
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.Cols), Integer)
                 Return _cols.Count
             End Get
             Set(ByVal value As Integer)
+                If InvokeRequired Then Invoke(Sub() Me.Cols = value) : Return
                 If value < 0 Then Throw New ArgumentOutOfRangeException("Cols")
                 If value < _cols.Count Then _cols.RemoveRange(value, _cols.Count - value)
                 While _cols.Count < value
@@ -188,9 +194,11 @@ Namespace AxVSFlex7U
 
         Public Property FixedRows As Integer
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.FixedRows), Integer)
                 Return _fixedRows
             End Get
             Set(ByVal value As Integer)
+                If InvokeRequired Then Invoke(Sub() Me.FixedRows = value) : Return
                 If value < 0 Then Throw New ArgumentOutOfRangeException("FixedRows")
                 If value > _rows.Count Then Rows = value
                 _fixedRows = value
@@ -201,9 +209,11 @@ Namespace AxVSFlex7U
         ''' <summary>Fixed columns are painted like the header; they do not stay when scrolling.</summary>
         Public Property FixedCols As Integer
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.FixedCols), Integer)
                 Return _fixedCols
             End Get
             Set(ByVal value As Integer)
+                If InvokeRequired Then Invoke(Sub() Me.FixedCols = value) : Return
                 If value < 0 Then Throw New ArgumentOutOfRangeException("FixedCols")
                 If value > _cols.Count Then Cols = value
                 _fixedCols = value
@@ -214,6 +224,7 @@ Namespace AxVSFlex7U
         ''' <summary>Adds a row whose tab-separated fields fill columns 0, 1, ... (extra fields are
         ''' dropped), at the end or at the given row index.</summary>
         Public Sub AddItem(ByVal item As String, Optional ByVal row As Object = Nothing)
+            If InvokeRequired Then Invoke(Sub() AddItem(item, row)) : Return
             Dim gr As GridRow = NewRow()
             Dim fields As String() = If(item, "").Split(ControlChars.Tab)
             For i As Integer = 0 To Math.Min(fields.Length, _cols.Count) - 1
@@ -228,12 +239,14 @@ Namespace AxVSFlex7U
         End Sub
 
         Public Sub RemoveItem(ByVal row As Integer)
+            If InvokeRequired Then Invoke(Sub() RemoveItem(row)) : Return
             _rows.RemoveAt(CheckRow(row))
             Normalize()
         End Sub
 
         ''' <summary>Empties the text and cell formatting of every cell; rows and columns stay.</summary>
         Public Sub Clear()
+            If InvokeRequired Then Invoke(Sub() Clear()) : Return
             For Each gr As GridRow In _rows
                 Array.Clear(gr.Text, 0, gr.Text.Length)
                 gr.Props.Clear()
@@ -247,10 +260,12 @@ Namespace AxVSFlex7U
 
         Public Property TextMatrix(ByVal row As Integer, ByVal col As Integer) As String
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.TextMatrix(row, col)), String)
                 If Not IsCell(row, col) Then Return ""
                 Return If(_rows(row).Text(col), "")
             End Get
             Set(ByVal value As String)
+                If InvokeRequired Then Invoke(Sub() Me.TextMatrix(row, col) = value) : Return
                 _rows(CheckRow(row)).Text(CheckCol(col)) = value
                 Changed()
             End Set
@@ -272,6 +287,7 @@ Namespace AxVSFlex7U
         Public Property Cell(ByVal setting As CellPropertySettings, ByVal row1 As Integer, ByVal col1 As Integer,
                              Optional ByVal row2 As Integer = -1, Optional ByVal col2 As Integer = -1) As Object
             Get
+                If InvokeRequired Then Return Invoke(Function() Me.Cell(setting, row1, col1, row2, col2))
                 If setting = CellPropertySettings.flexcpText Then Return TextMatrix(row1, col1)
                 Dim value As Object = Nothing
                 If IsCell(row1, col1) AndAlso _rows(row1).Props.TryGetValue(col1 * 32 + setting, value) Then Return value
@@ -284,6 +300,7 @@ Namespace AxVSFlex7U
                 Return Nothing
             End Get
             Set(ByVal value As Object)
+                If InvokeRequired Then Invoke(Sub() Me.Cell(setting, row1, col1, row2, col2) = value) : Return
                 If row2 < 0 Then row2 = row1
                 If col2 < 0 Then col2 = col1
                 For r As Integer = Math.Min(row1, row2) To Math.Max(row1, row2)
@@ -307,9 +324,11 @@ Namespace AxVSFlex7U
 
         Public Property RowData(ByVal row As Integer) As Object
             Get
+                If InvokeRequired Then Return Invoke(Function() Me.RowData(row))
                 Return _rows(CheckRow(row)).Data
             End Get
             Set(ByVal value As Object)
+                If InvokeRequired Then Invoke(Sub() Me.RowData(row) = value) : Return
                 _rows(CheckRow(row)).Data = value
             End Set
         End Property
@@ -321,9 +340,11 @@ Namespace AxVSFlex7U
         ''' <summary>Column width in twips.</summary>
         Public Property ColWidth(ByVal col As Integer) As Integer
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.ColWidth(col)), Integer)
                 Return _cols(CheckCol(col)).Width * TwipsPerPixel
             End Get
             Set(ByVal value As Integer)
+                If InvokeRequired Then Invoke(Sub() Me.ColWidth(col) = value) : Return
                 _cols(CheckCol(col)).Width = If(value < 0, 100, value \ TwipsPerPixel)
                 Changed()
             End Set
@@ -334,9 +355,11 @@ Namespace AxVSFlex7U
 
         Public Property ColHidden(ByVal col As Integer) As Boolean
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.ColHidden(col)), Boolean)
                 Return _cols(CheckCol(col)).Hidden
             End Get
             Set(ByVal value As Boolean)
+                If InvokeRequired Then Invoke(Sub() Me.ColHidden(col) = value) : Return
                 _cols(CheckCol(col)).Hidden = value
                 Changed()
             End Set
@@ -346,9 +369,11 @@ Namespace AxVSFlex7U
         ''' value Mod 3 (top, centre, bottom).</summary>
         Public Property ColAlignment(ByVal col As Integer) As AlignmentSettings
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.ColAlignment(col)), AlignmentSettings)
                 Return CType(_cols(CheckCol(col)).Align, AlignmentSettings)
             End Get
             Set(ByVal value As AlignmentSettings)
+                If InvokeRequired Then Invoke(Sub() Me.ColAlignment(col) = value) : Return
                 _cols(CheckCol(col)).Align = value
                 Changed()
             End Set
@@ -358,9 +383,11 @@ Namespace AxVSFlex7U
         ''' it use spill merging, which this grid paints).</summary>
         Public Property MergeCol(ByVal col As Integer) As Boolean
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.MergeCol(col)), Boolean)
                 Return _cols(CheckCol(col)).Merge
             End Get
             Set(ByVal value As Boolean)
+                If InvokeRequired Then Invoke(Sub() Me.MergeCol(col) = value) : Return
                 _cols(CheckCol(col)).Merge = value
             End Set
         End Property
@@ -368,6 +395,7 @@ Namespace AxVSFlex7U
         ''' <summary>The last column whose left edge is inside the window.</summary>
         Public ReadOnly Property RightCol As Integer
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.RightCol), Integer)
                 EnsureLayout()
                 Dim right As Integer = -1
                 For c As Integer = 0 To _cols.Count - 1
@@ -383,9 +411,11 @@ Namespace AxVSFlex7U
 
         Public Property RowHidden(ByVal row As Integer) As Boolean
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.RowHidden(row)), Boolean)
                 Return _rows(CheckRow(row)).Hidden
             End Get
             Set(ByVal value As Boolean)
+                If InvokeRequired Then Invoke(Sub() Me.RowHidden(row) = value) : Return
                 _rows(CheckRow(row)).Hidden = value
                 Changed()
             End Set
@@ -394,6 +424,7 @@ Namespace AxVSFlex7U
         ''' <summary>Height in twips; 0 for a row that is hidden or inside a collapsed node.</summary>
         Public ReadOnly Property RowHeight(ByVal row As Integer) As Integer
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.RowHeight(row)), Integer)
                 EnsureLayout()
                 If row < 0 OrElse row >= _rows.Count Then Return 0
                 If row < _fixedRows Then Return If(_rows(row).Hidden, 0, RowPixels(row) * TwipsPerPixel)
@@ -404,6 +435,7 @@ Namespace AxVSFlex7U
         ''' <summary>True when the row is shown and lies wholly inside the window.</summary>
         Public ReadOnly Property RowIsVisible(ByVal row As Integer) As Boolean
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.RowIsVisible(row)), Boolean)
                 If RowHeight(row) = 0 Then Return False
                 If row < _fixedRows Then Return True
                 Return _top(row) >= ScrollY AndAlso _top(row) + RowPixels(row) <= ScrollY + BodyHeight
@@ -412,9 +444,11 @@ Namespace AxVSFlex7U
 
         Public Property IsSubtotal(ByVal row As Integer) As Boolean
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.IsSubtotal(row)), Boolean)
                 Return _rows(CheckRow(row)).Subtotal
             End Get
             Set(ByVal value As Boolean)
+                If InvokeRequired Then Invoke(Sub() Me.IsSubtotal(row) = value) : Return
                 _rows(CheckRow(row)).Subtotal = value
                 Changed()
             End Set
@@ -422,9 +456,11 @@ Namespace AxVSFlex7U
 
         Public Property RowOutlineLevel(ByVal row As Integer) As Short
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.RowOutlineLevel(row)), Short)
                 Return _rows(CheckRow(row)).Level
             End Get
             Set(ByVal value As Short)
+                If InvokeRequired Then Invoke(Sub() Me.RowOutlineLevel(row) = value) : Return
                 _rows(CheckRow(row)).Level = value
                 Changed()
             End Set
@@ -432,9 +468,11 @@ Namespace AxVSFlex7U
 
         Public Property IsCollapsed(ByVal row As Integer) As CollapsedSettings
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.IsCollapsed(row)), CollapsedSettings)
                 Return If(_rows(CheckRow(row)).Collapsed, CollapsedSettings.flexOutlineCollapsed, CollapsedSettings.flexOutlineExpanded)
             End Get
             Set(ByVal value As CollapsedSettings)
+                If InvokeRequired Then Invoke(Sub() Me.IsCollapsed(row) = value) : Return
                 _rows(CheckRow(row)).Collapsed = (value = CollapsedSettings.flexOutlineCollapsed)
                 Changed()
             End Set
@@ -443,6 +481,7 @@ Namespace AxVSFlex7U
         ''' <summary>Collapses every node of the given level or deeper and expands the others;
         ''' a negative level expands all.</summary>
         Public Sub Outline(ByVal level As Short)
+            If InvokeRequired Then Invoke(Sub() Outline(level)) : Return
             For Each gr As GridRow In _rows
                 If gr.Subtotal Then gr.Collapsed = level >= 0 AndAlso gr.Level >= level
             Next
@@ -452,6 +491,7 @@ Namespace AxVSFlex7U
         ''' <summary>The node of a row: the row itself when it is a subtotal row, else the nearest
         ''' subtotal row above it. Nothing when there is none.</summary>
         Public Function GetNode(Optional ByVal row As Object = Nothing) As VSFlexNode
+            If InvokeRequired Then Return CType(Invoke(Function() GetNode(row)), VSFlexNode)
             Dim r As Integer = If(row Is Nothing, _row, CInt(row))
             If r < 0 OrElse r >= _rows.Count Then Return Nothing
             While r >= 0 AndAlso Not _rows(r).Subtotal
@@ -462,6 +502,7 @@ Namespace AxVSFlex7U
 
         ''' <summary>The row of a related node, -1 when there is none.</summary>
         Public Function GetNodeRow(ByVal row As Integer, ByVal which As NodeTypeSettings) As Integer
+            If InvokeRequired Then Return CType(Invoke(Function() GetNodeRow(row, which)), Integer)
             CheckRow(row)
             Dim gr As GridRow = _rows(row)
             Select Case which
@@ -490,10 +531,12 @@ Namespace AxVSFlex7U
         End Function
 
         Friend Function IndexOfRow(ByVal gr As GridRow) As Integer
+            If InvokeRequired Then Return CType(Invoke(Function() IndexOfRow(gr)), Integer)
             Return _rows.IndexOf(gr)
         End Function
 
         Friend Function AddNodeAt(ByVal row As Integer, ByVal where As NodeTypeSettings, ByVal text As String) As VSFlexNode
+            If InvokeRequired Then Return CType(Invoke(Function() AddNodeAt(row, where, text)), VSFlexNode)
             Dim level As Short = _rows(CheckRow(row)).Level
             Dim at As Integer
             Select Case where
@@ -518,6 +561,7 @@ Namespace AxVSFlex7U
         End Function
 
         Friend Sub RemoveNodeAt(ByVal row As Integer)
+            If InvokeRequired Then Invoke(Sub() RemoveNodeAt(row)) : Return
             _rows.RemoveRange(CheckRow(row), EndOfNode(row) - row)
             Normalize()
         End Sub
@@ -528,18 +572,22 @@ Namespace AxVSFlex7U
 
         Public Property Row As Integer
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.Row), Integer)
                 Return _row
             End Get
             Set(ByVal value As Integer)
+                If InvokeRequired Then Invoke(Sub() Me.Row = value) : Return
                 MoveTo(CheckRow(value), _col, False)
             End Set
         End Property
 
         Public Property Col As Integer
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.Col), Integer)
                 Return _col
             End Get
             Set(ByVal value As Integer)
+                If InvokeRequired Then Invoke(Sub() Me.Col = value) : Return
                 MoveTo(_row, CheckCol(value), False)
             End Set
         End Property
@@ -547,10 +595,12 @@ Namespace AxVSFlex7U
         ''' <summary>The first body row in the window; setting it scrolls that row to the top.</summary>
         Public Property TopRow As Integer
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.TopRow), Integer)
                 Dim i As Integer = ShownIndexAt(ScrollY)
                 Return If(i < 0, _fixedRows, _shown(i))
             End Get
             Set(ByVal value As Integer)
+                If InvokeRequired Then Invoke(Sub() Me.TopRow = value) : Return
                 EnsureLayout()
                 If value >= _fixedRows AndAlso value < _rows.Count AndAlso _top(value) >= 0 Then
                     _vbar.Value = Math.Max(0, Math.Min(_top(value), _bodyHeight - BodyHeight))
@@ -561,6 +611,7 @@ Namespace AxVSFlex7U
         ''' <summary>The row under the mouse, -1 when it is over no row.</summary>
         Public ReadOnly Property MouseRow As Integer
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.MouseRow), Integer)
                 Return HitRow(_mouse)
             End Get
         End Property
@@ -568,6 +619,7 @@ Namespace AxVSFlex7U
         ''' <summary>The column under the mouse, -1 when it is over no column.</summary>
         Public ReadOnly Property MouseCol As Integer
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.MouseCol), Integer)
                 Return HitCol(_mouse)
             End Get
         End Property
@@ -579,9 +631,11 @@ Namespace AxVSFlex7U
         ''' <summary>0 stops painting; any other value (1, True = -1) paints again.</summary>
         Public Property Redraw As RedrawSettings
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.Redraw), RedrawSettings)
                 Return _redraw
             End Get
             Set(ByVal value As RedrawSettings)
+                If InvokeRequired Then Invoke(Sub() Me.Redraw = value) : Return
                 _redraw = value
                 If value <> 0 Then Invalidate()
             End Set
@@ -590,9 +644,11 @@ Namespace AxVSFlex7U
         ''' <summary>Spill lets a cell's text run on over the empty cells to its right.</summary>
         Public Property MergeCells As MergeSettings
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.MergeCells), MergeSettings)
                 Return _merge
             End Get
             Set(ByVal value As MergeSettings)
+                If InvokeRequired Then Invoke(Sub() Me.MergeCells = value) : Return
                 _merge = value
                 Changed()
             End Set
@@ -603,9 +659,11 @@ Namespace AxVSFlex7U
         ''' collapses or expands the node.</summary>
         Public Property OutlineBar As OutlineBarSettings
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.OutlineBar), OutlineBarSettings)
                 Return _outlineBar
             End Get
             Set(ByVal value As OutlineBarSettings)
+                If InvokeRequired Then Invoke(Sub() Me.OutlineBar = value) : Return
                 _outlineBar = value
                 Changed()
             End Set
@@ -614,9 +672,11 @@ Namespace AxVSFlex7U
         ''' <summary>None, Flat (both directions) or FlatVert (vertical lines only).</summary>
         Public Property GridLines As GridStyleSettings
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.GridLines), GridStyleSettings)
                 Return _gridLines
             End Get
             Set(ByVal value As GridStyleSettings)
+                If InvokeRequired Then Invoke(Sub() Me.GridLines = value) : Return
                 _gridLines = value
                 Changed()
             End Set
@@ -624,9 +684,11 @@ Namespace AxVSFlex7U
 
         Public Property GridColor As Color
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.GridColor), Color)
                 Return _gridColor
             End Get
             Set(ByVal value As Color)
+                If InvokeRequired Then Invoke(Sub() Me.GridColor = value) : Return
                 _gridColor = value
                 Changed()
             End Set
@@ -635,9 +697,11 @@ Namespace AxVSFlex7U
         ''' <summary>Back colour of every second shown body row; Color.Empty for none.</summary>
         Public Property BackColorAlternate As Color
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.BackColorAlternate), Color)
                 Return _backAlt
             End Get
             Set(ByVal value As Color)
+                If InvokeRequired Then Invoke(Sub() Me.BackColorAlternate = value) : Return
                 _backAlt = value
                 Changed()
             End Set
@@ -646,9 +710,11 @@ Namespace AxVSFlex7U
         ''' <summary>Colour of the area outside the cells.</summary>
         Public Property BackColorBkg As Color
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.BackColorBkg), Color)
                 Return _backBkg
             End Get
             Set(ByVal value As Color)
+                If InvokeRequired Then Invoke(Sub() Me.BackColorBkg = value) : Return
                 _backBkg = value
                 Changed()
             End Set
@@ -657,9 +723,11 @@ Namespace AxVSFlex7U
         ''' <summary>Highlight of the current row: always, or only while the grid has the focus.</summary>
         Public Property HighLight As ShowSelSettings
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.HighLight), ShowSelSettings)
                 Return _highLight
             End Get
             Set(ByVal value As ShowSelSettings)
+                If InvokeRequired Then Invoke(Sub() Me.HighLight = value) : Return
                 _highLight = value
                 Changed()
             End Set
@@ -667,9 +735,11 @@ Namespace AxVSFlex7U
 
         Public Property MousePointer As MousePointerSettings
             Get
+                If InvokeRequired Then Return CType(Invoke(Function() Me.MousePointer), MousePointerSettings)
                 Return _mousePointer
             End Get
             Set(ByVal value As MousePointerSettings)
+                If InvokeRequired Then Invoke(Sub() Me.MousePointer = value) : Return
                 _mousePointer = value
                 Cursor = If(value = MousePointerSettings.flexHand, Cursors.Hand, Cursors.Default)
             End Set
@@ -700,6 +770,7 @@ Namespace AxVSFlex7U
         ''' <summary>Fits the widths of columns col1..col2 to their text, or the heights of all
         ''' rows to the text of those columns, as AutoSizeMode says.</summary>
         Public Shadows Sub AutoSize(ByVal col1 As Integer, Optional ByVal col2 As Integer = -1)
+            If InvokeRequired Then Invoke(Sub() AutoSize(col1, col2)) : Return
             If col2 < 0 Then col2 = col1
             Dim maxWidth As Integer = If(ColWidthMax > 0, ColWidthMax \ TwipsPerPixel, Integer.MaxValue)
             EnsureLayout()
@@ -947,14 +1018,13 @@ Namespace AxVSFlex7U
 #Region " Painting "
 
         Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
-            ' Rows may change under a paint (a process updater's work fills the grid while the
-            ' window repaints); such a paint is dropped and the grid painted again.
-            Try
-                PaintGrid(e)
-            Catch ex As ArgumentOutOfRangeException
-                _dirty = True
-                Invalidate()
-            End Try
+            PaintGrid(e)
+        End Sub
+
+        ''' <summary>Control.Refresh, on the grid's own thread as every member above.</summary>
+        Public Overrides Sub Refresh()
+            If InvokeRequired Then Invoke(Sub() Refresh()) : Return
+            MyBase.Refresh()
         End Sub
 
         Private Sub PaintGrid(ByVal e As PaintEventArgs)
