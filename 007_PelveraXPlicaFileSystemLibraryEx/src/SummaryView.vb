@@ -130,6 +130,7 @@ Public Class SummaryView
         ' The sources are saved here and True is returned whatever happens, so nothing is
         ' saved before Finish on this page.
         Me.InternalModel.SaveExportSources()
+        Pelvera.XPlica.TaskManagerBase.RunTaskNow = Me.InternalModel.RunNow
         Return True
 
     End Function

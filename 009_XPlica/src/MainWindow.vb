@@ -210,9 +210,11 @@ Public Class MainWindow
         Dim item As ListViewItem = SelectedTask()
         If item Is Nothing OrElse Not IsTypeAvailable(CType(item.Tag, TaskType)) Then Return
 
-        GetTaskManager(CType(item.Tag, TaskType)).EditTask(item.Text)
+        TaskManagerBase.RunTaskNow = False
+        Dim edited As Boolean = GetTaskManager(CType(item.Tag, TaskType)).EditTask(item.Text)
         LoadTasks()
         SelectTask(item.Text)
+        If edited AndAlso TaskManagerBase.RunTaskNow Then StartRun(item.Text, CType(item.Tag, TaskType))
     End Sub
 
     Private Sub mnuDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuDelete.Click

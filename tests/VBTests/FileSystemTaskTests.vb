@@ -120,10 +120,11 @@ Public Class FileSystemTaskTests
         Return Find(Of ListView)(window, "lvwTasks").Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
     End Function
 
-    ''' <summary>Clicks Next until the wizard offers Finish, then clicks Finish.</summary>
-    Private Shared Sub NextToFinish(ByVal wizard As Form)
+    ''' <summary>Clicks Next until the wizard offers Finish, then clicks Finish; "Run later" on the way if asked.</summary>
+    Private Shared Sub NextToFinish(ByVal wizard As Form, Optional ByVal runLater As Boolean = False)
         For i As Integer = 1 To 7
             If Find(Of Button)(wizard, "btnFinish").Enabled Then Exit For
+            If runLater AndAlso wizard.Controls.Find("optRunLater", True).Length > 0 Then Find(Of RadioButton)(wizard, "optRunLater").Checked = True
             Click(wizard, "btnNext")
         Next
         Click(wizard, "btnFinish")
@@ -372,8 +373,15 @@ Public Class FileSystemTaskTests
                                           nameLocked = Find(Of TextBox)(wizard, "txtExportTaskName").ReadOnly
                                           NextToFinish(wizard)
                                       End Sub
-        Work(Sub() Command("&Edit..."))
+        Work(Sub()
+                 Command("&Edit...")
+                 FormDriver.WaitUntil(Function() Not Find(Of Panel)(window, "RunPanel").Visible, 60)
+             End Sub)
 
+        ' "Run task upon clicking Finish button" was left checked: the edited task ran, without metadata.
+        Assert.True(File.Exists(Path.Combine(export, "Pictures", "diagram.svg")))
+        Assert.False(File.Exists(Path.Combine(export, "Pictures.CSV")))
+        Assert.Equal("Success", Value("SELECT Remarks FROM TaskHistory WHERE [Task Name] = '" & taskName & "'"))
         Assert.Equal({Pictures, "All files and folders", Docs, "/Reports", "/Welcome.txt"}, sources)
         Assert.True(nameLocked)
         Assert.Equal({taskName}, TaskNames())
@@ -530,7 +538,7 @@ Public Class FileSystemTaskTests
                                           Click(wizard, "btnNext")
                                           SelectRow(wizard, Docs & "/Reports")
                                           Click(wizard, "ActionButton")
-                                          NextToFinish(wizard)
+                                          NextToFinish(wizard, True)
                                       End Sub
         Work(Sub() Command("&Edit..."))
 

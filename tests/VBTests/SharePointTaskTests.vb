@@ -304,6 +304,7 @@ Public Class SharePointTaskTests
                                                  Click(wizard, "btnNext")
                                                  Dim name As TextBox = Find(Of TextBox)(wizard, "txtExportTaskName")
                                                  Assert.True(name.ReadOnly AndAlso name.Text = taskName)
+                                                 Check(wizard, "optRunLater")
                                                  Click(wizard, "btnFinish")
                                              End Sub
         Work(Sub() Command("&Edit..."))
