@@ -7,9 +7,15 @@ Namespace Dialogs
         ''' <summary>
         ''' Fills the column list with every column of the library at SourceUrl, read from
         ''' SharePoint, and ticks the selected ones when the column type is SpecificColumns. A
-        ''' library that cannot be reached leaves the list empty and says why.
+        ''' library that cannot be reached leaves the list empty and says why. Called from the
+        ''' status dialog's worker thread, it runs on this dialog's own thread.
         ''' </summary>
         Private Sub LoadMetadataColumnList()
+            If Me.InvokeRequired Then
+                Me.Invoke(New MethodInvoker(AddressOf LoadMetadataColumnList))
+                Return
+            End If
+
             Dim libExportCtrl As New LibraryExportController(ErrorLogger.ActiveErrorLogWriter)
             Dim columnList As New MetadataColumnList(ErrorLogger.ActiveErrorLogWriter, _tracker)
             Dim index As Integer
