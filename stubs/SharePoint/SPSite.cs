@@ -56,6 +56,8 @@ namespace Microsoft.SharePoint
             RpcListener.EnsureStarted(location.VirtualServer.Port);
             return web;
         }
+
+        public void Dispose() { }
     }
 
     /// <summary>The site collections of a virtual server (folders holding _site.txt and _web.txt).</summary>

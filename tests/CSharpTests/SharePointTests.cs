@@ -51,6 +51,7 @@ public class SharePointTests : IDisposable
 
 		Assert.Equal(ReadyServer, server.VirtualServerId);
 		Assert.Equal("http://localhost:47101/", server.Url.ToString());
+		Assert.Null(VirtualServer.GetVirtualServer(Guid.NewGuid()));
 	}
 
 	[Fact]

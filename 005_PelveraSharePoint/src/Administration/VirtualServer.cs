@@ -189,12 +189,14 @@ namespace Pelvera.SharePoint.Administration
 		public static bool DoesVirtualServerInConfigDB(SPVirtualServer virtualServer)
 		{
 			SPWeb web=null;
+			SPSite site=null;
 			bool virutualServerExist=false;
 
 			try
 			{
 				//This statement determines whether a virtual server exist in configuration DB or not.
-				web= new SPSite(virtualServer.Url.ToString()).OpenWeb();
+				site= new SPSite(virtualServer.Url.ToString());
+				web= site.OpenWeb();
 
 				//This statement determines whether the object is not null. 
 				if(null!=web)
@@ -217,6 +219,13 @@ namespace Pelvera.SharePoint.Administration
 			catch(Exception )
 			{
 				virutualServerExist=false;
+			}
+			finally
+			{
+				if(null!=site)
+				{
+					site.Dispose();
+				}
 			}
 			return virutualServerExist;
 		}
@@ -258,11 +267,11 @@ namespace Pelvera.SharePoint.Administration
 				
 						if(virtualServerGuidSv.Equals(virtualServerGuid))
 						{
-							// The loop leaves on a match; with no match it ends on the last server
-							// enumerated, which is returned instead of null.
+							// The loop leaves on a match; with no match null is returned.
 							break;
 						}
 					}
+					virtualServer=null;
 				}
 
 				enumVirtualSever=null;
