@@ -734,9 +734,9 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		}
 
 		/// <summary>
-		/// The listed ActionResult codes are treated as fatal for the run; any other value,
-		/// including the negative codes set during preparation such as -50 to -53, still counts as
-		/// able to continue.
+		/// The listed ActionResult codes, including the connection failures -50 to -52 set during
+		/// preparation, are treated as fatal for the run; any other value, such as -53, still
+		/// counts as able to continue.
 		/// </summary>
 		protected bool CanContinueExport
 		{
@@ -747,6 +747,9 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 					case -1002:
 					case -1003:
 					case -551:
+					case -52:
+					case -51:
+					case -50:
 					case -3:
 					case -2:
 						return false;

@@ -300,8 +300,7 @@ public class ExportTests : IDisposable
 		LibraryExportController controller = Controller(Library + "/Missing.txt", ExportVersionType.LatestVersion);
 		Assert.False(controller.OpenSourceConnection());
 
-		controller.Export();
-
+		Assert.Equal(ExportResult.CouldntContinue, controller.Export());
 		Assert.Equal(new[] { "-50 An error occurred while connecting to source library." }, tracked);
 		Assert.Empty(Directory.GetFileSystemEntries(export));
 	}
