@@ -457,15 +457,11 @@ Public Class SPTreeView
             processStatusUpdater.OnProcessStatusUpdate("Loading sites in '" & virtualServerNode.Url & "'")
             Try
                 ' A portal node carries the portal site id, which PortalSite resolves to its
-                ' virtual server. The lookups return the last server when nothing matches, so the
-                ' id is checked again.
+                ' virtual server; either lookup returns Nothing when no accessible server matches.
                 If virtualServerNode.Type = SPTreeNodeType.PortalSite Then
                     currentServer = PortalSite.GetVirtualServer(virtualServerNode.Guid)
                 Else
                     currentServer = VirtualServer.GetVirtualServer(virtualServerNode.Guid)
-                    If Not currentServer Is Nothing AndAlso Not currentServer.VirtualServerId.Equals(virtualServerNode.Guid) Then
-                        currentServer = Nothing
-                    End If
                 End If
                 If Not currentServer Is Nothing Then
                     totalProcessCount = currentServer.Sites.Count

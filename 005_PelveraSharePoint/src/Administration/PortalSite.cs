@@ -104,11 +104,11 @@ namespace Pelvera.SharePoint.Administration
 							//This statement determines whether the required virtual server is found
 							if(virtualServerGuidSv.Equals(targetGuid))
 							{
-								// With no match the last enumerated server is still returned, as
-								// in the base lookup.
+								// With no match null is returned, as in the base lookup.
 								break;
 							}
 						}
+						virtualServer=null;
 					}
 
 					enumVirtualSever=null;
