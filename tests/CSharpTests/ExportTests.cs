@@ -10,7 +10,7 @@ using Pelvera.Windows.Stubs;
 using Pelvera.XPlica.FileSystem.Exporting;
 using Xunit;
 
-// Part 006's export to the file system (J29-J31) on a copy of the stand-in's sample farm, set up the
+// Part 006's export to the file system on a copy of the stand-in's sample farm, set up the
 // way 007's task settings set up LibraryExportController. Run under MONO_IOMAP=all: the engine
 // joins paths with backslashes.
 [Collection("Process-wide state")]
