@@ -16,8 +16,8 @@ Public Class BeforeFileAddEventArgs
     ''' caller's list are not seen. Passing Nothing throws.
     ''' </summary>
     Public WriteOnly Property ColumnList() As ArrayList
-        Set(ByVal sets As ArrayList)
-            _columnList = CType(sets.Clone, ArrayList)
+        Set(ByVal value As ArrayList)
+            _columnList = CType(value.Clone, ArrayList)
         End Set
     End Property
 

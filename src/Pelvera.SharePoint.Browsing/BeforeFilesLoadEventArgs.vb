@@ -12,8 +12,8 @@ Public Class BeforeFilesLoadEventArgs
     ''' ignored, and Nothing throws.
     ''' </summary>
     Public WriteOnly Property ColumnHeaderList() As ArrayList
-        Set(ByVal sets As ArrayList)
-            _columnHeaderList = CType(sets.Clone, ArrayList)
+        Set(ByVal value As ArrayList)
+            _columnHeaderList = CType(value.Clone, ArrayList)
         End Set
     End Property
 

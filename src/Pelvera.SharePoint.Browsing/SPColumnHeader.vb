@@ -22,8 +22,8 @@ Public Class SPColumnHeader
         Get
             Return _columnType
         End Get
-        Set(ByVal sets As SPFieldType)
-            _columnType = sets
+        Set(ByVal value As SPFieldType)
+            _columnType = value
         End Set
     End Property
 

@@ -37,8 +37,8 @@ Public Class SPListView
         Get
             Return _mainView
         End Get
-        Set(ByVal sets As SPTreeView)
-            _mainView = sets
+        Set(ByVal value As SPTreeView)
+            _mainView = value
         End Set
     End Property
 
@@ -166,11 +166,11 @@ Public Class SPListView
         ' Only the focused item counts, not the selection. File nodes are ignored. Any other
         ' node is scrolled into view and selected in MainView.
         If Me.Items.Count > 0 Then
-            Dim currentContentView As ListViewItem = Me.FocusedItem
-            If Not currentContentView Is Nothing Then
-                If Not currentContentView.Tag Is Nothing Then
-                    If TypeOf currentContentView.Tag Is SPTreeNode Then
-                        Dim node As SPTreeNode = CType(currentContentView.Tag, SPTreeNode)
+            Dim focusedItem As ListViewItem = Me.FocusedItem
+            If Not focusedItem Is Nothing Then
+                If Not focusedItem.Tag Is Nothing Then
+                    If TypeOf focusedItem.Tag Is SPTreeNode Then
+                        Dim node As SPTreeNode = CType(focusedItem.Tag, SPTreeNode)
                         If node.Type <> SPTreeNodeType.File Then
                             node.EnsureVisible()
                             Me.MainView.SelectedNode = node

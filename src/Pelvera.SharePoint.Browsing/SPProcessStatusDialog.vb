@@ -228,19 +228,19 @@ Public Class SPProcessStatusDialog
 
         ' A Static local keeps its value for the life of this dialog instance, so activating the
         ' dialog again never starts a second worker.
-        Static bFirstTime As Boolean = False
-        If Not bFirstTime Then
-            bFirstTime = True
-            Dim invokeFailed As Boolean = False
+        Static alreadyActivated As Boolean = False
+        If Not alreadyActivated Then
+            alreadyActivated = True
+            Dim threadStarted As Boolean = False
             processThread = New Thread(AddressOf Me.StartProcessing)
 
             Try
                 processThread.Start()
-                ' invokeFailed becomes True only after Start returns. If Start throws, the Finally
+                ' threadStarted becomes True only after Start returns. If Start throws, the Finally
                 ' block closes the dialog so it does not stay open with no worker.
-                invokeFailed = True
+                threadStarted = True
             Finally
-                If Not invokeFailed Then
+                If Not threadStarted Then
                     Me.Invoke(New EventHandler(AddressOf Me.CloseMe))
                 End If
             End Try

@@ -246,35 +246,35 @@ Public Class SPTreeView
         End If
     End Sub
 
-    Private Sub LoadAreaContent(ByVal virtualServerNode As SPTreeNode)
+    Private Sub LoadAreaContent(ByVal areaNode As SPTreeNode)
         Dim portalContext As PortalContext
         Dim web As SPWeb = Nothing
         Dim tempArea As Area
         Dim currentWeb As SPWeb = Nothing
-        If (Not virtualServerNode Is Nothing AndAlso virtualServerNode.Type = SPTreeNodeType.Area) Then
-            processStatusUpdater.OnProcessStatusUpdate("Loading '" & virtualServerNode.Url & "'")
+        If (Not areaNode Is Nothing AndAlso areaNode.Type = SPTreeNodeType.Area) Then
+            processStatusUpdater.OnProcessStatusUpdate("Loading '" & areaNode.Url & "'")
             Try
                 ' The portal site and its context are opened from the node's Guid, while the
                 ' area's own web is opened from its Url. Both webs are closed in Finally.
-                web = New SPSite(virtualServerNode.Guid).OpenWeb
-                portalContext = PortalApplication.GetContext(virtualServerNode.Guid)
-                currentWeb = New SPSite(CStr(virtualServerNode.Url)).OpenWeb
+                web = New SPSite(areaNode.Guid).OpenWeb
+                portalContext = PortalApplication.GetContext(areaNode.Guid)
+                currentWeb = New SPSite(CStr(areaNode.Url)).OpenWeb
                 currentWeb.Lists.IncludeRootFolder = True
                 tempArea = AreaManager.GetArea(portalContext, currentWeb.ID)
 
                 ' The total counts sub-areas plus lists, so the area and library progress
                 ' share one 0 to 100 range.
                 totalProcessCount = Convert.ToInt32(tempArea.Areas.Count) + currentWeb.Lists.Count
-                processStatusUpdater.OnProcessStatusUpdate("Loading areas in '" & virtualServerNode.Url & "'")
+                processStatusUpdater.OnProcessStatusUpdate("Loading areas in '" & areaNode.Url & "'")
                 startProcessIndex = 0
-                LoadAllAreas(virtualServerNode, web, tempArea, currentWeb)
-                processStatusUpdater.OnProcessStatusUpdate("Loading libraries in '" & virtualServerNode.Url & "'", -1)
+                LoadAllAreas(areaNode, web, tempArea, currentWeb)
+                processStatusUpdater.OnProcessStatusUpdate("Loading libraries in '" & areaNode.Url & "'", -1)
                 ' Library progress starts after the sub-areas.
                 startProcessIndex = Convert.ToInt32(tempArea.Areas.Count)
                 If EnumerationLevel >= SPTreeNodeType.Library Then
-                    LoadAllLibraries(virtualServerNode, currentWeb)
+                    LoadAllLibraries(areaNode, currentWeb)
                 End If
-                processStatusUpdater.OnProcessStatusUpdate("Loading libraries in '" & virtualServerNode.Url & "'", 100)
+                processStatusUpdater.OnProcessStatusUpdate("Loading libraries in '" & areaNode.Url & "'", 100)
             Catch ex As Exception
                 ErrorLogger.ActiveErrorLogWriter.WriteToLog("SPTreeView", "LoadAreaContent", ex.Message)
             Finally
@@ -331,8 +331,8 @@ Public Class SPTreeView
         If (Not libraryNode Is Nothing AndAlso (libraryNode.Type = SPTreeNodeType.Library Or libraryNode.Type = SPTreeNodeType.Folder)) Then
 
             Dim web As SPWeb = Nothing
-            Dim brotherFolder As SPFolder = Nothing
-            Dim brotherList As SPList = Nothing
+            Dim folder As SPFolder = Nothing
+            Dim list As SPList = Nothing
 
             processStatusUpdater.OnProcessStatusUpdate("Loading '" & libraryNode.Url & "'")
             Try
@@ -342,27 +342,27 @@ Public Class SPTreeView
                     ' library's own folder can be resolved.
                     web.IncludeSupportingFolders = False
                     web.Lists.IncludeRootFolder = True
-                    brotherFolder = web.GetFolder(libraryNode.Url)
-                    If Not brotherFolder Is Nothing AndAlso brotherFolder.Exists Then
-                        totalProcessCount = brotherFolder.SubFolders.Count + brotherFolder.Files.Count
+                    folder = web.GetFolder(libraryNode.Url)
+                    If Not folder Is Nothing AndAlso folder.Exists Then
+                        totalProcessCount = folder.SubFolders.Count + folder.Files.Count
                         startProcessIndex = 0
                         ' The child count is cached on the node for LoadNodeContent to read
                         ' back as the progress total.
                         libraryNode.Tag = totalProcessCount
                         If Not filesOnly And EnumerationLevel >= SPTreeNodeType.Folder Then
                             processStatusUpdater.OnProcessStatusUpdate("Loading folders in '" & libraryNode.Url & "'")
-                            LoadAllFolders(libraryNode, web, brotherFolder)
+                            LoadAllFolders(libraryNode, web, folder)
                         End If
                         ' The list is looked up from the folder's containing library so files
                         ' can be matched to their list for ListChange.
-                        brotherList = web.Lists.GetList(brotherFolder.ContainingDocumentLibrary, True)
-                        startProcessIndex = brotherFolder.SubFolders.Count
+                        list = web.Lists.GetList(folder.ContainingDocumentLibrary, True)
+                        startProcessIndex = folder.SubFolders.Count
                         ' This check guards the division for an empty folder.
                         If totalProcessCount > 0 Then
                             processStatusUpdater.OnProcessStatusUpdate("Loading files in '" & libraryNode.Url & "'", (startProcessIndex / (totalProcessCount) * 100))
                         End If
                         If EnumerationLevel >= SPTreeNodeType.File Then
-                            LoadAllFiles(web, brotherList, brotherFolder)
+                            LoadAllFiles(web, list, folder)
                         End If
                         processStatusUpdater.OnProcessStatusUpdate("Loading files in '" & libraryNode.Url & "'", 100)
                     Else
