@@ -264,13 +264,13 @@ Public Class SPTreeView
 
                 ' The total counts sub-areas plus lists, so the area and library progress
                 ' share one 0 to 100 range.
-                totalProcessCount = Convert.ToInt32(tempArea.Areas.Count) + currentWeb.Lists.Count
+                totalProcessCount = tempArea.Areas.Count + currentWeb.Lists.Count
                 processStatusUpdater.OnProcessStatusUpdate("Loading areas in '" & areaNode.Url & "'")
                 startProcessIndex = 0
                 LoadAllAreas(areaNode, web, tempArea, currentWeb)
                 processStatusUpdater.OnProcessStatusUpdate("Loading libraries in '" & areaNode.Url & "'", -1)
                 ' Library progress starts after the sub-areas.
-                startProcessIndex = Convert.ToInt32(tempArea.Areas.Count)
+                startProcessIndex = tempArea.Areas.Count
                 If EnumerationLevel >= SPTreeNodeType.Library Then
                     LoadAllLibraries(areaNode, currentWeb)
                 End If
