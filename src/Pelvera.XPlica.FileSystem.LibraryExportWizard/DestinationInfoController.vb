@@ -54,8 +54,8 @@ Public Class DestinationInfoController
         End If
     End Sub
 
-    Public Overloads Overrides Sub DoDataExchange(ByVal info As Boolean)
-        If info Then
+    Public Overloads Overrides Sub DoDataExchange(ByVal toDialog As Boolean)
+        If toDialog Then
             destinationDialog.chkCreateParentFolder.Checked = _libSourceList.CreateParentFolder
             destinationDialog.DestinationPath = _libSourceList.DestinationPath
         Else

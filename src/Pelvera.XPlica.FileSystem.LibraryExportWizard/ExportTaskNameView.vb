@@ -307,28 +307,28 @@ Partial Public Class ExportTaskNameView
     ''' Wired to all three radio buttons, so it runs for the option being cleared and the one being
     ''' set.
     ''' </summary>
-    Private Sub chkEnableSchedule_CheckedChanged(ByVal sender As Object, _
+    Private Sub RunOption_CheckedChanged(ByVal sender As Object, _
                                                 ByVal e As System.EventArgs) _
                                                 Handles optCreateSchedule.CheckedChanged, optRunNow.CheckedChanged, optRunLater.CheckedChanged
 
-        Dim chk As Boolean = optCreateSchedule.Checked
+        Dim scheduleEnabled As Boolean = optCreateSchedule.Checked
 
         IsDirty = True
-        lblRunAs.Enabled = chk
-        txtRunAs.Enabled = chk
-        cmdPassword.Enabled = chk
-        lblScheduledTask.Enabled = chk
-        cmbScheduledTask.Enabled = chk
-        lblStartTime.Enabled = chk
-        dtpStartTime.Enabled = chk
-        cmdAdvanced.Enabled = chk
+        lblRunAs.Enabled = scheduleEnabled
+        txtRunAs.Enabled = scheduleEnabled
+        cmdPassword.Enabled = scheduleEnabled
+        lblScheduledTask.Enabled = scheduleEnabled
+        cmbScheduledTask.Enabled = scheduleEnabled
+        lblStartTime.Enabled = scheduleEnabled
+        dtpStartTime.Enabled = scheduleEnabled
+        cmdAdvanced.Enabled = scheduleEnabled
         ' Startup and logon leave currentGroup Nothing; the daily group takes the enabled state so
         ' the assignment has a target.
         If currentGroup Is Nothing Then
             currentGroup = grpScheduleDaily
         End If
-        currentGroup.Enabled = chk
-        lblScheduleDescription.Enabled = chk
+        currentGroup.Enabled = scheduleEnabled
+        lblScheduleDescription.Enabled = scheduleEnabled
     End Sub
 
     Private Sub cmdPassword_Click(ByVal sender As System.Object, _

@@ -108,7 +108,7 @@ Public Interface IAppliable
 End Interface
 
 Public Interface IDataExchange
-    Sub DoDataExchange(ByVal info As Boolean)
+    Sub DoDataExchange(ByVal toDialog As Boolean)
 End Interface
 
 Partial Public Class GridViewControllerBase
@@ -287,7 +287,7 @@ Partial Public Class GridViewControllerBase
         End Set
     End Property
 
-    Public Overridable Sub DoDataExchange(ByVal info As Boolean) Implements IDataExchange.DoDataExchange
+    Public Overridable Sub DoDataExchange(ByVal toDialog As Boolean) Implements IDataExchange.DoDataExchange
 
     End Sub
 

@@ -153,11 +153,11 @@ Public Class MetadataInfoController
     End Sub
 
     ''' <summary>
-    ''' When info is True, the cached entry is pushed into the dialog; when False, the dialog
+    ''' When toDialog is True, the cached entry is pushed into the dialog; when False, the dialog
     ''' values are read back. The dialog must already have been created by OnEdit.
     ''' </summary>
-    Public Overloads Overrides Sub DoDataExchange(ByVal info As Boolean)
-        If info Then
+    Public Overloads Overrides Sub DoDataExchange(ByVal toDialog As Boolean)
+        If toDialog Then
             metadataFileDialog.SourceUrl = _libSourceList.LibraryUrl
             metadataFileDialog.MetadataFileType = _libSourceList.MetadataFileType
             metadataFileDialog.MetadataColumnType = _libSourceList.MetadataColumnType

@@ -120,7 +120,7 @@ Public Class SummaryViewController
                 Dim item As LibrarySourceListItem = CType(expSource, LibrarySourceListItem)
                 ' Same precondition: SourceUrl must start with LibraryUrl's length, or
                 ' Substring throws. Equal URLs are shown as "All files and folders".
-                Dim versionExportFolder As String = item.SourceUrl.Substring(item.LibraryUrl.Length)
+                Dim itemPath As String = item.SourceUrl.Substring(item.LibraryUrl.Length)
                 Select Case item.VersionType
                     Case ExportVersionType.AllVersions
                         exportVersionSetting = "All versions"
@@ -134,10 +134,10 @@ Public Class SummaryViewController
                         exportVersionFolder = item.VersionFolderName
                 End Select
 
-                If versionExportFolder.Length = 0 Then
+                If itemPath.Length = 0 Then
                     Return "All files and folders" & ControlChars.Tab & exportVersionSetting & ControlChars.Tab & exportVersionFolder
                 Else
-                    Return versionExportFolder & ControlChars.Tab & exportVersionSetting & ControlChars.Tab & exportVersionFolder
+                    Return itemPath & ControlChars.Tab & exportVersionSetting & ControlChars.Tab & exportVersionFolder
                 End If
             End If
         End If

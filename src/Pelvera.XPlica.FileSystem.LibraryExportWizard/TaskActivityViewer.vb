@@ -215,7 +215,7 @@ Partial Public Class TaskActivityViewer
         Dim adoCnCSV As Application.Data.AdoConnection = Nothing
         Dim adoRsSources As Application.Data.AdoRecordset = Nothing
         Dim createMetadata As Boolean
-        Dim adoRsActivityLogParent As Application.Data.AdoRecordset = Nothing
+        Dim adoRsLibraries As Application.Data.AdoRecordset = Nothing
         Dim adoRsActivityLogSubtotals As Application.Data.AdoRecordset = Nothing
         Dim adoRsActionNamesParent As Application.Data.AdoRecordset = Nothing
         Dim recordCountParent As Integer
@@ -226,24 +226,24 @@ Partial Public Class TaskActivityViewer
         Dim hasLogs As Boolean
         Dim strQuery As String
         Dim exportStatus As ExportResult
-        Dim metadataRemarks As String
-        Dim result1 As Boolean
+        Dim exportRemarks As String
+        Dim logFilesFound As Boolean
 
         'Check for Paths
         If Not ActivityLogBaseFile Is Nothing AndAlso ActivityLogBaseFile.Length > 0 Then
-            result1 = True
+            logFilesFound = True
             ' Each missing file adds its own message row, so all missing files are reported
             ' before the exit.
             If Not System.IO.File.Exists(ActivityLogBaseFile) Then
                 summaryActivityView.ContentGrid.AddItem("Could not find " & Text.Quotes(ActivityLogBaseFile))
-                result1 = False
+                logFilesFound = False
             End If
             If Not System.IO.File.Exists(ActivityLogPath & "\MetadataActivityLog.csv") Then
                 summaryActivityView.ContentGrid.AddItem("Could not find " & Text.Quotes(ActivityLogPath & "\MetadataActivityLog.csv"))
-                result1 = False
+                logFilesFound = False
             End If
 
-            If Not result1 Then
+            If Not logFilesFound Then
                 ' Spill lets the one-cell message run across the empty columns.
                 summaryActivityView.ContentGrid.MergeCells = VSFlex7U.MergeSettings.flexMergeSpill
                 Exit Sub
@@ -259,7 +259,7 @@ Partial Public Class TaskActivityViewer
             adoCnActivityLog = New Application.Data.AdoConnection(ActivityLogBaseFile)
             adoCnCSV = New Application.Data.AdoConnection("Microsoft.Jet.OLEDB.4.0", "text;HDR=YES;FMT=Delimited", ActivityLogPath) 'Do not change the Oledb provider - see document for more info.
             If adoCnActivityLog.Open() AndAlso adoCnCSV.Open() Then
-                adoRsActivityLogParent = New Application.Data.AdoRecordset(adoCnActivityLog)
+                adoRsLibraries = New Application.Data.AdoRecordset(adoCnActivityLog)
                 adoRsSources = New Application.Data.AdoRecordset(adoCnActivityLog)
                 adoRsActivityLogSubtotals = New Application.Data.AdoRecordset(adoCnActivityLog)
                 ' With the Jet text driver, the folder is the database and each CSV file is a
@@ -280,16 +280,16 @@ Partial Public Class TaskActivityViewer
                 adoRsSources = Nothing
                 ' And evaluates both Open calls even when the first fails. Whichever recordset
                 ' opened is closed in the Finally block.
-                If adoRsActivityLogParent.Open("SELECT * FROM LibrarySourceLists_ToFileSystem") And adoRsActionNamesParent.Open("SELECT * FROM MetadataActivityLog.csv") Then
+                If adoRsLibraries.Open("SELECT * FROM LibrarySourceLists_ToFileSystem") And adoRsActionNamesParent.Open("SELECT * FROM MetadataActivityLog.csv") Then
                     recordCount = 0
                     ' A library table with no rows skips the loop, so this divisor is never
                     ' used when it is zero.
-                    recordCountParent = adoRsActivityLogParent.RecordCount
+                    recordCountParent = adoRsLibraries.RecordCount
                     processStatusUpdater.OnProcessStatusUpdate("Loading summary...")
                     Grid.OnBeginGridLoad(summaryActivityView.ContentGrid)
-                    Do While Not (_cancelLoad) AndAlso Not adoRsActivityLogParent.EOF
-                        libraryIndexSummaryLog = CInt(adoRsActivityLogParent.Fields("Library Index"))
-                        sourceURLSummary = CStr(adoRsActivityLogParent.Fields("Library URL"))
+                    Do While Not (_cancelLoad) AndAlso Not adoRsLibraries.EOF
+                        libraryIndexSummaryLog = CInt(adoRsLibraries.Fields("Library Index"))
+                        sourceURLSummary = CStr(adoRsLibraries.Fields("Library URL"))
                         'Add Errors, advanced logs
                         strQuery = "SELECT [Export Result], Remarks FROM ListItemProcessCountLog WHERE [Library Index] = " & CStr(libraryIndexSummaryLog)
                         hasLogs = False
@@ -304,15 +304,15 @@ Partial Public Class TaskActivityViewer
                                 ' when the summed error count is above zero. A count of 0, or
                                 ' a failed count of -1, keeps the logged remarks.
                                 If exportStatus = ExportResult.Incomplete AndAlso GetErrorCount(adoCnActivityLog, libraryIndexSummaryLog, -1) > 0 Then
-                                    metadataRemarks = "Some errors occurred while export"
+                                    exportRemarks = "Some errors occurred while export"
                                 Else
-                                    metadataRemarks = CStr(adoRsActivityLogSubtotals.Fields("Remarks"))
+                                    exportRemarks = CStr(adoRsActivityLogSubtotals.Fields("Remarks"))
                                 End If
                             End If
                             adoRsActivityLogSubtotals.Close()
                         End If
 
-                        Grid.AddSubtotaledItem(summaryActivityView.ContentGrid, sourceURLSummary & vbTab & adoRsActivityLogParent.Fields("Destination Path") & Chr(9) & metadataRemarks, False, False)
+                        Grid.AddSubtotaledItem(summaryActivityView.ContentGrid, sourceURLSummary & vbTab & adoRsLibraries.Fields("Destination Path") & Chr(9) & exportRemarks, False, False)
                         ' Blue and underline on columns 0 and 1 are what the mouse handlers
                         ' test to treat a cell as a link. Both values must stay in step with
                         ' OnGridMouseMoveEvent and OnGridMouseDownEvent. RGB(0, 0, 255) is
@@ -384,7 +384,7 @@ Partial Public Class TaskActivityViewer
                         End If
                         recordCount = recordCount + 1
                         processStatusUpdater.OnProcessStatusUpdate("Loading summary...", (recordCount / recordCountParent) * 100)
-                        adoRsActivityLogParent.MoveNext()
+                        adoRsLibraries.MoveNext()
                     Loop
                 End If
             End If
@@ -402,11 +402,11 @@ Partial Public Class TaskActivityViewer
                 End If
                 adoRsActivityLogSubtotals = Nothing
             End If
-            If Not adoRsActivityLogParent Is Nothing Then
-                If adoRsActivityLogParent.IsRecordsetStateOpened Then
-                    adoRsActivityLogParent.Close()
+            If Not adoRsLibraries Is Nothing Then
+                If adoRsLibraries.IsRecordsetStateOpened Then
+                    adoRsLibraries.Close()
                 End If
-                adoRsActivityLogParent = Nothing
+                adoRsLibraries = Nothing
             End If
             If Not adoRsActionNamesParent Is Nothing Then
                 If adoRsActionNamesParent.IsRecordsetStateOpened Then
@@ -441,8 +441,8 @@ Partial Public Class TaskActivityViewer
         Dim adoRsSources As Application.Data.AdoRecordset = Nothing
         Dim createMetadata As Boolean
         Dim exportPhysicalFile As Boolean
-        Dim adoRsActivityLogParent As Application.Data.AdoRecordset = Nothing
-        Dim adoRsSourcesParent As Application.Data.AdoRecordset = Nothing
+        Dim adoRsItems As Application.Data.AdoRecordset = Nothing
+        Dim adoRsLibraries As Application.Data.AdoRecordset = Nothing
         Dim adoRsActivityLog As Application.Data.AdoRecordset = Nothing
         Dim adoRsMetadata As Application.Data.AdoRecordset = Nothing
         Dim libraryIndex As Integer
@@ -452,7 +452,7 @@ Partial Public Class TaskActivityViewer
         Dim destinationPath As String
         Dim sourcePath As String
         Dim sourceIndex As Integer
-        Dim destination As String
+        Dim currentSource As String
         Dim source As String
         Dim metadataSource As String
         Dim metadataRemarks As String
@@ -490,8 +490,8 @@ Partial Public Class TaskActivityViewer
             adoCnActivityLog = New Application.Data.AdoConnection(ActivityLogBaseFile)
             adoCnCSV = New Application.Data.AdoConnection("Microsoft.Jet.OLEDB.4.0", "text;HDR=YES;FMT=Delimited", ActivityLogPath)
             If adoCnActivityLog.Open() AndAlso adoCnCSV.Open() Then
-                adoRsSourcesParent = New Application.Data.AdoRecordset(adoCnActivityLog)
-                adoRsActivityLogParent = New Application.Data.AdoRecordset(adoCnActivityLog)
+                adoRsLibraries = New Application.Data.AdoRecordset(adoCnActivityLog)
+                adoRsItems = New Application.Data.AdoRecordset(adoCnActivityLog)
                 adoRsSources = New Application.Data.AdoRecordset(adoCnActivityLog)
                 adoRsActivityLog = New Application.Data.AdoRecordset(adoCnCSV)
                 adoRsMetadata = New Application.Data.AdoRecordset(adoCnCSV)
@@ -524,7 +524,7 @@ Partial Public Class TaskActivityViewer
 
                 End If
 
-                If adoRsSourcesParent.Open("SELECT * FROM LibrarySourceLists_ToFileSystem") And adoRsActivityLogParent.Open("SELECT * FROM LibrarySourceItems_ToFileSystem") And adoRsActivityLog.Open("SELECT * FROM DetailedActivityLog.csv") And adoRsMetadata.Open("SELECT * FROM MetadataActivityLog.csv") Then
+                If adoRsLibraries.Open("SELECT * FROM LibrarySourceLists_ToFileSystem") And adoRsItems.Open("SELECT * FROM LibrarySourceItems_ToFileSystem") And adoRsActivityLog.Open("SELECT * FROM DetailedActivityLog.csv") And adoRsMetadata.Open("SELECT * FROM MetadataActivityLog.csv") Then
                     recordCount = 0
                     ' The progress base is every row in DetailedActivityLog.csv, counted per
                     ' row shown, not per library. The / operator gives a Double: 30 of 120
@@ -535,45 +535,45 @@ Partial Public Class TaskActivityViewer
                     processStatusUpdater.CanCancel = True
                     processStatusUpdater.OnProcessStatusUpdate("Loading...")
                     Grid.OnBeginGridLoad(detailedActivityView.ContentGrid)
-                    Do While Not (_cancelLoad) AndAlso Not adoRsSourcesParent.EOF
-                        libraryIndex = CInt(adoRsSourcesParent.Fields("Library Index"))
-                        libraryURL = CStr(adoRsSourcesParent.Fields("Library URL"))
-                        destinationPath = CStr(adoRsSourcesParent.Fields("Destination Path"))
+                    Do While Not (_cancelLoad) AndAlso Not adoRsLibraries.EOF
+                        libraryIndex = CInt(adoRsLibraries.Fields("Library Index"))
+                        libraryURL = CStr(adoRsLibraries.Fields("Library URL"))
+                        destinationPath = CStr(adoRsLibraries.Fields("Destination Path"))
                         processStatusUpdater.OnProcessStatusUpdate("Loading " & Text.Quotes(libraryURL) & "...", (recordCount / recordCountParent) * 100)
                         Grid.AddSubtotaledItem(detailedActivityView.ContentGrid, libraryURL & vbTab & destinationPath, False, False)
                         Me.detailedActivityView.ContentGrid.Cell(VSFlex7U.CellPropertySettings.flexcpForeColor, detailedActivityView.ContentGrid.Rows - 1, 0, , 1) = RGB(0, 0, 255)
                         Me.detailedActivityView.ContentGrid.Cell(VSFlex7U.CellPropertySettings.flexcpFontUnderline, detailedActivityView.ContentGrid.Rows - 1, 0, , 1) = True
 
-                        adoRsActivityLogParent.Filter = "[Library Index] = " & CStr(libraryIndex)
-                        Do While Not (_cancelLoad) AndAlso Not adoRsActivityLogParent.EOF
-                            sourceIndex = CInt(adoRsActivityLogParent.Fields("Source Index"))
-                            sourcePath = adoRsActivityLogParent.Fields("Source URL").ToString
+                        adoRsItems.Filter = "[Library Index] = " & CStr(libraryIndex)
+                        Do While Not (_cancelLoad) AndAlso Not adoRsItems.EOF
+                            sourceIndex = CInt(adoRsItems.Fields("Source Index"))
+                            sourcePath = adoRsItems.Fields("Source URL").ToString
                             adoRsActivityLog.Filter = "[Library Index] = " & CStr(libraryIndex) & " AND [Source Index] = " & CStr(sourceIndex)
                             adoRsMetadata.Filter = "[Library Index] = " & CStr(libraryIndex) & " AND [Source Index] = " & CStr(sourceIndex)
                             ' Cleared for each source item, so the first row of each item
                             ' always starts a new file group.
-                            destination = Nothing
+                            currentSource = Nothing
                             source = Nothing
 
                             Do While Not (_cancelLoad) AndAlso Not adoRsActivityLog.EOF
                                 source = CStr(IIf(TypeOf (adoRsActivityLog.Fields("Source")) Is DBNull, "", adoRsActivityLog.Fields("Source")))
                                 versionId = CInt(adoRsActivityLog.Fields("Version ID"))
                                 ' Rows are grouped by consecutive equal Source values, and
-                                ' destination holds the Source of the current group. Rows for
+                                ' currentSource holds the Source of the current group. Rows for
                                 ' one file must be adjacent, or the file header row is added
                                 ' again.
-                                If destination Is Nothing OrElse destination <> source Then
-                                    destination = CStr(IIf(TypeOf (adoRsActivityLog.Fields("Source")) Is DBNull, "", adoRsActivityLog.Fields("Source")))
+                                If currentSource Is Nothing OrElse currentSource <> source Then
+                                    currentSource = CStr(IIf(TypeOf (adoRsActivityLog.Fields("Source")) Is DBNull, "", adoRsActivityLog.Fields("Source")))
                                     destinationPath = CStr(IIf(TypeOf (adoRsActivityLog.Fields("Destination")) Is DBNull, "", adoRsActivityLog.Fields("Destination")))
                                     remarks = CStr(IIf(TypeOf (adoRsActivityLog.Fields("Remarks")) Is DBNull, "", adoRsActivityLog.Fields("Remarks")))
                                     ' Version ID 0 gets a single level-2 row with its remarks
                                     ' and no version rows below it.
                                     If versionId = 0 Then
-                                        Grid.AddSubtotaledItem(detailedActivityView.ContentGrid, destination & vbTab & destinationPath & vbTab & vbTab & vbTab & remarks, False, False)
+                                        Grid.AddSubtotaledItem(detailedActivityView.ContentGrid, currentSource & vbTab & destinationPath & vbTab & vbTab & vbTab & remarks, False, False)
                                         detailedActivityView.ContentGrid.RowOutlineLevel(detailedActivityView.ContentGrid.Rows - 1) = 2
                                     Else
                                         'Add Folder information
-                                        Grid.AddSubtotaledItem(detailedActivityView.ContentGrid, destination, False, False)
+                                        Grid.AddSubtotaledItem(detailedActivityView.ContentGrid, currentSource, False, False)
                                         detailedActivityView.ContentGrid.RowOutlineLevel(detailedActivityView.ContentGrid.Rows - 1) = 2
                                         ' Skips metadata rows until the first one for this
                                         ' file and version. This seek runs only when a new
@@ -583,7 +583,7 @@ Partial Public Class TaskActivityViewer
                                         ' shows for the rest of this item.
                                         Do While Not adoRsMetadata.EOF
                                             metadataSource = CStr(IIf(TypeOf (adoRsMetadata.Fields("Source")) Is DBNull, "", adoRsMetadata.Fields("Source")))
-                                            If metadataSource = destination And versionId = adoRsMetadata.Fields("Version ID") Then
+                                            If metadataSource = currentSource And versionId = adoRsMetadata.Fields("Version ID") Then
                                                 Exit Do
                                             Else
                                                 adoRsMetadata.MoveNext()
@@ -609,7 +609,7 @@ Partial Public Class TaskActivityViewer
                                         ' doesn't, or that has an Action Result of 501 or
                                         ' -501, ends the list and is left unread, so the next
                                         ' version starts from that same row.
-                                        If metadataSource = destination And versionId = adoRsMetadata.Fields("Version ID") And Not adoRsMetadata.Fields("Action Result") = -501 And Not adoRsMetadata.Fields("Action Result") = 501 Then
+                                        If metadataSource = currentSource And versionId = adoRsMetadata.Fields("Version ID") And Not adoRsMetadata.Fields("Action Result") = -501 And Not adoRsMetadata.Fields("Action Result") = 501 Then
                                             ' Each metadata row puts the column name under
                                             ' Metadata and its remarks under Remarks.
                                             detailedActivityView.ContentGrid.AddItem("" & vbTab & vbTab & vbTab & adoRsMetadata.Fields("Column Name") & Chr(9) & adoRsMetadata.Fields("Remarks"))
@@ -620,7 +620,7 @@ Partial Public Class TaskActivityViewer
                                     Loop
                                 End If
                                 recordCount = recordCount + 1
-                                processStatusUpdater.OnProcessStatusUpdate("Loading " & Text.Quotes(destination) & "...", (recordCount / recordCountParent) * 100)
+                                processStatusUpdater.OnProcessStatusUpdate("Loading " & Text.Quotes(currentSource) & "...", (recordCount / recordCountParent) * 100)
                                 ' recordCountParent is the row count of the whole detail CSV.
                                 ' Once that many rows have been shown, the cancel flag ends
                                 ' all three loops, so libraries and items after this point are
@@ -630,13 +630,13 @@ Partial Public Class TaskActivityViewer
                                 End If
                                 adoRsActivityLog.MoveNext()
                             Loop
-                            adoRsActivityLogParent.MoveNext()
+                            adoRsItems.MoveNext()
                         Loop
-                        adoRsSourcesParent.MoveNext()
+                        adoRsLibraries.MoveNext()
                     Loop
                     processStatusUpdater.OnProcessStatusUpdate("Displaying log...", 100)
-                    adoRsActivityLogParent.Close()
-                    adoRsSourcesParent.Close()
+                    adoRsItems.Close()
+                    adoRsLibraries.Close()
                 End If
             End If
         Catch exc As Exception
@@ -681,8 +681,8 @@ Partial Public Class TaskActivityViewer
     Private Sub LoadErrorsActivityLog()
         Dim adoCnActivityLog As Application.Data.AdoConnection = Nothing
         Dim adoCnCSV As Application.Data.AdoConnection = Nothing
-        Dim adoRsActivityLogParent As Application.Data.AdoRecordset = Nothing
-        Dim adoRsSourcesParent As Application.Data.AdoRecordset = Nothing
+        Dim adoRsLibraries As Application.Data.AdoRecordset = Nothing
+        Dim adoRsItems As Application.Data.AdoRecordset = Nothing
         Dim adoRsActivityLog As Application.Data.AdoRecordset = Nothing
         Dim recordCount As Integer
         Dim recordCountParent As Integer
@@ -716,27 +716,27 @@ Partial Public Class TaskActivityViewer
             ' And opens the CSV connection even when the first Open fails. The Finally block
             ' closes whichever connection is open.
             If adoCnActivityLog.Open() And adoCnCSV.Open() Then
-                adoRsActivityLogParent = New Application.Data.AdoRecordset(adoCnActivityLog)
-                adoRsSourcesParent = New Application.Data.AdoRecordset(adoCnActivityLog)
+                adoRsLibraries = New Application.Data.AdoRecordset(adoCnActivityLog)
+                adoRsItems = New Application.Data.AdoRecordset(adoCnActivityLog)
                 adoRsActivityLog = New Application.Data.AdoRecordset(adoCnCSV)
-                If adoRsActivityLogParent.Open("SELECT * FROM LibrarySourceLists_ToFileSystem") And adoRsSourcesParent.Open("SELECT * FROM LibrarySourceItems_ToFileSystem") And adoRsActivityLog.Open("SELECT * FROM ActivityErrors.csv") Then
+                If adoRsLibraries.Open("SELECT * FROM LibrarySourceLists_ToFileSystem") And adoRsItems.Open("SELECT * FROM LibrarySourceItems_ToFileSystem") And adoRsActivityLog.Open("SELECT * FROM ActivityErrors.csv") Then
                     recordCount = 0
                     recordCountParent = adoRsActivityLog.RecordCount
                     Grid.OnBeginGridLoad(errorActivityView.ContentGrid)
                     processStatusUpdater.CanCancel = True
                     processStatusUpdater.OnProcessStatusUpdate("Loading...")
-                    Do While Not (_cancelLoad) AndAlso Not adoRsActivityLogParent.EOF
-                        libraryIndex = CInt(adoRsActivityLogParent.Fields("Library Index"))
+                    Do While Not (_cancelLoad) AndAlso Not adoRsLibraries.EOF
+                        libraryIndex = CInt(adoRsLibraries.Fields("Library Index"))
                         ' A library is listed only when its summed Total Errors is above zero.
                         ' GetErrorCount returns -1 on failure, so a failed count hides the
                         ' library rather than stopping the load.
                         If GetErrorCount(adoCnActivityLog, libraryIndex, -1) > 0 Then
-                            Grid.AddSubtotaledItem(Me.errorActivityView.ContentGrid, adoRsActivityLogParent.Fields("Library URL") & Chr(9) & adoRsActivityLogParent.Fields("Destination Path"), False, False)
+                            Grid.AddSubtotaledItem(Me.errorActivityView.ContentGrid, adoRsLibraries.Fields("Library URL") & Chr(9) & adoRsLibraries.Fields("Destination Path"), False, False)
                             errorActivityView.ContentGrid.Cell(VSFlex7U.CellPropertySettings.flexcpForeColor, errorActivityView.ContentGrid.Rows - 1, 0, , 1) = RGB(0, 0, 255)
                             errorActivityView.ContentGrid.Cell(VSFlex7U.CellPropertySettings.flexcpFontUnderline, errorActivityView.ContentGrid.Rows - 1, 0, , 1) = True
-                            adoRsSourcesParent.Filter = "[Library Index] = " & CStr(libraryIndex)
-                            Do While Not (_cancelLoad) AndAlso Not adoRsSourcesParent.EOF
-                                sourceIndex = CInt(adoRsSourcesParent.Fields("Source Index"))
+                            adoRsItems.Filter = "[Library Index] = " & CStr(libraryIndex)
+                            Do While Not (_cancelLoad) AndAlso Not adoRsItems.EOF
+                                sourceIndex = CInt(adoRsItems.Fields("Source Index"))
                                 ' Error rows are shown per source item only when that item's
                                 ' own Total Errors is above zero. CSV rows for items with a
                                 ' zero count are not listed.
@@ -754,10 +754,10 @@ Partial Public Class TaskActivityViewer
                                         adoRsActivityLog.MoveNext()
                                     Loop
                                 End If
-                                adoRsSourcesParent.MoveNext()
+                                adoRsItems.MoveNext()
                             Loop
                         End If
-                        adoRsActivityLogParent.MoveNext()
+                        adoRsLibraries.MoveNext()
                     Loop
                     ' Only the header row is left when no count was above zero, or when the
                     ' load was cancelled before any row was added.
@@ -772,17 +772,17 @@ Partial Public Class TaskActivityViewer
         Catch exc As Exception
             ErrorLogger.ActiveErrorLogWriter.WriteToLog("TaskActivityViewer", "LoadErrorsActivityLog", exc)
         Finally
-            If Not adoRsActivityLogParent Is Nothing Then
-                If adoRsActivityLogParent.IsRecordsetStateOpened Then
-                    adoRsActivityLogParent.Close()
+            If Not adoRsLibraries Is Nothing Then
+                If adoRsLibraries.IsRecordsetStateOpened Then
+                    adoRsLibraries.Close()
                 End If
-                adoRsActivityLogParent = Nothing
+                adoRsLibraries = Nothing
             End If
-            If Not adoRsSourcesParent Is Nothing Then
-                If adoRsSourcesParent.IsRecordsetStateOpened Then
-                    adoRsSourcesParent.Close()
+            If Not adoRsItems Is Nothing Then
+                If adoRsItems.IsRecordsetStateOpened Then
+                    adoRsItems.Close()
                 End If
-                adoRsSourcesParent = Nothing
+                adoRsItems = Nothing
             End If
             If Not adoRsActivityLog Is Nothing Then
                 If adoRsActivityLog.IsRecordsetStateOpened Then
@@ -816,7 +816,7 @@ Partial Public Class TaskActivityViewer
     ''' </summary>
     Private Function GetErrorCount(ByVal adoCnActivityLog As Application.Data.AdoConnection, ByVal libraryIndex As Integer, ByVal sourceIndex As Integer) As Integer
         Dim adoRs As Application.Data.AdoRecordset = Nothing
-        Dim result As String
+        Dim query As String
         GetErrorCount = -1
         Try
             If Not adoCnActivityLog Is Nothing AndAlso adoCnActivityLog.IsConnectionStateOpened AndAlso libraryIndex >= 0 Then
@@ -824,11 +824,11 @@ Partial Public Class TaskActivityViewer
 
                 If sourceIndex >= 0 Then
                     ' If several rows match this item, only the first one is read.
-                    result = "SELECT [Total Errors] FROM ListItemProcessCountLog WHERE [Library Index] = " & CStr(libraryIndex) & " AND [Source Index] = " & CStr(sourceIndex)
+                    query = "SELECT [Total Errors] FROM ListItemProcessCountLog WHERE [Library Index] = " & CStr(libraryIndex) & " AND [Source Index] = " & CStr(sourceIndex)
                 Else
-                    result = "SELECT SUM([Total Errors]) FROM ListItemProcessCountLog WHERE [Library Index] = " & CStr(libraryIndex)
+                    query = "SELECT SUM([Total Errors]) FROM ListItemProcessCountLog WHERE [Library Index] = " & CStr(libraryIndex)
                 End If
-                If (adoRs.Open(result) AndAlso Not adoRs.EOF) Then
+                If (adoRs.Open(query) AndAlso Not adoRs.EOF) Then
                     ' A SUM over no matching rows comes back as one Null row, which is read as
                     ' 0.
                     GetErrorCount = CInt(IIf(TypeOf (adoRs.Fields(0)) Is DBNull, 0, adoRs.Fields(0)))

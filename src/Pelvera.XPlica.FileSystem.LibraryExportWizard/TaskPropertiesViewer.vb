@@ -57,8 +57,8 @@ Public Class TaskPropertiesViewer : Implements ITaskProperties
     Public Sub LoadProperties() Implements ITaskProperties.LoadProperties
         'Task Properties List
         Dim _scheduleInfo As Object
-        Dim _scheduleHandle As Object
-        Dim _scheduleg As Object = Nothing
+        Dim scheduledTask As Object
+        Dim nextRunTime As Object = Nothing
         Dim _JobScheduler As Object
 
         Try
@@ -72,29 +72,29 @@ Public Class TaskPropertiesViewer : Implements ITaskProperties
             ' throws, the rows from an earlier call stay.
             _taskPropertyList.Clear()
 
-            Dim _strDeleteOption As String
+            Dim optionText As String
 
             ' When ExportPhysicalFile is False, the row reads metadata only whatever
             ' CreateMetadataFile holds.
             If _model.CreateMetadataFile And _model.ExportPhysicalFile Then
-                _strDeleteOption = "Export both physical files and metadata"
+                optionText = "Export both physical files and metadata"
             ElseIf _model.ExportPhysicalFile Then
-                _strDeleteOption = "Export physical files only"
+                optionText = "Export physical files only"
             Else
-                _strDeleteOption = "Export metadata only"
+                optionText = "Export metadata only"
             End If
 
-            _taskPropertyList.Add(New PropertyInfo("Export Option", _strDeleteOption))
+            _taskPropertyList.Add(New PropertyInfo("Export Option", optionText))
 
             ' The File Settings row is added only when overwriting is on. Its text depends on
             ' whether physical files are exported.
             If _model.OverwriteExisting Then
                 If _model.ExportPhysicalFile Then
-                    _strDeleteOption = "Overwrite files if it already exists in the destination location"
+                    optionText = "Overwrite files if it already exists in the destination location"
                 Else
-                    _strDeleteOption = "Overwrite metadata file if it already exists in the destination location"
+                    optionText = "Overwrite metadata file if it already exists in the destination location"
                 End If
-                _taskPropertyList.Add(New PropertyInfo("File Settings", _strDeleteOption))
+                _taskPropertyList.Add(New PropertyInfo("File Settings", optionText))
             End If
 
 
@@ -107,16 +107,16 @@ Public Class TaskPropertiesViewer : Implements ITaskProperties
                 ' VB And does not short-circuit, so IsTaskExists runs even when the scheduler
                 ' is Nothing.
                 If Not _JobScheduler Is Nothing And ScheduleTaskSettings.IsTaskExists(_taskName, True) Then
-                    _scheduleHandle = _JobScheduler.EditTask(_taskName)
-                    If Not _scheduleHandle Is Nothing Then
-                        _scheduleInfo = _scheduleHandle.GetSchedules(_scheduleg)
+                    scheduledTask = _JobScheduler.EditTask(_taskName)
+                    If Not scheduledTask Is Nothing Then
+                        _scheduleInfo = scheduledTask.GetSchedules(nextRunTime)
                         ' Only the first entry of the returned schedules is shown.
                         _taskPropertyList.Add(New PropertyInfo("Schedule", _scheduleInfo(0)))
                         _scheduleInfo = Nothing
-                        _taskPropertyList.Add(New PropertyInfo("Next Run Time", ScheduleTaskSettings.GetNextRunTime(_scheduleHandle)))
-                        _taskPropertyList.Add(New PropertyInfo("Last Run Time", ScheduleTaskSettings.GetLastRunTime(_scheduleHandle)))
-                        _taskPropertyList.Add(New PropertyInfo("Last Run Status", ScheduleTaskSettings.GetLastRunStatusDescription(_scheduleHandle)))
-                        _scheduleHandle = Nothing
+                        _taskPropertyList.Add(New PropertyInfo("Next Run Time", ScheduleTaskSettings.GetNextRunTime(scheduledTask)))
+                        _taskPropertyList.Add(New PropertyInfo("Last Run Time", ScheduleTaskSettings.GetLastRunTime(scheduledTask)))
+                        _taskPropertyList.Add(New PropertyInfo("Last Run Status", ScheduleTaskSettings.GetLastRunStatusDescription(scheduledTask)))
+                        scheduledTask = Nothing
                     End If
                     _JobScheduler = Nothing
                 End If
@@ -125,7 +125,7 @@ Public Class TaskPropertiesViewer : Implements ITaskProperties
             Finally
                 ' Clearing the references here also happens on failure, so the COM wrappers
                 ' can be released.
-                _scheduleHandle = Nothing
+                scheduledTask = Nothing
                 _JobScheduler = Nothing
             End Try
 

@@ -42,7 +42,7 @@ Public Class VersionInfoController
             ElseIf TypeOf expSource Is LibrarySourceListItem Then
                 Dim exportVersionSetting As String
                 Dim item As LibrarySourceListItem = CType(expSource, LibrarySourceListItem)
-                Dim versionExportFolder As String = item.SourceUrl.Substring(item.LibraryUrl.Length)
+                Dim itemPath As String = item.SourceUrl.Substring(item.LibraryUrl.Length)
                 Select Case item.VersionType
                     Case ExportVersionType.AllVersions
                         exportVersionSetting = "All versions"
@@ -56,10 +56,10 @@ Public Class VersionInfoController
                         exportVersionFolder = item.VersionFolderName
                 End Select
 
-                If versionExportFolder.Length = 0 Then
+                If itemPath.Length = 0 Then
                     Return "All files and folders" & ControlChars.Tab & exportVersionSetting & ControlChars.Tab & exportVersionFolder
                 Else
-                    Return versionExportFolder & ControlChars.Tab & exportVersionSetting & ControlChars.Tab & exportVersionFolder
+                    Return itemPath & ControlChars.Tab & exportVersionSetting & ControlChars.Tab & exportVersionFolder
                 End If
             End If
         End If
@@ -92,8 +92,8 @@ Public Class VersionInfoController
     ''' True loads the dialog from _libSource, False writes the dialog back into _libSource.
     ''' versionDialog is assigned only in OnEdit, so this is valid only after an edit has begun.
     ''' </summary>
-    Public Overrides Sub DoDataExchange(ByVal info As Boolean)
-        If info = True Then
+    Public Overrides Sub DoDataExchange(ByVal toDialog As Boolean)
+        If toDialog = True Then
 
             ' With neither URL set there is nothing to load. The range is reset to 0 - 0 and
             ' the folder is cleared, while VersionType stays at the dialog's own value.

@@ -454,9 +454,9 @@ Public Class ExportSourceSorter
 
     ' Methods/Functions 
     Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
-        Dim typeX As ExportSource = CType(x, ExportSource)
-        Dim typeY As ExportSource = CType(y, ExportSource)
-        Return String.Compare(typeX.SourceUrl, typeY.SourceUrl, True)
+        Dim sourceX As ExportSource = CType(x, ExportSource)
+        Dim sourceY As ExportSource = CType(y, ExportSource)
+        Return String.Compare(sourceX.SourceUrl, sourceY.SourceUrl, True)
     End Function
 End Class
 
@@ -469,8 +469,8 @@ Public Class ExportSourceListSorter
 
     ' Methods/Functions 
     Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
-        Dim typeX As ExportSource = CType(x, ExportSource)
-        Dim typeY As ExportSource = CType(y, ExportSource)
-        Return String.Compare(typeX.ListUrl, typeY.ListUrl, True)
+        Dim sourceX As ExportSource = CType(x, ExportSource)
+        Dim sourceY As ExportSource = CType(y, ExportSource)
+        Return String.Compare(sourceX.ListUrl, sourceY.ListUrl, True)
     End Function
 End Class

@@ -434,15 +434,15 @@ Namespace Dialogs
             End If
         End Sub
         Private Sub EnableRemoveButton(Optional ByVal IsEntryViewFocused As Boolean = True)
-            Dim IsContentViewFocused As Boolean
+            Dim isEntryViewActive As Boolean
             If Me.ActiveControl Is Nothing OrElse Me.ActiveControl IsNot EntryView Then
-                IsContentViewFocused = False
+                isEntryViewActive = False
             Else
-                IsContentViewFocused = True
+                isEntryViewActive = True
             End If
             ' Both remove buttons need data rows and the grid as the active control. Remove All
             ' mirrors Remove.
-            Me.btnRemoveSource.Enabled = (EntryView.Rows > EntryView.FixedRows) And IsContentViewFocused And IsEntryViewFocused
+            Me.btnRemoveSource.Enabled = (EntryView.Rows > EntryView.FixedRows) And isEntryViewActive And IsEntryViewFocused
             Me.btnRemoveAllSources.Enabled = btnRemoveSource.Enabled
         End Sub
         Private Sub EntryView_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles EntryView.GotFocus
