@@ -79,9 +79,9 @@ Namespace Dialogs
             Me.EntryView.Cols = 2
             Me.EntryView.AddItem("Source URL" & vbTab & "Items to export")
             Me.EntryView.FixedRows = 1
-            Me.EntryView.set_ColAlignment(0, 0)
+            Me.EntryView.ColAlignment(0) = 0
             ' Equal adjacent values in the Source URL column merge into one cell.
-            Me.EntryView.set_MergeCol(0, True)
+            Me.EntryView.MergeCol(0) = True
             Me.EntryView.WordWrap = True
             Me.EntryView.AutoResize = True
             Me.EntryView.AllowUserResizing = 1
@@ -131,11 +131,11 @@ Namespace Dialogs
             If btnRemoveSource.Enabled AndAlso rowIndex >= EntryView.FixedRows Then
                 Dim result As DialogResult = MessageBox.Show("Are you sure you want to remove?", "Select items", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
                 If result = DialogResult.Yes Then
-                    Dim sourcePath As String = CStr(EntryView.get_RowData(rowIndex))
+                    Dim sourcePath As String = CStr(EntryView.RowData(rowIndex))
                     ' On a subtotal row RowData is used as the library URL and every entry of that
                     ' library is removed. On any other row it is used as the source URL of a
                     ' single entry.
-                    If EntryView.get_IsSubtotal(rowIndex) Then
+                    If EntryView.IsSubtotal(rowIndex) Then
                         Dim libraryUrl As String = sourcePath
                         Dim comparer As System.Collections.IComparer = New ExportSourceListSorter
                         ExportSourceEntryList.Sort(comparer)
