@@ -241,7 +241,7 @@ Public Class ExportController
     Private Sub EnumerateDestination()
         Dim DestinationLibs As DestinationLibraryCollection
         Try
-            Dim mblnHasCurrentLibraryErrors As Boolean
+            Dim hadErrorsBefore As Boolean
             DestinationLibs = mobjLibrarySetting.DestinationLibraries
 
             For Each mobjDestinationLibrary In DestinationLibs
@@ -258,7 +258,7 @@ Public Class ExportController
                         ' written below reflects only this library. The earlier value is kept
                         ' aside and merged back afterwards, so BeginExport still sees an error
                         ' from any library.
-                        mblnHasCurrentLibraryErrors = mblnHasErrors
+                        hadErrorsBefore = mblnHasErrors
                         mblnHasErrors = False
 
                         ' The empty placeholder in ExportFile is created through the object
@@ -304,11 +304,11 @@ Public Class ExportController
                         ErrorLogger.ActiveErrorLogWriter.WriteToLog(Me.GetType.ToString(), System.Reflection.MethodInfo.GetCurrentMethod.Name, Err.Erl, Err.Number, strErrDesc)
                         mobjActivityLogWriter.AddNonFileError("An error occurred while connecting to destination library", strErrDesc)
                         mobjActivityLogWriter.SetDestinationRemarks("The following error occurred while connecting to destination library: " & strErrDesc)
-                        mblnHasCurrentLibraryErrors = True
+                        hadErrorsBefore = True
                     End Try
 
                     If mblnHasErrors = False Then
-                        mblnHasErrors = mblnHasCurrentLibraryErrors
+                        mblnHasErrors = hadErrorsBefore
                     End If
                 End If
             Next
@@ -321,7 +321,7 @@ Public Class ExportController
     Private Sub EnumerateDestinationLocations()
         Dim DestLocs As DestinationLocations
         Try
-            Dim blnHasCurrentDestinationErrors As Boolean
+            Dim hadErrorsBefore As Boolean
             DestLocs = mobjDestinationLibrary.Locations()
 
             For Each mobjDestinationLocation In DestLocs
@@ -351,12 +351,12 @@ Public Class ExportController
                     If SPDestinationFolder.Exists = True Then
                         ' Same save, clear and merge as in EnumerateDestination. After it the
                         ' flag is True if it was True before or if this location had errors.
-                        blnHasCurrentDestinationErrors = mblnHasErrors
+                        hadErrorsBefore = mblnHasErrors
                         mblnHasErrors = False
                         EnumerateItems(SPDestinationFolder)
 
                         If mblnHasErrors = False Then
-                            mblnHasErrors = blnHasCurrentDestinationErrors
+                            mblnHasErrors = hadErrorsBefore
                         End If
                     Else
                         ErrorLogger.ActiveErrorLogWriter.WriteToLog(Me.GetType.ToString(), System.Reflection.MethodInfo.GetCurrentMethod.Name, Err.Erl, Err.Number, "Unable to retrieve folder " & mSPListDest.ParentWeb.Url & "/" & strResource)
@@ -407,7 +407,7 @@ Public Class ExportController
             SetCurrentProcess("Uploading ...", mSPListSrc.ParentWeb.Url & "/" & mSPListSrc.RootFolder.Url & objLibraryItem.Source, (mSPListDest.ParentWeb.Url & "/" & SPDestinationFolder.Url & "/" & Mid(objLibraryItem.Source, InStrRev(objLibraryItem.Source, "/") + 1)))
 
             Dim obj
-            obj = GetObject(mSPListSrc, objLibraryItem.Source)
+            obj = GetFileOrFolder(mSPListSrc, objLibraryItem.Source)
 
             If IsNothing(obj) = True Then
                 mobjActivityLogWriter.AddNonFileError("No such folder/file found in the source", "No such folder / file found in source")
@@ -416,7 +416,7 @@ Public Class ExportController
             Else
                 mCurrentStatus.msngCurrentCompleted = 0
 
-                ' GetObject returns only an SPFile, an SPFolder or Nothing, so anything that
+                ' GetFileOrFolder returns only an SPFile, an SPFolder or Nothing, so anything that
                 ' is not a folder is exported as a file. The full type names are compared as
                 ' strings.
                 If obj.GetType.ToString = GetType(SPFolder).ToString Then
@@ -567,7 +567,7 @@ Public Class ExportController
         End Select
     End Function
 
-    Private Sub ExportFolder(ByVal SPFolderSrc As SPFolder, ByVal SPFolderDest As SPFolder, ByVal blnCheckForExistance As Boolean)
+    Private Sub ExportFolder(ByVal SPFolderSrc As SPFolder, ByVal SPFolderDest As SPFolder, ByVal blnCheckForExistence As Boolean)
         Try
             LogInfo.SetItem(SPFolderSrc.Url, SPFolderDest.Url & "/" & SPFolderSrc.Name)
             ' Only the evaluation limit is checked on entry. Cancellation stops the loops over
@@ -585,7 +585,7 @@ Public Class ExportController
 
             SetCurrentProcess("Uploading folder ...", SPFolderSrc.ParentWeb.Url & "/" & SPFolderSrc.Url, SPFolderDest.ParentWeb.Url & "/" & SPFolderDest.Url & "/" & SPFolderSrc.Name)
 
-            If blnCheckForExistance = True Then
+            If blnCheckForExistence = True Then
                 Try
                     SPDestinationFolder = SPFolderDest.ParentWeb.GetFolder(strDestinationFolderURL)
 
@@ -660,7 +660,7 @@ Public Class ExportController
         End Try
     End Sub
 
-    Private Sub ExportFile(ByVal SPFileSrc As SPFile, ByVal SPFolderDest As SPFolder, ByVal blnCheckForExistance As Boolean)
+    Private Sub ExportFile(ByVal SPFileSrc As SPFile, ByVal SPFolderDest As SPFolder, ByVal blnCheckForExistence As Boolean)
         LogInfo.SetItem(SPFileSrc.Url, SPFolderDest.Url & IIf(SPFolderDest.Url.EndsWith("/"), "", "/") & SPFileSrc.Name)
 
 
@@ -684,7 +684,7 @@ Public Class ExportController
 
         ErrorLogger.ActiveErrorLogWriter.WriteToLog("ExportController", "ExportFile", "CUSTOM 2", SPFileSrc.ParentFolder.ParentWeb.Url & "/" & SPFileSrc.Url, SPFolderDest.ParentWeb.Url & "/" & Me.LogInfo.Destination)
 
-        If blnCheckForExistance = True Then
+        If blnCheckForExistence = True Then
             ' False means skip: the file counts as one finished step and nothing is uploaded.
             If PrepareForFileExport(SPFileSrc, SPFolderDest, blnIsOverwritten) = False Then
                 AddCurrentCompleted(1)
@@ -713,7 +713,7 @@ Public Class ExportController
             SetCurrentProcess("Uploading file ...")
 
             Dim createdBy As SPUser
-            Dim modifedBy As SPUser
+            Dim modifiedBy As SPUser
             Dim dtTimeCreated As DateTime
             Dim dtTimeLastModified As DateTime
             Dim strComments As String
@@ -738,11 +738,11 @@ Public Class ExportController
                     End Try
 
                     Try
-                        modifedBy = Nothing
-                        modifedBy = SPFileSrc.ModifiedBy
+                        modifiedBy = Nothing
+                        modifiedBy = SPFileSrc.ModifiedBy
                         modifiedByLoginName = SPFileSrc.ModifiedBy.LoginName
                     Catch ex As Exception
-                        modifedBy = Nothing
+                        modifiedBy = Nothing
                         modifiedByLoginName = ""
                     End Try
 
@@ -770,7 +770,7 @@ Public Class ExportController
 
                     Try
                         createdBy = Nothing
-                        modifedBy = Nothing
+                        modifiedBy = Nothing
 
 
                         ' With synchronisation on, the source login is looked up among the
@@ -789,12 +789,12 @@ Public Class ExportController
 
                         If mobjDestinationLibrary.ColumnSetting.EnableSynchronizeLastModifiedBy = True Then
                             Try
-                                modifedBy = mSPListDest.ParentWeb.AllUsers(modifiedByLoginName)
+                                modifiedBy = mSPListDest.ParentWeb.AllUsers(modifiedByLoginName)
                             Catch ex As Exception
-                                modifedBy = GetUserOnFailure()
+                                modifiedBy = GetUserOnFailure()
                             End Try
                         Else
-                            modifedBy = mSPListDest.ParentWeb.CurrentUser
+                            modifiedBy = mSPListDest.ParentWeb.CurrentUser
                         End If
 
                     Catch ex As Exception
@@ -821,15 +821,15 @@ Public Class ExportController
                         If bCreateZeroByteFileUsingSOM = True Then
                             Dim files As SPFileCollection
                             files = SPFolderDest.Files
-                            files.Add(Me.LogInfo.Destination, New Byte() {}, createdBy, modifedBy, dtTimeCreated, dtTimeCreated)
+                            files.Add(Me.LogInfo.Destination, New Byte() {}, createdBy, modifiedBy, dtTimeCreated, dtTimeCreated)
                             ErrorLogger.ActiveErrorLogWriter.WriteToLog("ExportController", "ExportFile", "CUSTOM 4a", "Zero byte file created")
                         Else
                             Dim byteStream As IO.Stream
                             byteStream = New IO.MemoryStream(New Byte() {})
 
-                            ' A Nothing createdBy or modifedBy makes this call throw, and the
+                            ' A Nothing createdBy or modifiedBy makes this call throw, and the
                             ' catch below logs it.
-                            mobjDocumentUploader.Upload(byteStream, createdBy.LoginName, modifedBy.LoginName, dtTimeCreated.ToLocalTime, dtTimeCreated.ToLocalTime, strComments, strRemarks, strResult)
+                            mobjDocumentUploader.Upload(byteStream, createdBy.LoginName, modifiedBy.LoginName, dtTimeCreated.ToLocalTime, dtTimeCreated.ToLocalTime, strComments, strRemarks, strResult)
                             ErrorLogger.ActiveErrorLogWriter.WriteToLog("ExportController", "ExportFile", "CUSTOM 4b", "Zero byte file created")
                         End If
 
@@ -841,7 +841,7 @@ Public Class ExportController
                     End Try
                 Else
                     createdBy = mSPListDest.ParentWeb.CurrentUser
-                    modifedBy = mSPListDest.ParentWeb.CurrentUser
+                    modifiedBy = mSPListDest.ParentWeb.CurrentUser
 
                     dtTimeCreated = DateTime.UtcNow
                     dtTimeLastModified = DateTime.UtcNow
@@ -897,7 +897,7 @@ Public Class ExportController
                 Me.LogInfo.VersionNumber = SPFileSrc.UIVersion
 
                 ErrorLogger.ActiveErrorLogWriter.WriteToLog("ExportController", "ExportFile", "CUSTOM 6a", "Uploading files")
-                UploadDocument(SPFileSrc.Url, Me.LogInfo.Destination, ByData, strResult, createdBy, modifedBy, dtTimeCreated.ToLocalTime, dtTimeLastModified.ToLocalTime, strComments)
+                UploadDocument(SPFileSrc.Url, Me.LogInfo.Destination, ByData, strResult, createdBy, modifiedBy, dtTimeCreated.ToLocalTime, dtTimeLastModified.ToLocalTime, strComments)
                 ErrorLogger.ActiveErrorLogWriter.WriteToLog("ExportController", "ExportFile", "CUSTOM 6b", "Uploading files")
 
                 AddCurrentCompleted(1)
@@ -973,7 +973,7 @@ Public Class ExportController
 
                 Dim ByData() As Byte
                 Dim createdBy As SPUser
-                Dim modifedBy As SPUser
+                Dim modifiedBy As SPUser
                 Dim dtTimeCreated As DateTime
                 Dim dtTimeLastModified As DateTime
                 Dim strComments As String
@@ -998,11 +998,11 @@ Public Class ExportController
                         End Try
 
                         Try
-                            modifedBy = Nothing
-                            modifedBy = SPFileVersionSrc.CreatedBy
+                            modifiedBy = Nothing
+                            modifiedBy = SPFileVersionSrc.CreatedBy
                             modifiedByLoginName = SPFileVersionSrc.CreatedBy.LoginName
                         Catch ex As Exception
-                            modifedBy = Nothing
+                            modifiedBy = Nothing
                             modifiedByLoginName = ""
                         End Try
 
@@ -1029,7 +1029,7 @@ Public Class ExportController
 
 
                         createdBy = Nothing
-                        modifedBy = Nothing
+                        modifiedBy = Nothing
 
                         ' Unlike ExportFile, a failed user lookup with no fallback user
                         ' rethrows here. That version then fails and is logged, and the
@@ -1048,14 +1048,14 @@ Public Class ExportController
 
                         If mobjDestinationLibrary.ColumnSetting.EnableSynchronizeLastModifiedBy = True Then
                             Try
-                                modifedBy = mSPListDest.ParentWeb.AllUsers(modifiedByLoginName)
+                                modifiedBy = mSPListDest.ParentWeb.AllUsers(modifiedByLoginName)
                             Catch ex As Exception
-                                modifedBy = GetUserOnFailure()
+                                modifiedBy = GetUserOnFailure()
 
-122:                                If modifedBy Is Nothing Then Throw
+122:                                If modifiedBy Is Nothing Then Throw
                             End Try
                         Else
-                            modifedBy = mSPListDest.ParentWeb.CurrentUser
+                            modifiedBy = mSPListDest.ParentWeb.CurrentUser
                         End If
 
 
@@ -1068,7 +1068,7 @@ Public Class ExportController
 
                     Else
                         createdBy = mSPListDest.ParentWeb.CurrentUser
-                        modifedBy = mSPListDest.ParentWeb.CurrentUser
+                        modifiedBy = mSPListDest.ParentWeb.CurrentUser
 
                         dtTimeCreated = DateTime.UtcNow
                         dtTimeLastModified = DateTime.UtcNow
@@ -1076,7 +1076,7 @@ Public Class ExportController
                     End If
 
 
-130:                    UploadDocument(SPFileVersionSrc.Url, strDestURL, ByData, strDefaultResult, createdBy, modifedBy, dtTimeCreated.ToLocalTime, dtTimeLastModified.ToLocalTime, strComments)
+130:                    UploadDocument(SPFileVersionSrc.Url, strDestURL, ByData, strDefaultResult, createdBy, modifiedBy, dtTimeCreated.ToLocalTime, dtTimeLastModified.ToLocalTime, strComments)
                     ' strDefaultResult is ByRef back to ExportFile's strResult, so once a
                     ' version has been sent, later uploads of this file report this text in
                     ' place of "File created successfully". That includes the current content,
@@ -1098,7 +1098,7 @@ Public Class ExportController
     End Sub
 
     Private Sub UploadDocument(ByVal SourceURL As String, ByVal DestinationURL As String, ByVal ByData() As Byte, ByVal strDefaultResult As String, ByVal createdBy As SPUser, ByVal modifiedBy As SPUser, ByVal timeCreated As DateTime, ByVal timeLastModified As DateTime, ByVal comments As String)
-        Dim EnableErrorLogging As Boolean
+        Dim hasMetadataErrors As Boolean
         Dim strRemarks As String
         Dim strUploadRemarks As String
         Dim strResult As String
@@ -1109,7 +1109,7 @@ Public Class ExportController
             ' A metadata error on a column is logged, marks an error and adds " with some
             ' metadata errors" to the result, but the upload still goes ahead.
             If (mobjDestinationLibrary.ColumnSetting.CanExportColumns = True) Then
-                EnableErrorLogging = False
+                hasMetadataErrors = False
                 Dim ColLib As Column
                 Dim Value
 
@@ -1148,7 +1148,7 @@ Public Class ExportController
                         ErrorLogger.ActiveErrorLogWriter.WriteToLog(Me.GetType.ToString(), System.Reflection.MethodInfo.GetCurrentMethod.Name, Err.Erl, Err.Number, strErrorDescription, mobjLibrarySetting.LibraryURL & "/" & SourceURL, mobjDestinationLibrary.DestinationLibraryURL & "/" & DestinationURL, ColLib.InternalName)
                         mobjActivityLogWriter.AddFileMetadataError("An error occurred while retrieving metadata", strErrorDescription)
                         mblnHasErrors = True
-                        EnableErrorLogging = True
+                        hasMetadataErrors = True
                     End Try
                 Next
             End If
@@ -1191,7 +1191,7 @@ Public Class ExportController
                     strRemarksShort = strDefaultResult
                 End If
 
-                If EnableErrorLogging = True Then
+                If hasMetadataErrors = True Then
                     strRemarksShort = strRemarksShort & " with some metadata errors"
                 End If
 
@@ -1353,7 +1353,7 @@ Public Class ExportController
     ''' "/". A file is tried before a folder. Nothing is returned when neither exists or both
     ''' lookups fail.
     ''' </summary>
-    Private Function GetObject(ByVal objSPList As SPList, ByVal Path As String)
+    Private Function GetFileOrFolder(ByVal objSPList As SPList, ByVal Path As String)
         Dim file As SPFile
         Dim folder As SPFolder
 
