@@ -59,9 +59,6 @@ Partial Public Class ExportTaskNameView
         ' Nothing is written unless something on this step changed since the last save.
         If IsDirty Then
 
-            Dim exportTaskNameTemp As String = InternalModel.ExportTaskName
-            Dim runNowTemp As Boolean = InternalModel.RunNow
-
             InternalModel.ExportTaskName = txtExportTaskName.Text.Trim
             InternalModel.RunNow = optRunNow.Checked
 

@@ -160,7 +160,7 @@ Public Class SummaryViewController
 
             ' The late-bound call accepts any source with a DestinationPath member. A source
             ' without one throws at run time.
-            _contentGrid.AddItem(ControlChars.Tab & "Destination Path" & ControlChars.Tab & DirectCast(expSource, Object).DestinationPath)
+            _contentGrid.AddItem(ControlChars.Tab & "Destination Path" & ControlChars.Tab & expSource.DestinationPath)
 
             ' The metadata rows appear only when a metadata file is created. The date row
             ' appears only when physical files are exported. Both, one or neither may be

@@ -151,7 +151,7 @@ Public Class WizardContainer
 
         If ContainerPanel.Controls.Count > 0 Then
             activeView = ContainerPanel.Controls.Item(0)
-            result = IIf(Not activeView Is Nothing AndAlso activeView Is view, True, False)
+            result = Not activeView Is Nothing AndAlso activeView Is view
         End If
         Return result
     End Function
