@@ -353,14 +353,12 @@ Public Class DocumentUploader
 
 
     Private Function ReplaceInvalidCharacters(ByVal value As String) As String
-        Dim strText As String
         Dim escaped As New Text.StringBuilder(value)
         For Each Item As String In Common.InvalidRpcCharacters
-            strText = Item
             ' Each listed character gets a backslash in front of it, applied in list order. If
             ' one entry's escaped form contains another entry, that later pass changes it
             ' again.
-            escaped.Replace(strText, "\" & strText)
+            escaped.Replace(Item, "\" & Item)
         Next
         Return escaped.ToString
     End Function

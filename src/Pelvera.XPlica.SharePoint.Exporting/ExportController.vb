@@ -1173,7 +1173,7 @@ Public Class ExportController
             End If
 
 
-160:            If mobjDocumentUploader.Upload(byteStream, CType(createdBy, SPUser).LoginName, CType(modifiedBy, SPUser).LoginName, timeCreated, timeLastModified, comments, strUploadRemarks, strResult) = True Then
+160:            If mobjDocumentUploader.Upload(byteStream, createdBy.LoginName, modifiedBy.LoginName, timeCreated, timeLastModified, comments, strUploadRemarks, strResult) = True Then
                 Dim strRemarksShort As String
                 Dim strVersion As String
 170:                DecodeRemarks(strResult, strRemarksShort, strVersion)
