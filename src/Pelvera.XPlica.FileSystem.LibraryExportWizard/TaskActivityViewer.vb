@@ -90,12 +90,12 @@ Partial Public Class TaskActivityViewer
                 With summaryActivityView.ContentGrid
                     .GridLines = VSFlex7U.GridStyleSettings.flexGridNone
                     .ExplorerBar = VSFlex7U.ExplorerBarSettings.flexExSortShow
-                    .AllowUserResizing = 1
-                    .AutoSizeMode = 1
+                    .AllowUserResizing = VSFlex7U.AllowUserResizeSettings.flexResizeColumns
+                    .AutoSizeMode = VSFlex7U.AutoSizeSettings.flexAutoSizeRowHeight
                     .WordWrap = True
                     .AllowBigSelection = False
                     .AllowSelection = False
-                    .SelectionMode = 1
+                    .SelectionMode = VSFlex7U.SelModeSettings.flexSelectionByRow
                     .OutlineBar = VSFlex7U.OutlineBarSettings.flexOutlineBarSymbolsLeaf
                     .MergeCells = VSFlex7U.MergeSettings.flexMergeNever
                     .BackColor = System.Drawing.SystemColors.Window
@@ -112,15 +112,15 @@ Partial Public Class TaskActivityViewer
                 detailedActivityView.ContentGrid.FixedRows = 1
                 Grid.SetColAlignmentContentGrid(detailedActivityView.ContentGrid)
                 ' Set after the shared alignment call, so it overrides column 2, File Size.
-                detailedActivityView.ContentGrid.ColAlignment(2) = 6
+                detailedActivityView.ContentGrid.ColAlignment(2) = VSFlex7U.AlignmentSettings.flexAlignRightTop
                 With detailedActivityView.ContentGrid
                     .ExplorerBar = VSFlex7U.ExplorerBarSettings.flexExSortShow
-                    .AllowUserResizing = 1
-                    .AutoSizeMode = 1
+                    .AllowUserResizing = VSFlex7U.AllowUserResizeSettings.flexResizeColumns
+                    .AutoSizeMode = VSFlex7U.AutoSizeSettings.flexAutoSizeRowHeight
                     .WordWrap = True
                     .AllowBigSelection = False
                     .AllowSelection = False
-                    .SelectionMode = 1
+                    .SelectionMode = VSFlex7U.SelModeSettings.flexSelectionByRow
                     .GridLines = VSFlex7U.GridStyleSettings.flexGridFlatVert
                     .MergeCells = VSFlex7U.MergeSettings.flexMergeNever
                     .OutlineBar = VSFlex7U.OutlineBarSettings.flexOutlineBarSymbolsLeaf
@@ -138,15 +138,15 @@ Partial Public Class TaskActivityViewer
                 errorActivityView.ContentGrid.FixedRows = 1
                 Grid.SetColAlignmentContentGrid(errorActivityView.ContentGrid)
                 ' The same override for column 2, which is Version ID here.
-                errorActivityView.ContentGrid.ColAlignment(2) = 6
+                errorActivityView.ContentGrid.ColAlignment(2) = VSFlex7U.AlignmentSettings.flexAlignRightTop
                 With errorActivityView.ContentGrid
                     .ExplorerBar = VSFlex7U.ExplorerBarSettings.flexExSortShow
-                    .AllowUserResizing = 1
-                    .AutoSizeMode = 1
+                    .AllowUserResizing = VSFlex7U.AllowUserResizeSettings.flexResizeColumns
+                    .AutoSizeMode = VSFlex7U.AutoSizeSettings.flexAutoSizeRowHeight
                     .WordWrap = True
                     .AllowBigSelection = False
                     .AllowSelection = False
-                    .SelectionMode = 1
+                    .SelectionMode = VSFlex7U.SelModeSettings.flexSelectionByRow
                     .GridLines = VSFlex7U.GridStyleSettings.flexGridFlatVert
                     .MergeCells = VSFlex7U.MergeSettings.flexMergeNever
                     .OutlineBar = VSFlex7U.OutlineBarSettings.flexOutlineBarSymbolsLeaf
@@ -164,12 +164,12 @@ Partial Public Class TaskActivityViewer
                 Controller.Model = Model
                 'Do not merge cells dynamically for "Task Settings" page view. Merged cells text disappears after load
                 With settingsActivityView.ContentGrid
-                    .AllowUserResizing = 1
-                    .AutoSizeMode = 1
+                    .AllowUserResizing = VSFlex7U.AllowUserResizeSettings.flexResizeColumns
+                    .AutoSizeMode = VSFlex7U.AutoSizeSettings.flexAutoSizeRowHeight
                     .WordWrap = True
                     .AllowBigSelection = False
                     .AllowSelection = False
-                    .SelectionMode = 1
+                    .SelectionMode = VSFlex7U.SelModeSettings.flexSelectionByRow
                     .OutlineBar = VSFlex7U.OutlineBarSettings.flexOutlineBarSymbolsLeaf
                     ' Spill lets long setting text run into the empty cells next to it without
                     ' merging them.

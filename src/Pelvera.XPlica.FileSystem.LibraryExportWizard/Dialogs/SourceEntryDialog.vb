@@ -79,16 +79,16 @@ Namespace Dialogs
             Me.EntryView.Cols = 2
             Me.EntryView.AddItem("Source URL" & vbTab & "Items to export")
             Me.EntryView.FixedRows = 1
-            Me.EntryView.ColAlignment(0) = 0
+            Me.EntryView.ColAlignment(0) = VSFlex7U.AlignmentSettings.flexAlignLeftTop
             ' Equal adjacent values in the Source URL column merge into one cell.
             Me.EntryView.MergeCol(0) = True
             Me.EntryView.WordWrap = True
             Me.EntryView.AutoResize = True
-            Me.EntryView.AllowUserResizing = 1
-            Me.EntryView.AutoSizeMode = 1
-            Me.EntryView.GridLines = 8
-            Me.EntryView.MergeCells = 6
-            Me.EntryView.OutlineBar = 6
+            Me.EntryView.AllowUserResizing = VSFlex7U.AllowUserResizeSettings.flexResizeColumns
+            Me.EntryView.AutoSizeMode = VSFlex7U.AutoSizeSettings.flexAutoSizeRowHeight
+            Me.EntryView.GridLines = VSFlex7U.GridStyleSettings.flexGridFlatVert
+            Me.EntryView.MergeCells = VSFlex7U.MergeSettings.flexMergeSpill
+            Me.EntryView.OutlineBar = VSFlex7U.OutlineBarSettings.flexOutlineBarSymbolsLeaf
             Me.EntryView.BackColor = Color.White
             Me.EntryView.BackColorAlternate = Color.WhiteSmoke
             Grid.ResizeContentGrid(Me.EntryView)
@@ -420,11 +420,11 @@ Namespace Dialogs
 
         Private Sub EnableAddButton(ByVal selectedNode As SPTreeNode, Optional ByVal IsExplorerViewActivated As Boolean = True)
             If selectedNode IsNot Nothing Then
-                ' Type is tested as a bit mask: if any bit of 896 is set, Add is enabled whichever
-                ' view is active.
-                If selectedNode.Type And 896 Then
+                ' Type is tested as a bit mask: if the Library, Folder or File bit is set, Add is
+                ' enabled whichever view is active.
+                If selectedNode.Type And (SPTreeNodeType.Library Or SPTreeNodeType.Folder Or SPTreeNodeType.File) Then
                     Me.btnAddSource.Enabled = True
-                ElseIf Not IsExplorerViewActivated And selectedNode.Type And 112 Then
+                ElseIf Not IsExplorerViewActivated And selectedNode.Type And (SPTreeNodeType.Area Or SPTreeNodeType.Site Or SPTreeNodeType.Web) Then
                     Me.btnAddSource.Enabled = True
                 Else
                     Me.btnAddSource.Enabled = False
