@@ -191,7 +191,7 @@ Public Class DocumentUploader
         strPostData += GetMetadata()
         ' "]]" closes meta_info and then document. The line feed separates the form data from
         ' the file bytes, which follow in the same request body.
-        strPostData += "]]" & Chr(10)
+        strPostData += "]]" & vbLf
 
         ' The logged post data includes every metadata value and the comment.
         Pelvera.Application.Logging.ErrorLogger.ActiveErrorLogWriter.WriteToLog("DocumentUploader", "Upload", "CUSTOM", strPostData)
@@ -276,7 +276,7 @@ Public Class DocumentUploader
         strServerVersion = ""
         strServerVersion += "method=" & System.Web.HttpUtility.UrlEncode(strMethod)
         strServerVersion += "&service_name="
-        strServerVersion += Chr(10)
+        strServerVersion += vbLf
         Dim Buffer() As Byte = System.Text.Encoding.ASCII.GetBytes(strServerVersion)
 
         Dim lData As Int64 = Buffer.Length
