@@ -22,7 +22,7 @@ Partial Public Class CustomMessageBoxdlg
 	Private mintSelectedButtonIndex As Integer
 	Private miconImage As Icon
 	Private mintTotalButtonWidth As Integer
-	Private mclnButonCollection As Collection
+	Private mclnButtonCollection As Collection
 
 	Public Enum CustomMessageBoxIcons
 		Information = 0
@@ -100,7 +100,7 @@ Partial Public Class CustomMessageBoxdlg
 		' Shadows the class constant with the same value, so the width summed here matches the
 		' gaps ArrangeButtons leaves.
 		Const BUTTON_PADDING As Integer = 4
-		Me.mclnButonCollection = New Collection
+		Me.mclnButtonCollection = New Collection
 		For i As Integer = 0 To ButtonTexts.Length - 1
 			Dim btnButton As New Button
 			btnButton.Text = ButtonTexts(i)
@@ -122,7 +122,7 @@ Partial Public Class CustomMessageBoxdlg
 				Me.CancelButton = btnButton
 			End If
 			Me.pnlButtons.Controls.Add(btnButton)
-			Me.mclnButonCollection.Add(btnButton)
+			Me.mclnButtonCollection.Add(btnButton)
 		Next
 	End Sub
 	Private Sub ResizeToFit()
@@ -202,18 +202,18 @@ Partial Public Class CustomMessageBoxdlg
 		If Me.pnlButtons.Width < Me.mintTotalButtonWidth Then
 			'The buttons will be left-aligned and the user will need to scroll to the right
 			'to view or click the other buttons
-			Me.mclnButonCollection.Item(1).Left = 0
+			Me.mclnButtonCollection.Item(1).Left = 0
 		Else
 			' Centers the buttons in the area right of the icon column; e.g. panel 500,
 			' buttons 170: 56 + (500 - 226) / 2 = 193.
-			Me.mclnButonCollection.Item(1).Left = Me.rtMessage.Left + ((Me.pnlButtons.Width - (Me.mintTotalButtonWidth + Me.rtMessage.Left)) / 2)
+			Me.mclnButtonCollection.Item(1).Left = Me.rtMessage.Left + ((Me.pnlButtons.Width - (Me.mintTotalButtonWidth + Me.rtMessage.Left)) / 2)
 		End If
 
 		'arrange all the other buttons
-		For i As Integer = 2 To Me.mclnButonCollection.Count
+		For i As Integer = 2 To Me.mclnButtonCollection.Count
 			' The collection is 1-based; each button follows the previous one with a 4-pixel
 			' gap.
-			Me.mclnButonCollection.Item(i).left = Me.mclnButonCollection.Item(i - 1).Left + Me.mclnButonCollection.Item(i - 1).Width + BUTTON_PADDING
+			Me.mclnButtonCollection.Item(i).left = Me.mclnButtonCollection.Item(i - 1).Left + Me.mclnButtonCollection.Item(i - 1).Width + BUTTON_PADDING
 		Next
 	End Sub
 End Class

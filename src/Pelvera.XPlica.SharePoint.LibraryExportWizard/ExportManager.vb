@@ -48,8 +48,8 @@ Friend Class ExportManager
 				PersistanceProvider.CreateDatabase(mstrDatabasePath)
 				objDatabaseCreator = Nothing
 			End If
-		Catch excT As Exception
-			Throw excT
+		Catch ex As Exception
+			Throw ex
 		End Try
 
 		' Returns False when the database file still does not exist after the creation
@@ -59,8 +59,8 @@ Friend Class ExportManager
 		Try
 			objDatabase = New AdoConnection(mstrDatabasePath)
 			objDatabase.Open()
-		Catch excADO As AdoConnectionException
-			Throw excADO
+		Catch ex As AdoConnectionException
+			Throw ex
 		End Try
 
 		Try
@@ -91,8 +91,8 @@ Friend Class ExportManager
 				objDatabase.Execute("Create table LibraryListItems_ToSharePoint ([Task Name] TEXT(255), [SNo] Number, [Source SNo] Number, [Destination SNo] NUMBER, [DestinationLocation SNo] Number, [Source Path] TEXT(255), Constraint LLToSP_RK Foreign Key ([Task Name], [Source SNo], [Destination SNo], [DestinationLocation SNo]) References LibraryDestinationLocationLists_ToSharePoint([Task Name], [Source SNo], [Destination SNo], [SNo]) On Delete Cascade)")
 			End If
 
-		Catch excADO As Exception
-			Throw excADO
+		Catch ex As Exception
+			Throw ex
 		Finally
 			objDatabase.Close()
 			objDatabase = Nothing
@@ -127,7 +127,7 @@ Friend Class ExportManager
 			CopyTask = objExportSettings.SaveAs(AStrNewTaskName)
 			objExportSettings.Dispose()
 			objExportSettings = Nothing
-		Catch excG As Exception
+		Catch ex As Exception
 			' Any failure while copying is logged and reported as False rather than thrown.
 			ErrorLogger.ActiveErrorLogWriter.WriteToLog(Me.GetType().ToString(), System.Reflection.MethodInfo.GetCurrentMethod().Name, Err.Erl, Err.Number, Err.Description)
 			CopyTask = False
@@ -160,7 +160,7 @@ Friend Class ExportManager
 			Else
 				Return ""
 			End If
-		Catch excC As Exception
+		Catch ex As Exception
 			ErrorLogger.ActiveErrorLogWriter.WriteToLog(Me.GetType().ToString(), System.Reflection.MethodInfo.GetCurrentMethod().Name, Err.Erl, Err.Number, Err.Description)
 			Return ""
 		End Try
@@ -334,7 +334,7 @@ Friend Class ExportManager
 				Next
 			End If
 
-		Catch excL As Exception
+		Catch ex As Exception
 			'do nothing
 		End Try
 
@@ -402,7 +402,7 @@ Friend Class ExportManager
 				Next
 
 			Next
-		Catch excL As Exception
+		Catch ex As Exception
 			'do nothing
 		End Try
 
@@ -515,7 +515,7 @@ Friend Class ExportManager
 			' grid rows.
 			FillData(objExportSetting, mobjGrid, True, mobjProcessStatusUpdater, 1, objExportSetting.Items.Count)
 			objExportSetting.Dispose()
-		Catch excG As Exception
+		Catch ex As Exception
 			' On failure the grid is cut down to one data row, which shows the error text
 			' instead of task data.
 			ErrorLogger.ActiveErrorLogWriter.WriteToLog(Me.GetType().ToString(), System.Reflection.MethodInfo.GetCurrentMethod().Name, Err.Erl, Err.Number, Err.Description)

@@ -35,7 +35,7 @@ Public Class TaskActivityViewer : Inherits TaskActivityViewerBase
 
 #End Region
 
-#Region " Iniatiliation "
+#Region " Initialization "
 
 #Region " Variables "
 

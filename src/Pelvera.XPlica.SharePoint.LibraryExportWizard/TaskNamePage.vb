@@ -144,7 +144,7 @@ Public Class TaskNamePage
     Private Sub cmbScheduledTask_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbScheduledTask.SelectedIndexChanged
         ' Cases follow the item order of cmbScheduledTask: Daily, Weekly, Monthly, Once, At System
         ' startup, At Logon, When idle. Reordering the items breaks this mapping.
-        Dim flg As Boolean = True
+        Dim timeControlsEnabled As Boolean = True
         IsDirty = True
         If Not currentGroup Is Nothing Then currentGroup.Visible = False
         Select Case cmbScheduledTask.SelectedIndex
@@ -158,12 +158,12 @@ Public Class TaskNamePage
         End Select
         Select Case cmbScheduledTask.SelectedIndex
             ' Start time and Advanced apply only to Daily, Weekly, Monthly and Once.
-            Case 0, 1, 2, 3 : flg = True
-            Case 4, 5, 6 : flg = False
+            Case 0, 1, 2, 3 : timeControlsEnabled = True
+            Case 4, 5, 6 : timeControlsEnabled = False
         End Select
-        lblStartTime.Enabled = optCreateSchedule.Checked And flg
-        dtpStartTime.Enabled = optCreateSchedule.Checked And flg
-        cmdAdvanced.Enabled = optCreateSchedule.Checked And flg
+        lblStartTime.Enabled = optCreateSchedule.Checked And timeControlsEnabled
+        dtpStartTime.Enabled = optCreateSchedule.Checked And timeControlsEnabled
+        cmdAdvanced.Enabled = optCreateSchedule.Checked And timeControlsEnabled
         If Not currentGroup Is Nothing Then
             currentGroup.Visible = True
             currentGroup.BringToFront()
@@ -177,23 +177,23 @@ Public Class TaskNamePage
     ''' One handler serves all three task-option radio buttons.
     ''' </summary>
     Private Sub optCreateSchedule_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optCreateSchedule.CheckedChanged, optRunLater.CheckedChanged, optRunNow.CheckedChanged
-        Dim EnabaleSchedule As Boolean = optCreateSchedule.Checked
+        Dim scheduleEnabled As Boolean = optCreateSchedule.Checked
         IsDirty = True
-        lblRunAs.Enabled = EnabaleSchedule
-        txtRunAs.Enabled = EnabaleSchedule
-        cmdPassword.Enabled = EnabaleSchedule
-        lblScheduledTask.Enabled = EnabaleSchedule
-        cmbScheduledTask.Enabled = EnabaleSchedule
-        lblStartTime.Enabled = EnabaleSchedule
-        dtpStartTime.Enabled = EnabaleSchedule
-        cmdAdvanced.Enabled = EnabaleSchedule
+        lblRunAs.Enabled = scheduleEnabled
+        txtRunAs.Enabled = scheduleEnabled
+        cmdPassword.Enabled = scheduleEnabled
+        lblScheduledTask.Enabled = scheduleEnabled
+        cmbScheduledTask.Enabled = scheduleEnabled
+        lblStartTime.Enabled = scheduleEnabled
+        dtpStartTime.Enabled = scheduleEnabled
+        cmdAdvanced.Enabled = scheduleEnabled
         ' Falls back to the daily group so the Enabled assignment never hits Nothing. Visibility
         ' is not changed here.
         If currentGroup Is Nothing Then
             currentGroup = grpScheduleDaily
         End If
-        currentGroup.Enabled = EnabaleSchedule
-        lblScheduleDescription.Enabled = EnabaleSchedule
+        currentGroup.Enabled = scheduleEnabled
+        lblScheduleDescription.Enabled = scheduleEnabled
     End Sub
 
     Private Sub cmdPassword_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPassword.Click
@@ -341,18 +341,18 @@ Public Class TaskNamePage
                     sDesc += Val(nudDay.Value) & " days"
                 End If
             Case "Weekly"
-                Dim swd As String = String.Empty
+                Dim weekDaysText As String = String.Empty
                 ' Days are listed Sun to Sat with ", " between them. With no day checked the
                 ' weekly clause is left out.
-                swd = IIf(chkSun.Checked, chkSun.Text, "")
-                swd += IIf(chkMon.Checked, IIf(swd <> String.Empty, ", ", "") & chkMon.Text, "")
-                swd += IIf(chkTue.Checked, IIf(swd <> String.Empty, ", ", "") & chkTue.Text, "")
-                swd += IIf(chkWed.Checked, IIf(swd <> String.Empty, ", ", "") & chkWed.Text, "")
-                swd += IIf(chkThu.Checked, IIf(swd <> String.Empty, ", ", "") & chkThu.Text, "")
-                swd += IIf(chkFri.Checked, IIf(swd <> String.Empty, ", ", "") & chkFri.Text, "")
-                swd += IIf(chkSat.Checked, IIf(swd <> String.Empty, ", ", "") & chkSat.Text, "")
-                If swd <> "" Then
-                    sDesc += " every " & swd & " of every "
+                weekDaysText = IIf(chkSun.Checked, chkSun.Text, "")
+                weekDaysText += IIf(chkMon.Checked, IIf(weekDaysText <> String.Empty, ", ", "") & chkMon.Text, "")
+                weekDaysText += IIf(chkTue.Checked, IIf(weekDaysText <> String.Empty, ", ", "") & chkTue.Text, "")
+                weekDaysText += IIf(chkWed.Checked, IIf(weekDaysText <> String.Empty, ", ", "") & chkWed.Text, "")
+                weekDaysText += IIf(chkThu.Checked, IIf(weekDaysText <> String.Empty, ", ", "") & chkThu.Text, "")
+                weekDaysText += IIf(chkFri.Checked, IIf(weekDaysText <> String.Empty, ", ", "") & chkFri.Text, "")
+                weekDaysText += IIf(chkSat.Checked, IIf(weekDaysText <> String.Empty, ", ", "") & chkSat.Text, "")
+                If weekDaysText <> "" Then
+                    sDesc += " every " & weekDaysText & " of every "
                     If Val(nudWeek.Value) = 1 Then
                         sDesc += "week"
                     Else
@@ -441,16 +441,16 @@ Public Class TaskNamePage
                 nudDay.Value = ExportSettings.ScheduleSettings.DaysInterval
             Case ScheduleTaskRunType.Weekly '(1)
                 nudWeek.Value = ExportSettings.ScheduleSettings.WeeksInterval
-                Dim rw As String = ExportSettings.ScheduleSettings.SelectedWeekDays
+                Dim selectedWeekDays As String = ExportSettings.ScheduleSettings.SelectedWeekDays
                 ' Match is by substring, so "MON" is found in "SUNDAY | MONDAY". This holds only
                 ' while the stored names contain the three-letter checkbox texts.
-                chkMon.Checked = rw.IndexOf(chkMon.Text.ToUpper) > -1
-                chkTue.Checked = rw.IndexOf(chkTue.Text.ToUpper) > -1
-                chkWed.Checked = rw.IndexOf(chkWed.Text.ToUpper) > -1
-                chkThu.Checked = rw.IndexOf(chkThu.Text.ToUpper) > -1
-                chkFri.Checked = rw.IndexOf(chkFri.Text.ToUpper) > -1
-                chkSat.Checked = rw.IndexOf(chkSat.Text.ToUpper) > -1
-                chkSun.Checked = rw.IndexOf(chkSun.Text.ToUpper) > -1
+                chkMon.Checked = selectedWeekDays.IndexOf(chkMon.Text.ToUpper) > -1
+                chkTue.Checked = selectedWeekDays.IndexOf(chkTue.Text.ToUpper) > -1
+                chkWed.Checked = selectedWeekDays.IndexOf(chkWed.Text.ToUpper) > -1
+                chkThu.Checked = selectedWeekDays.IndexOf(chkThu.Text.ToUpper) > -1
+                chkFri.Checked = selectedWeekDays.IndexOf(chkFri.Text.ToUpper) > -1
+                chkSat.Checked = selectedWeekDays.IndexOf(chkSat.Text.ToUpper) > -1
+                chkSun.Checked = selectedWeekDays.IndexOf(chkSun.Text.ToUpper) > -1
             Case ScheduleTaskRunType.Monthly '(2)
                 ' optDay is already checked by the defaults, so no CheckedChanged fires. The
                 ' explicit call sets the enabled states.

@@ -21,28 +21,28 @@ Public Class TaskPropertiesViewer
 
     Public Sub LoadProperties() Implements ITaskProperties.LoadProperties
 
-        Dim LobjFIleSettings As Exporting.FileSetting = Exporting.ExportSettings.FileSettings("XPlicaGlobalSettings.mdb", mstrTaskName)
+        Dim fileSetting As Exporting.FileSetting = Exporting.ExportSettings.FileSettings("XPlicaGlobalSettings.mdb", mstrTaskName)
 
         ' The list is rebuilt on every call, and TaskPropertyList stays Nothing until the
         ' first call.
         mAListPropertyValues = New ArrayList()
-        mAListPropertyValues.Add(New PropertyInfo("File setting", LobjFIleSettings.ToString))
+        mAListPropertyValues.Add(New PropertyInfo("File setting", fileSetting.ToString))
 
-        LobjFIleSettings = Nothing
+        fileSetting = Nothing
 
-        Dim ObjScheduleHandle, ObjSchedule, ObjScheduledTask As Object
+        Dim scheduler, ObjSchedule, ObjScheduledTask As Object
         Dim ObjNextRunTime As Object
 
         Try
 
             ' The scheduler is late-bound COM. If it can't be created, the error is logged and
             ' the list keeps only the File setting entry.
-            ObjScheduleHandle = CreateObject("VSSSCHEDULEMGR.JobScheduler")
-            ObjScheduleHandle.ScheduleHandle = "VSSSCHEDULEMGRLIB_1286"
-            ' And does not short-circuit, so IsTaskExists runs even when the handle is
+            scheduler = CreateObject("VSSSCHEDULEMGR.JobScheduler")
+            scheduler.ScheduleHandle = "VSSSCHEDULEMGRLIB_1286"
+            ' And does not short-circuit, so IsTaskExists runs even when the scheduler is
             ' Nothing.
-            If Not ObjScheduleHandle Is Nothing And ScheduleTaskSettings.IsTaskExists(mstrTaskName, True) Then
-                ObjScheduledTask = ObjScheduleHandle.EditTask(mstrTaskName)
+            If Not scheduler Is Nothing And ScheduleTaskSettings.IsTaskExists(mstrTaskName, True) Then
+                ObjScheduledTask = scheduler.EditTask(mstrTaskName)
                 If Not ObjScheduledTask Is Nothing Then
                     ' GetSchedules fills ObjNextRunTime by reference and returns an array, and
                     ' only its first entry is shown.
@@ -54,14 +54,14 @@ Public Class TaskPropertiesViewer
                     mAListPropertyValues.Add(New PropertyInfo("Last Run Status", ScheduleTaskSettings.GetLastRunStatusDescription(ObjScheduledTask)))
                     ObjScheduledTask = Nothing
                 End If
-                ObjScheduleHandle = Nothing
+                scheduler = Nothing
             End If
 
         Catch ex As System.Exception
             ErrorLogger.ActiveErrorLogWriter.WriteToLog("TaskDetailsViewer", "LoadProperties", ex.Message)
         Finally
             ObjScheduledTask = Nothing
-            ObjScheduleHandle = Nothing
+            scheduler = Nothing
         End Try
 
     End Sub

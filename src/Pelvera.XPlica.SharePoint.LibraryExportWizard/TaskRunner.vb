@@ -17,7 +17,7 @@ Public Class TaskRunner
 
 #Region "..Declarations.."
 
-    Private WithEvents Ec As Exporting.ExportController
+    Private WithEvents exportController As Exporting.ExportController
     Private m_TaskRunnerStatusUpdateEventSource As TaskRunnerStatusUpdateEventSource = New TaskRunnerStatusUpdateEventSource()
     Private objExportSettings As Exporting.ExportSettings
 
@@ -60,18 +60,18 @@ Public Class TaskRunner
             ' becomes -1, Mid rejects it, and the catch logs the error.
             mStrActivityLogFilePath = Mid(activityLogBaseFile, 1, InStrRev(activityLogBaseFile, "\") - 1)
             mStrActivityLogFileName = Mid(activityLogBaseFile, InStrRev(activityLogBaseFile, "\") + 1)
-30:             Dim Lobj As ExportManager = New ExportManager(mStrActivityLogFilePath, mStrActivityLogFileName)
-40:             Lobj.VerifyDatabase()
-50:             Lobj = Nothing
-60:             Dim Db As AdoConnection = New AdoConnection(mStrActivityLogBaseFile)
-70:             Db.Open()
-80:             Db.Execute("Alter table LibrarySourceLists_ToSharePoint Add Remarks Memo")
-90:             Db.Execute("Alter table LibraryDestinationLists_ToSharePoint Add Remarks Memo, [Total Folders] Number, [Total Files] Number, [Total Versions] Number, [Total Size] Number, [Files Created] Number, [Versions Created] Number, [Files Ignored] Number, [Errors] Number, [Uploaded Size] Number")
-100:            Db.Execute("Create Table tblColumnLog ([Source Index] Integer, [Dest Index] Integer, [Column Name] Text(255), [Data Type] Text(255), Remarks Memo)")
-110:            Db.Execute("Create Table tblStatusLog ([Source Index] Integer, [Dest Index] Integer, [Remarks] Text(255))")
+30:             Dim exportManager As ExportManager = New ExportManager(mStrActivityLogFilePath, mStrActivityLogFileName)
+40:             exportManager.VerifyDatabase()
+50:             exportManager = Nothing
+60:             Dim activityLog As AdoConnection = New AdoConnection(mStrActivityLogBaseFile)
+70:             activityLog.Open()
+80:             activityLog.Execute("Alter table LibrarySourceLists_ToSharePoint Add Remarks Memo")
+90:             activityLog.Execute("Alter table LibraryDestinationLists_ToSharePoint Add Remarks Memo, [Total Folders] Number, [Total Files] Number, [Total Versions] Number, [Total Size] Number, [Files Created] Number, [Versions Created] Number, [Files Ignored] Number, [Errors] Number, [Uploaded Size] Number")
+100:            activityLog.Execute("Create Table tblColumnLog ([Source Index] Integer, [Dest Index] Integer, [Column Name] Text(255), [Data Type] Text(255), Remarks Memo)")
+110:            activityLog.Execute("Create Table tblStatusLog ([Source Index] Integer, [Dest Index] Integer, [Remarks] Text(255))")
 120:            CreateCSVLogFiles()
-130:            Db.Close()
-140:            Db = Nothing
+130:            activityLog.Close()
+140:            activityLog = Nothing
         Catch ex As System.Exception
             ErrorLogger.ActiveErrorLogWriter.WriteToLog(Me.GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, Err.Erl, Err.Number, Err.Description)
         End Try
@@ -79,7 +79,7 @@ Public Class TaskRunner
 
     Public Function RunTask(ByVal taskName As String) As RunTaskResult Implements ITaskRunner.RunTask
         Try
-            ' Cancel stays disabled while the settings load. It is enabled below only once Ec
+            ' Cancel stays disabled while the settings load. It is enabled below only once exportController
             ' exists, so CancelTask has a controller to flag.
             m_TaskRunnerStatusUpdateEventSource.OnTaskRunnerCancel(False)
             m_TaskRunnerStatusUpdateEventSource.OnTaskRunnerStatusUpdate("Loading task settings. Please wait...", "", "", 0, 0)
@@ -92,13 +92,13 @@ Public Class TaskRunner
             System.Environment.CurrentDirectory & "\" & "XPlicaGlobalSettings.mdb", _
             System.Environment.GetCommandLineArgs()(1))
 
-            Ec = New Exporting.ExportController(objExportSettings, mStrActivityLogPath, mStrActivityLogBaseFile)
+            exportController = New Exporting.ExportController(objExportSettings, mStrActivityLogPath, mStrActivityLogBaseFile)
             m_TaskRunnerStatusUpdateEventSource.OnTaskRunnerCancel(True)
-            Dim returnValue As RunTaskResult = Ec.BeginExport()
+            Dim returnValue As RunTaskResult = exportController.BeginExport()
             ' The flag is read before the controller is released. A cancel overrides whatever
             ' BeginExport returned.
-            Dim LblnIsCancelled As Boolean = Ec.IsCancelled
-            Ec = Nothing
+            Dim LblnIsCancelled As Boolean = exportController.IsCancelled
+            exportController = Nothing
             If LblnIsCancelled Then
                 Return RunTaskResult.Cancelled
             Else
@@ -111,8 +111,8 @@ Public Class TaskRunner
 
     Public Function CancelTask() As Boolean Implements ITaskRunner.CancelTask
         ' This does nothing when no export is running, and it always returns False.
-        If Not IsNothing(Ec) Then
-            Ec.IsCancelled = True
+        If Not IsNothing(exportController) Then
+            exportController.IsCancelled = True
             m_TaskRunnerStatusUpdateEventSource.OnTaskRunnerCancel(False)
         End If
         Return False
@@ -143,21 +143,21 @@ Public Class TaskRunner
     Private Sub CreateCSVLogFiles()
         ' Both files are overwritten and hold only a header row. Their columns match except
         ' the last one, Remarks versus Error Description.
-        Dim Out As TextWriter = File.CreateText(mStrActivityLogPath & "\DetailedActivityLog.CSV")
-        Out.WriteLine("""Source Index"", ""Dest Index"", ""Dest Location Index"", ""Item Index"", ""SNo"", ""Version No"", ""Source Path"", ""Destination Path"", ""Size"",  ""Destination Version"", ""Remarks""")
-        Out.Close()
-        Out = File.CreateText(mStrActivityLogPath & "\ActivityErrors.CSV")
-        Out.WriteLine("""Source Index"", ""Dest Index"", ""Dest Location Index"", ""Item Index"", ""SNo"", ""Version No"", ""Source Path"", ""Destination Path"", ""Size"",  ""Destination Version"", ""Error Description""")
-        Out.Close()
+        Dim writer As TextWriter = File.CreateText(mStrActivityLogPath & "\DetailedActivityLog.CSV")
+        writer.WriteLine("""Source Index"", ""Dest Index"", ""Dest Location Index"", ""Item Index"", ""SNo"", ""Version No"", ""Source Path"", ""Destination Path"", ""Size"",  ""Destination Version"", ""Remarks""")
+        writer.Close()
+        writer = File.CreateText(mStrActivityLogPath & "\ActivityErrors.CSV")
+        writer.WriteLine("""Source Index"", ""Dest Index"", ""Dest Location Index"", ""Item Index"", ""SNo"", ""Version No"", ""Source Path"", ""Destination Path"", ""Size"",  ""Destination Version"", ""Error Description""")
+        writer.Close()
     End Sub
 
 #End Region
 
 #Region "..Globals.."
 
-    Private Sub Ec_OnChange(ByVal CS As Exporting.CurrentStatus) Handles Ec.OnChange
+    Private Sub exportController_OnChange(ByVal status As Exporting.CurrentStatus) Handles exportController.OnChange
         ' CInt rounds to the nearest whole number, so 49.6 percent is reported as 50.
-        m_TaskRunnerStatusUpdateEventSource.OnTaskRunnerStatusUpdate(CS.Action, CS.Source, CS.Destination, CInt(CS.Percentage), CInt(CS.OverallPercentage()))
+        m_TaskRunnerStatusUpdateEventSource.OnTaskRunnerStatusUpdate(status.Action, status.Source, status.Destination, CInt(status.Percentage), CInt(status.OverallPercentage()))
         ' Pumps window messages so the form repaints and a Cancel click can reach CancelTask
         ' while BeginExport is still running.
         System.Windows.Forms.Application.DoEvents()

@@ -53,7 +53,7 @@ Public Class frmAddItems
     'Indicates whether to remove the items from its original location
     Private mblnIsRemoveSelection As Boolean
     Private WithEvents mobjSPProcessStatusUpdaterWithCancel As SPProcessStatusUpdater
-    Private WithEvents mobjSPPRocessStatusUpdater As SPProcessStatusUpdater
+    Private WithEvents mobjSPProcessStatusUpdater As SPProcessStatusUpdater
 
     ''' <summary>
     ''' The location row picked for Copy / Move. On a move that empties its library, it is replaced
@@ -107,14 +107,14 @@ Public Class frmAddItems
         Me.Refresh()
 
         mobjSPProcessStatusUpdaterWithCancel = New SPProcessStatusUpdater(True)
-        mobjSPPRocessStatusUpdater = New SPProcessStatusUpdater(False)
+        mobjSPProcessStatusUpdater = New SPProcessStatusUpdater(False)
 
         Cursor.Current = Cursors.WaitCursor
 
         ' LoadItems selects grid row 2, so it runs only when there are saved items to fill the
         ' grid.
         If ExportSettings.Items.Count > 0 Then
-            mobjSPPRocessStatusUpdater.StartProcess(Me, "LoadItems", Nothing)
+            mobjSPProcessStatusUpdater.StartProcess(Me, "LoadItems", Nothing)
         End If
 
         Me.Refresh()
@@ -259,16 +259,16 @@ Public Class frmAddItems
         Me.mobjSPProcessStatusUpdaterWithCancel.CanCancel = False
     End Sub
 
-    Private Sub mobjSPPRocessStatusUpdater_ProcessStart(ByVal sender As Object, ByVal e As ProcessStartEventArgs) Handles mobjSPPRocessStatusUpdater.ProcessStart
+    Private Sub mobjSPProcessStatusUpdater_ProcessStart(ByVal sender As Object, ByVal e As ProcessStartEventArgs) Handles mobjSPProcessStatusUpdater.ProcessStart
         Dim intRowsRequired As Integer
 
         Select Case e.ProcessName
             Case "LoadItems"
-                mobjSPPRocessStatusUpdater.OnProcessStatusUpdate("Loading items added for export...")
+                mobjSPProcessStatusUpdater.OnProcessStatusUpdate("Loading items added for export...")
 
                 intRowsRequired = ExportManager.GetRowsRequired(ExportSettings, 2)
 
-                ExportManager.FillDataForEditing(ExportSettings, Me.GrdDetails, mobjSPPRocessStatusUpdater, 1, intRowsRequired)
+                ExportManager.FillDataForEditing(ExportSettings, Me.GrdDetails, mobjSPProcessStatusUpdater, 1, intRowsRequired)
 
                 'Set one record as selected so that remove fucntionality is available
                 Me.GrdDetails.Row = 2
@@ -276,7 +276,7 @@ Public Class frmAddItems
                 Me.tlbrBtnRemoveAll.Enabled = True
 
                 'Reset the text to empty
-                mobjSPPRocessStatusUpdater.OnProcessStatusUpdate("")
+                mobjSPProcessStatusUpdater.OnProcessStatusUpdate("")
             Case "ChangeDestination"
                 Call ChangeDestination()
         End Select
@@ -957,9 +957,9 @@ Public Class frmAddItems
         ChangeLoc = Nothing
         ' ChangeDestination reads this field, so the new instance must be assigned before
         ' StartProcess. Assigning a WithEvents field also wires ProcessStart to it.
-        mobjSPPRocessStatusUpdater = New SPProcessStatusUpdater(False)
-        mobjSPPRocessStatusUpdater.StartProcess(Me, "ChangeDestination", Nothing)
-        mobjSPPRocessStatusUpdater = Nothing
+        mobjSPProcessStatusUpdater = New SPProcessStatusUpdater(False)
+        mobjSPProcessStatusUpdater.StartProcess(Me, "ChangeDestination", Nothing)
+        mobjSPProcessStatusUpdater = Nothing
     End Sub
 
     Private Sub ChangeDestination()
@@ -1001,7 +1001,7 @@ Public Class frmAddItems
 
                 ' Progress is reported before and after each item. The first value for the first
                 ' item is 0.
-                Me.mobjSPPRocessStatusUpdater.OnProcessStatusUpdate("Adding " & objLibraryItem.Source, intAddedItems / intTotalItemsToAdd * 100)
+                Me.mobjSPProcessStatusUpdater.OnProcessStatusUpdate("Adding " & objLibraryItem.Source, intAddedItems / intTotalItemsToAdd * 100)
 
                 ' An existing file at the item path is treated as a file for IsValidSelection;
                 ' anything else is checked as a folder.
@@ -1028,7 +1028,7 @@ Public Class frmAddItems
 
                 intAddedItems += 1
 
-                Me.mobjSPPRocessStatusUpdater.OnProcessStatusUpdate("Adding " & objLibraryItem.Source, intAddedItems / intTotalItemsToAdd * 100)
+                Me.mobjSPProcessStatusUpdater.OnProcessStatusUpdate("Adding " & objLibraryItem.Source, intAddedItems / intTotalItemsToAdd * 100)
             Next
 
             If blnItemsModified Then
@@ -1041,7 +1041,7 @@ Public Class frmAddItems
             ' the destination library, the library row becomes the row to delete, and the source
             ' library is dropped when it has no destinations left.
             If Me.mblnIsRemoveSelection Then
-                Me.mobjSPPRocessStatusUpdater.OnProcessStatusUpdate("Removing...")
+                Me.mobjSPProcessStatusUpdater.OnProcessStatusUpdate("Removing...")
 
                 objDestinationLibrary.Locations.Remove(Me.mstrOldDestinationLocationURL)
 
@@ -1061,7 +1061,7 @@ Public Class frmAddItems
         Finally
             ' Runs even after a logged error, so the columns are refitted and Copy / Move reflects
             ' the current row.
-            Me.mobjSPPRocessStatusUpdater.OnProcessStatusUpdate("Updating please wait...")
+            Me.mobjSPProcessStatusUpdater.OnProcessStatusUpdate("Updating please wait...")
             GrdDetails.AutoSize(0, GrdDetails.Cols - 1)
             Me.tlbrBtnChange.Enabled = (Me.GrdDetails.IsSubtotal(Me.GrdDetails.Row) = True AndAlso Me.GrdDetails.RowOutlineLevel(Me.GrdDetails.Row) = 1)
         End Try

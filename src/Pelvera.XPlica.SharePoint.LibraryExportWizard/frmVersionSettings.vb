@@ -14,38 +14,38 @@ Public Class frmVersionSettings
     End Property
 
     Private Sub cmdApplyto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdApplyto.Click
-        Dim frmApplyTo1 As New frmApplyTo
-        Dim itmX As ListViewItem
-        Dim varnCount As Integer
+        Dim applyToDialog As New frmApplyTo
+        Dim item As ListViewItem
+        Dim row As Integer
 
-        frmApplyTo1.lvwApplyTo.Items.Clear()
+        applyToDialog.lvwApplyTo.Items.Clear()
 
         ' Grid row 0 is the header, so list item n shows grid row n+1.
-        For varnCount = 1 To parentPage.GrdDetails.Rows - 1
-            itmX = frmApplyTo1.lvwApplyTo.Items.Add("")
-            itmX.SubItems.Add(parentPage.GrdDetails.TextMatrix(varnCount, 0))
-            itmX.SubItems.Add(parentPage.GrdDetails.TextMatrix(varnCount, 1))
+        For row = 1 To parentPage.GrdDetails.Rows - 1
+            item = applyToDialog.lvwApplyTo.Items.Add("")
+            item.SubItems.Add(parentPage.GrdDetails.TextMatrix(row, 0))
+            item.SubItems.Add(parentPage.GrdDetails.TextMatrix(row, 1))
         Next
 
-        itmX = frmApplyTo1.lvwApplyTo.Items.Item(parentPage.GrdDetails.Row - 1)
+        item = applyToDialog.lvwApplyTo.Items.Item(parentPage.GrdDetails.Row - 1)
 
-        itmX.Font = New Font(itmX.Font, FontStyle.Bold)
-        itmX.Checked = True
+        item.Font = New Font(item.Font, FontStyle.Bold)
+        item.Checked = True
 
-        For varnCount = 1 To ApplyToRows.Count()
+        For row = 1 To ApplyToRows.Count()
             ' ApplyToRows holds 1-based grid row numbers, so subtract 1 for the list index.
-            frmApplyTo1.lvwApplyTo.Items.Item(CInt(ApplyToRows.Item(varnCount) - 1)).Checked = True
+            applyToDialog.lvwApplyTo.Items.Item(CInt(ApplyToRows.Item(row) - 1)).Checked = True
         Next
 
-        If frmApplyTo1.ShowDialog() = DialogResult.OK Then
+        If applyToDialog.ShowDialog() = DialogResult.OK Then
             mblnHasDataChanged = True
             ' Rebuilt only on OK, so Cancel keeps the earlier selection.
             ApplyToRows = Nothing
             ApplyToRows = New Microsoft.VisualBasic.Collection
-            For varnCount = 0 To frmApplyTo1.lvwApplyTo.Items.Count - 1
-                If frmApplyTo1.lvwApplyTo.Items.Item(varnCount).Checked = True Then
+            For row = 0 To applyToDialog.lvwApplyTo.Items.Count - 1
+                If applyToDialog.lvwApplyTo.Items.Item(row).Checked = True Then
                     ' Store n+1 to keep grid row numbering, e.g. item 0 becomes row 1.
-                    ApplyToRows.Add(varnCount + 1)
+                    ApplyToRows.Add(row + 1)
                 End If
             Next
         End If
