@@ -97,9 +97,6 @@ Partial Public Class CustomMessageBoxdlg
 		Me.DialogResult = System.Windows.Forms.DialogResult.OK
 	End Sub
 	Private Sub AddButtons(ByVal ButtonTexts() As String, ByVal DefaultButtonIndex As Integer, ByVal CancelButtonIndex As Integer)
-		' Shadows the class constant with the same value, so the width summed here matches the
-		' gaps ArrangeButtons leaves.
-		Const BUTTON_PADDING As Integer = 4
 		Me.mclnButtonCollection = New Collection
 		For i As Integer = 0 To ButtonTexts.Length - 1
 			Dim btnButton As New Button

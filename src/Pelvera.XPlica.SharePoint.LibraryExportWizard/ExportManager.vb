@@ -40,13 +40,10 @@ Friend Class ExportManager
 	Public Function VerifyDatabase() As Boolean
 
 		Dim objDatabase As AdoConnection
-		Dim objDatabaseCreator As PersistanceProvider
 
 		Try
 			If Not File.Exists(mstrDatabasePath) Then
-				objDatabaseCreator = New PersistanceProvider
 				PersistanceProvider.CreateDatabase(mstrDatabasePath)
-				objDatabaseCreator = Nothing
 			End If
 		Catch ex As Exception
 			Throw ex
@@ -435,7 +432,6 @@ Friend Class ExportManager
 		Dim objExportSource As LibrarySetting
 		Dim objDestinationLibrary As DestinationLibrary
 
-		Dim strOption1 As String
 		For Each objExportSource In AObjExportSettings.Items
 
 			For Each objDestinationLibrary In objExportSource.DestinationLibraries
@@ -444,8 +440,7 @@ Friend Class ExportManager
 
 				' Only "Version" and "Column" write column 2, so the grid needs at least 3
 				' columns for them. Any other value leaves that column empty.
-				strOption1 = strOption
-				Select Case strOption1
+				Select Case strOption
 					Case "Version"
 						AObjGrid.TextMatrix(intRowCount, 2) = IIf(objDestinationLibrary.ExportAllVersions, "Export all versions", "Export latest version only")
 					Case "Column"

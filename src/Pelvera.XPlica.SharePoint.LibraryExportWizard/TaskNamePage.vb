@@ -285,8 +285,8 @@ Public Class TaskNamePage
         cmbScheduledTask.SelectedIndex = 0
         ' Default start time is 300 seconds, that is five minutes, from now.
         dtpStartTime.Value = DateAdd(DateInterval.Second, 300, DateTime.Now)
-        nudDay.Value = Val(1)
-        nudWeek.Value = Val(1)
+        nudDay.Value = 1
+        nudWeek.Value = 1
         chkMon.Checked = True
         chkTue.Checked = False
         chkWed.Checked = False
@@ -295,11 +295,11 @@ Public Class TaskNamePage
         chkSat.Checked = False
         chkSun.Checked = False
         optDay.Checked = True
-        nudMonthDay.Value = Val(1)
+        nudMonthDay.Value = 1
         cmbWeekPart.SelectedIndex = 0
         cmbDayOfWeek.SelectedIndex = 0
         dtpOnce.Value = Now
-        nudIdle.Value = Val(10)
+        nudIdle.Value = 10
     End Sub
 
 #Region " Schedule Data Related Functions "
