@@ -72,7 +72,7 @@ Partial Public Class CustomMessageBoxdlg
 		'Set the maximum size of the window
 		Me.Size = New Size(mintMaxWidth, mintMaxHeight)
 		'Set the location of the message textbox - always the same.
-		Me.rtMessage.Left = 56
+		Me.rtMessage.Left = PADDING + ICON_SIZE + PADDING
 		' The Left of 56 is PADDING + ICON_SIZE + PADDING (12 + 32 + 12), which puts the text
 		' just right of the painted icon.
 		Me.rtMessage.Top = PADDING

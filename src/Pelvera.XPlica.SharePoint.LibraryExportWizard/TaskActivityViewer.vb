@@ -191,7 +191,7 @@ Public Class TaskActivityViewer : Inherits TaskActivityViewerBase
 
         ' Painting is suspended while many properties change and is turned back on at the end
         ' of this method.
-        AGrid.Redraw = 0
+        AGrid.Redraw = RedrawSettings.flexRDNone
         AGrid.AutoSizeMouse = False
         AGrid.AllowUserResizing = AllowUserResizeSettings.flexResizeColumns
         AGrid.ExtendLastCol = False
@@ -200,7 +200,7 @@ Public Class TaskActivityViewer : Inherits TaskActivityViewerBase
         AGrid.FixedCols = 0
 
         AGrid.WordWrap = True
-        AGrid.MergeCells = 0
+        AGrid.MergeCells = MergeSettings.flexMergeNever
         AGrid.OutlineBar = OutlineBarSettings.flexOutlineBarSymbolsLeaf
         AGrid.GridLines = GridStyleSettings.flexGridFlat
         AGrid.GridColor = Color.WhiteSmoke
@@ -224,7 +224,7 @@ Public Class TaskActivityViewer : Inherits TaskActivityViewerBase
         ' With WordWrap on, this makes AutoSize grow row heights to fit wrapped text rather
         ' than widen columns.
         AGrid.AutoSizeMode = AutoSizeSettings.flexAutoSizeRowHeight
-        AGrid.Redraw = 1
+        AGrid.Redraw = RedrawSettings.flexRDDirect
     End Sub
 
 #End Region
@@ -285,7 +285,7 @@ Public Class TaskActivityViewer : Inherits TaskActivityViewerBase
                 Exit Sub
             End If
 
-            ContentGrid.Redraw = 0
+            ContentGrid.Redraw = RedrawSettings.flexRDNone
             ' A single-file connection opens the activity database. The CSV logs use the Jet
             ' text-provider form shown in the Details tab.
             adoConn = New Pelvera.Application.Data.AdoConnection(ActivityLogBaseFile)
@@ -413,7 +413,7 @@ Public Class TaskActivityViewer : Inherits TaskActivityViewerBase
             rsColumns = Nothing
             adoConn = Nothing
 
-            ContentGrid.Redraw = 1
+            ContentGrid.Redraw = RedrawSettings.flexRDDirect
             ContentGrid.AutoSizeMode = AutoSizeSettings.flexAutoSizeRowHeight
             ' Row heights are fitted to the wrapped text of every column once all rows exist.
             ContentGrid.AutoSize(0, ContentGrid.Cols - 1)
@@ -432,7 +432,7 @@ Public Class TaskActivityViewer : Inherits TaskActivityViewerBase
             UpdateProgress("Loading summary...", 100)
             ' Turned back on here so that a failure part way through does not leave the grid
             ' unpainted.
-            ContentGrid.Redraw = 1
+            ContentGrid.Redraw = RedrawSettings.flexRDDirect
         End Try
 
     End Sub
@@ -523,7 +523,7 @@ Public Class TaskActivityViewer : Inherits TaskActivityViewerBase
             ' a single message, and the activity database is not opened.
             If recordSet.EOF Then
                 ContentGrid.AddItem("No data available.")
-                ContentGrid.MergeCells = 6
+                ContentGrid.MergeCells = MergeSettings.flexMergeSpill
 
                 recordSet.Close()
                 adoConn.Close()
@@ -554,7 +554,7 @@ Public Class TaskActivityViewer : Inherits TaskActivityViewerBase
             processStatusUpdater.CanCancel = True
 
 
-            ContentGrid.Redraw = 0
+            ContentGrid.Redraw = RedrawSettings.flexRDNone
 
             While Not recordSetBase.EOF And Not mblnIsCancelled
 
@@ -671,7 +671,7 @@ MoveNextRecord:
 
             UpdateProgress("Loading activity log...", 100)
             ' Painting resumes and rows are sized even when the load failed or was cancelled.
-            ContentGrid.Redraw = 1
+            ContentGrid.Redraw = RedrawSettings.flexRDDirect
             ContentGrid.AutoSize(0, ContentGrid.Cols - 1)
         End Try
     End Sub
@@ -736,7 +736,7 @@ MoveNextRecord:
                 Exit Sub
             End If
 
-            ContentGrid.Redraw = 0
+            ContentGrid.Redraw = RedrawSettings.flexRDNone
             adoConn = New Pelvera.Application.Data.AdoConnection("Microsoft.Jet.OLEDB.4.0", "text;HDR=YES;FMT=Delimited", ActivityLogPath)
             adoConn.Open()
             rsErrorLog = New Pelvera.Application.Data.AdoRecordset(adoConn)
@@ -749,7 +749,7 @@ MoveNextRecord:
             ' opened.
             If rsErrorLog.EOF Then
                 ContentGrid.AddItem("No errors reported.")
-                ContentGrid.MergeCells = 6
+                ContentGrid.MergeCells = MergeSettings.flexMergeSpill
                 rsErrorLog.Close()
                 adoConn.Close()
                 rsErrorLog = Nothing
@@ -883,7 +883,7 @@ MoveNextRecord:
             adoConnBase = Nothing
             adoConn = Nothing
             UpdateProgress("Loading error log...", 100)
-            ContentGrid.Redraw = 1
+            ContentGrid.Redraw = RedrawSettings.flexRDDirect
             ContentGrid.AutoSize(0, ContentGrid.Cols - 1)
         End Try
     End Sub
@@ -934,7 +934,7 @@ MoveNextRecord:
                 ' only the message is left.
                 ContentGrid.Rows = 1
                 ContentGrid.AddItem("The operation was cancelled by user.")
-                ContentGrid.MergeCells = 6
+                ContentGrid.MergeCells = MergeSettings.flexMergeSpill
             Else
                 ' The index argument inserts this row directly below the header, which is why
                 ' row 1 is made bold.
@@ -980,12 +980,12 @@ MoveNextRecord:
 
         ' The pointer is reset first so it does not stay changed after the mouse leaves a link
         ' cell.
-        Grid.MousePointer = 0
+        Grid.MousePointer = MousePointerSettings.flexDefault
 
         ' A cell counts as a link only when its text starts with "http" and its fore color is
         ' exactly RGB(0, 0, 255). Both conditions are also checked in OnGridMouseDownEvent.
         If (Grid.TextMatrix(Grid.MouseRow, Grid.MouseCol).StartsWith("http") And Grid.Cell(flexcpForeColor, Grid.MouseRow, Grid.MouseCol) = RGB(0, 0, 255)) Then
-            Grid.MousePointer = 54
+            Grid.MousePointer = MousePointerSettings.flexHand
         End If
     End Sub
 

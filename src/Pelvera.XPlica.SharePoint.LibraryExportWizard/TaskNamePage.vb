@@ -429,7 +429,7 @@ Public Class TaskNamePage
         _userName = ExportSettings.ScheduleSettings.UserName
         ' Monthly (2) and MonthlyDOW (3) both map to combo index 2, so values above 2 shift down
         ' one. Once (4) gives 3 and OnIdle (7) gives 6.
-        If CType(ExportSettings.ScheduleSettings.ScheduleRunType, Integer) > 2 Then
+        If ExportSettings.ScheduleSettings.ScheduleRunType > ScheduleTaskRunType.Monthly Then
             cmbScheduledTask.SelectedIndex = CType(ExportSettings.ScheduleSettings.ScheduleRunType, Integer) - 1
         Else
             cmbScheduledTask.SelectedIndex = CType(ExportSettings.ScheduleSettings.ScheduleRunType, Integer)
