@@ -128,15 +128,15 @@ Partial Public Class ExportTaskCopier
     End Sub
 
     Private Sub LoadScheduleRunAsAccountName()
-        Dim scheduleHandle As Object
+        Dim scheduler As Object
         Dim scheduleJob As Object
 
         Dim accountName As String = Environ("USERDOMAIN") & "\" & Environ("USERNAME")
         Try
-            scheduleHandle = CreateObject("VSSSCHEDULEMGR.JobScheduler")
-            scheduleHandle.ScheduleHandle = "VSSSCHEDULEMGRLIB_1286"
+            scheduler = CreateObject("VSSSCHEDULEMGR.JobScheduler")
+            scheduler.ScheduleHandle = "VSSSCHEDULEMGRLIB_1286"
             If (ScheduleTaskSettings.IsTaskExists(SourceName, True)) Then
-                scheduleJob = scheduleHandle.Job(SourceName)
+                scheduleJob = scheduler.Job(SourceName)
                 Try
                     accountName = scheduleJob.account
                 Catch ex As Exception
@@ -148,7 +148,7 @@ Partial Public Class ExportTaskCopier
         Catch ex As Exception
             ErrorLogger.ActiveErrorLogWriter.WriteToLog("ExportTaskCopier", "LoadScheduleRunAsAccountName", SourceName, ex.Message)
         Finally
-            scheduleHandle = Nothing
+            scheduler = Nothing
             ' Runs in Finally so the run-as box always gets a value, even when the scheduler
             ' object cannot be created.
             txtRunAs.Text = accountName

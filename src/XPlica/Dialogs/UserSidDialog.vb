@@ -87,19 +87,19 @@ Public Class UserSidDialog
 		Dim dwcbSid As UInteger
 		Dim sid() As Byte = Nothing
 		Dim peUse As Pelvera.XPlica.Common.SID_NAME_USE
-		Dim dwSize As IntPtr
+		Dim stringSidPtr As IntPtr
 		Dim bSuccess As Boolean = False
 		Dim strSID As String = String.Empty
 		If ValidateUserName() Then
 			Dim strDomainUserName As String
 			Dim dwcbDnSize As UInteger
 			Dim ErrorCode As Integer
-			Dim sd As New StringBuilder()
-			dwcbDnSize = CType(sd.Capacity, UInteger)
+			Dim domainName As New StringBuilder()
+			dwcbDnSize = CType(domainName.Capacity, UInteger)
 			strDomainUserName = txtUserName.Text.Trim
 			Try
 				'Initially passing a zero length buffer to find the required size
-				Pelvera.XPlica.Common.LookupAccountName(Nothing, strDomainUserName, sid, dwcbSid, sd, dwcbDnSize, peUse)
+				Pelvera.XPlica.Common.LookupAccountName(Nothing, strDomainUserName, sid, dwcbSid, domainName, dwcbDnSize, peUse)
 
 				' Read the error right after the sizing call, before any other call can replace
 				' it.
@@ -110,18 +110,18 @@ Public Class UserSidDialog
 					' ReDim takes the upper bound, so the array holds one byte more than the size
 					' the first call reported.
 					ReDim sid(CType(dwcbSid, Integer))
-					sd.EnsureCapacity(CType(dwcbDnSize, Integer))
+					domainName.EnsureCapacity(CType(dwcbDnSize, Integer))
 
-					If Pelvera.XPlica.Common.LookupAccountName(Nothing, strDomainUserName, sid, dwcbSid, sd, dwcbDnSize, peUse) Then
+					If Pelvera.XPlica.Common.LookupAccountName(Nothing, strDomainUserName, sid, dwcbSid, domainName, dwcbDnSize, peUse) Then
 
 						'Convert sid into string
-						Pelvera.XPlica.Common.ConvertSidToStringSid(sid, dwSize)
+						Pelvera.XPlica.Common.ConvertSidToStringSid(sid, stringSidPtr)
 
 						'Converting pointer variable into string
-						strSID = Marshal.PtrToStringAuto(dwSize)
+						strSID = Marshal.PtrToStringAuto(stringSidPtr)
 
-						'Releasing the pointer handle by calling local free method with the dwSize pointer handle
-						Pelvera.XPlica.Common.LocalFree(dwSize)
+						'Releasing the pointer handle by calling local free method with the stringSidPtr pointer handle
+						Pelvera.XPlica.Common.LocalFree(stringSidPtr)
 						bSuccess = True
 					Else
 						ErrorCode = Marshal.GetLastWin32Error()
@@ -157,7 +157,7 @@ Public Class UserSidDialog
 				MessageBox.Show(exc.Message & vbCrLf & vbCrLf & exc.StackTrace, "Get User SID")
 			Finally
 				sid = Nothing
-				sd = Nothing
+				domainName = Nothing
 			End Try
 		End If
 
