@@ -279,7 +279,7 @@ Public Class TaskHistoryViewer
                 historyItem.TaskHistoryUnreadCount -= 1
                 TaskHistoryItems.Item(TaskName) = historyItem
                 TaskHistoryGrid.Cell(CellPropertySettings.flexcpFontBold, TaskHistoryIndex, 1, TaskHistoryIndex, 4) = False
-                InvalidateTask(TaskHistoryGrid.GetNode(CType(TaskHistoryIndex, Object)), historyItem.TaskHistoryCount, historyItem.TaskHistoryUnreadCount)
+                InvalidateTask(TaskHistoryGrid.GetNode(TaskHistoryIndex), historyItem.TaskHistoryCount, historyItem.TaskHistoryUnreadCount)
             End If
         End If
     End Sub
@@ -750,7 +750,7 @@ Public Class TaskHistoryViewer
                         TaskHistoryItems.Clear()
                     Else
                         'Remove single item
-                        TaskHistoryGrid.GetNode(CType(parentRowIndex, Object)).RemoveNode()
+                        TaskHistoryGrid.GetNode(parentRowIndex).RemoveNode()
 
                         ' The task's runs plus its own node row leave the grid; a task with 4 runs
                         ' lowers the count by 5.
@@ -803,7 +803,7 @@ Public Class TaskHistoryViewer
                             If DeleteTaskHistory(TaskName, StartTime, settingsConnection) Then
                                 ' The node is taken before RemoveItem changes the row indexes, and
                                 ' is then used as the task's node.
-                                gridNode = TaskHistoryGrid.GetNode(CType(TaskHistoryIndex, Object))
+                                gridNode = TaskHistoryGrid.GetNode(TaskHistoryIndex)
                                 historyItem = CType(TaskHistoryItems.Item(TaskName), TaskHistoryItem)
 
                                 TaskHistoryGrid.RemoveItem(TaskHistoryIndex)
