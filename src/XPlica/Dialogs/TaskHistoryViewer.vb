@@ -82,7 +82,7 @@ Public Class TaskHistoryViewer
     Private Sub RetrieveTaskAttributes()
         ' An empty name means no row is selected; callers check TaskName.Length before acting.
         _taskName = String.Empty   'Mandatory
-        _taskType = 0    'Optional
+        _taskType = TaskType.TreeViewPopulateTask    'Optional
 
         If TaskHistoryGrid.Rows > TaskHistoryGrid.FixedRows And TaskHistoryGrid.Row >= TaskHistoryGrid.FixedRows Then
             _isRootNode = TaskHistoryGrid.IsSubtotal(TaskHistoryIndex)
