@@ -187,16 +187,16 @@ Public Class ScheduleTaskSettings
     End Function
 
     ''' <summary>The next run of a job the scheduler gave (EditTask), as text.</summary>
-    Public Shared Function GetNextRunTime(ByVal handle As Object) As String
-        Return CStr(handle.NextRunTime)
+    Public Shared Function GetNextRunTime(ByVal job As Object) As String
+        Return CStr(job.NextRunTime)
     End Function
 
-    Public Shared Function GetLastRunTime(ByVal handle As Object) As String
-        Return CStr(handle.LastRunTime)
+    Public Shared Function GetLastRunTime(ByVal job As Object) As String
+        Return CStr(job.LastRunTime)
     End Function
 
-    Public Shared Function GetLastRunStatusDescription(ByVal handle As Object) As String
-        Return CStr(handle.Status)
+    Public Shared Function GetLastRunStatusDescription(ByVal job As Object) As String
+        Return CStr(job.Status)
     End Function
 
     ''' <summary>Deletes the program's job of a deleted task; other jobs of that name stay.</summary>
