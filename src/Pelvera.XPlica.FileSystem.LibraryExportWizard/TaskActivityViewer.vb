@@ -312,7 +312,7 @@ Partial Public Class TaskActivityViewer
                             adoRsActivityLogSubtotals.Close()
                         End If
 
-                        Grid.AddSubtotaledItem(summaryActivityView.ContentGrid, sourceURLSummary & vbTab & adoRsLibraries.Fields("Destination Path") & Chr(9) & exportRemarks, False, False)
+                        Grid.AddSubtotaledItem(summaryActivityView.ContentGrid, sourceURLSummary & vbTab & adoRsLibraries.Fields("Destination Path") & vbTab & exportRemarks, False, False)
                         ' Blue and underline on columns 0 and 1 are what the mouse handlers
                         ' test to treat a cell as a link. Both values must stay in step with
                         ' OnGridMouseMoveEvent and OnGridMouseDownEvent. RGB(0, 0, 255) is
@@ -598,7 +598,7 @@ Partial Public Class TaskActivityViewer
 
                                     remarks = CStr(IIf(TypeOf (adoRsActivityLog.Fields("Remarks")) Is DBNull, "", adoRsActivityLog.Fields("Remarks")))
                                     ' Version rows sit at level 3 under the file row.
-                                    Grid.AddSubtotaledItem(detailedActivityView.ContentGrid, "Version " & CStr(versionId) & vbTab & destinationPath & vbTab & adoRsActivityLog.Fields("Size (KB)") & Chr(9) & metadataRemarks & Chr(9) & remarks, False, False)
+                                    Grid.AddSubtotaledItem(detailedActivityView.ContentGrid, "Version " & CStr(versionId) & vbTab & destinationPath & vbTab & adoRsActivityLog.Fields("Size (KB)") & vbTab & metadataRemarks & vbTab & remarks, False, False)
                                     detailedActivityView.ContentGrid.RowOutlineLevel(detailedActivityView.ContentGrid.Rows - 1) = 3
 
                                     'Add metadata details for the file
@@ -612,7 +612,7 @@ Partial Public Class TaskActivityViewer
                                         If metadataSource = currentSource And versionId = adoRsMetadata.Fields("Version ID") And Not adoRsMetadata.Fields("Action Result") = -501 And Not adoRsMetadata.Fields("Action Result") = 501 Then
                                             ' Each metadata row puts the column name under
                                             ' Metadata and its remarks under Remarks.
-                                            detailedActivityView.ContentGrid.AddItem("" & vbTab & vbTab & vbTab & adoRsMetadata.Fields("Column Name") & Chr(9) & adoRsMetadata.Fields("Remarks"))
+                                            detailedActivityView.ContentGrid.AddItem("" & vbTab & vbTab & vbTab & adoRsMetadata.Fields("Column Name") & vbTab & adoRsMetadata.Fields("Remarks"))
                                             adoRsMetadata.MoveNext()
                                         Else
                                             Exit Do
@@ -731,7 +731,7 @@ Partial Public Class TaskActivityViewer
                         ' GetErrorCount returns -1 on failure, so a failed count hides the
                         ' library rather than stopping the load.
                         If GetErrorCount(adoCnActivityLog, libraryIndex, -1) > 0 Then
-                            Grid.AddSubtotaledItem(Me.errorActivityView.ContentGrid, adoRsLibraries.Fields("Library URL") & Chr(9) & adoRsLibraries.Fields("Destination Path"), False, False)
+                            Grid.AddSubtotaledItem(Me.errorActivityView.ContentGrid, adoRsLibraries.Fields("Library URL") & vbTab & adoRsLibraries.Fields("Destination Path"), False, False)
                             errorActivityView.ContentGrid.Cell(VSFlex7U.CellPropertySettings.flexcpForeColor, errorActivityView.ContentGrid.Rows - 1, 0, , 1) = RGB(0, 0, 255)
                             errorActivityView.ContentGrid.Cell(VSFlex7U.CellPropertySettings.flexcpFontUnderline, errorActivityView.ContentGrid.Rows - 1, 0, , 1) = True
                             adoRsItems.Filter = "[Library Index] = " & CStr(libraryIndex)
@@ -743,7 +743,7 @@ Partial Public Class TaskActivityViewer
                                 If GetErrorCount(adoCnActivityLog, libraryIndex, sourceIndex) > 0 Then
                                     adoRsActivityLog.Filter = "[Library Index] = " & CStr(libraryIndex) & " AND [Source Index] = " & CStr(sourceIndex)
                                     Do While Not (_cancelLoad) AndAlso Not adoRsActivityLog.EOF
-                                        errorActivityView.ContentGrid.AddItem(adoRsActivityLog.Fields("Source") & Chr(9) & adoRsActivityLog.Fields("Destination") & Chr(9) & adoRsActivityLog.Fields("Version ID") & Chr(9) & adoRsActivityLog.Fields("Remarks"))
+                                        errorActivityView.ContentGrid.AddItem(adoRsActivityLog.Fields("Source") & vbTab & adoRsActivityLog.Fields("Destination") & vbTab & adoRsActivityLog.Fields("Version ID") & vbTab & adoRsActivityLog.Fields("Remarks"))
                                         recordCount = recordCount + 1
                                         processStatusUpdater.OnProcessStatusUpdate("Loading " & Text.Quotes(adoRsActivityLog.Fields("Source")) & "...", (recordCount / recordCountParent) * 100)
                                         ' Same early exit as in the detail log: after the last

@@ -14,11 +14,11 @@ Public Class TaskManager
 
     'Create task for exporting documents of selected Document libraries
     Function CreateTask() As String Implements Pelvera.XPlica.ITaskManager.CreateTask
-        Dim Tasks As New WizardContainer()
-        Dim Result As Integer = Tasks.ShowDialog()
-        ' 1 is DialogResult.OK; any other way of closing the dialog yields an empty task name.
-        If Result = 1 Then
-            Return Tasks.TaskName
+        Dim wizard As New WizardContainer()
+        Dim Result As Integer = wizard.ShowDialog()
+        ' Any way of closing the dialog other than OK yields an empty task name.
+        If Result = DialogResult.OK Then
+            Return wizard.TaskName
         End If
         Return ""
     End Function
@@ -30,12 +30,12 @@ Public Class TaskManager
 
     'Edit task for exporting documents of selected Document libraries
     Function EditTask(ByVal taskName As String) As Boolean Implements Pelvera.XPlica.ITaskManager.EditTask
-        Dim Tasks As New WizardContainer()
-        Tasks.LoadExportTaskDetails(taskName)
-        Dim Result As Integer = Tasks.ShowDialog()
+        Dim wizard As New WizardContainer()
+        wizard.LoadExportTaskDetails(taskName)
+        Dim Result As Integer = wizard.ShowDialog()
         ' The base edit runs only after the dialog returns OK; otherwise False is returned
         ' without calling it.
-        If Result <> 1 Then Return False
+        If Result <> DialogResult.OK Then Return False
         Return Pelvera.XPlica.TaskManagerBase.EditTask(taskName)
     End Function
 

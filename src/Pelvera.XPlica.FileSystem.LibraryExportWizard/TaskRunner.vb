@@ -212,7 +212,7 @@ Partial Public Class TaskRunner
         _nFilesIgnored = 0
         _nFilesOverwritten = 0
         _nTotalErrors = 0
-        _nExportResult = 0
+        _nExportResult = ExportResult.Incomplete
         _strRemarks = ""
     End Sub
 
@@ -289,7 +289,7 @@ Partial Public Class TaskRunner
 
                     ' This is set on every tracked event, so the stored row says the run
                     ' terminated abnormally unless a later write replaces this result.
-                    _nExportResult = 0  'Terminated abnormally
+                    _nExportResult = ExportResult.Incomplete  'Terminated abnormally
                     _strRemarks = "Terminated abnormally"
 
                     TrackListItemProcessCount()
