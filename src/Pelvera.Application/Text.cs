@@ -14,8 +14,8 @@ namespace Pelvera.Application
 		{
 			// Each single quote is doubled so the value stays inside one quoted literal, e.g.
 			// O'Brien becomes 'O''Brien'. A null string yields the empty literal ''.
-			string formatString = (null == value)? "": value.Replace("'", "''"); 
-			return string.Format("'{0}'", formatString);
+			string escaped = (null == value)? "": value.Replace("'", "''"); 
+			return string.Format("'{0}'", escaped);
 
 		}
 		/// <summary>Formats the specified <c>System.Object</c> value with its value quoted.</summary>
@@ -34,8 +34,8 @@ namespace Pelvera.Application
 		{
 			// Each double quote is doubled, e.g. say "hi" becomes "say ""hi""". A null string
 			// yields "".
-			string formatString = (null == value)? "": value.Replace("\"", "\"\""); 
-			return string.Format("\"{0}\"", formatString);
+			string escaped = (null == value)? "": value.Replace("\"", "\"\""); 
+			return string.Format("\"{0}\"", escaped);
 		}
 		/// <summary>Formats the specified <c>System.Object</c> value with its value double quoted.</summary>
 		/// <param name="value">The <c>System.Object</c> value to double quote.</param>    

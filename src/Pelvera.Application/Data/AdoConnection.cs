@@ -28,7 +28,7 @@ namespace Pelvera.Application.Data
         /// <summary>
         /// The open SQLite connection; null while closed.
         /// </summary>
-        internal SqliteConnection m_pCn;
+        internal SqliteConnection connection;
 
         /// <summary>The workbook an open "Excel 8.0" connection writes to; null otherwise.</summary>
         private string workbookPath;
@@ -86,7 +86,7 @@ namespace Pelvera.Application.Data
         {
             get
             {
-                return m_pCn != null;
+                return connection != null;
             }
         }
 
@@ -105,8 +105,8 @@ namespace Pelvera.Application.Data
                 SqliteConnectionStringBuilder builder = new SqliteConnectionStringBuilder();
                 builder.DataSource = isText || isExcel ? ":memory:" : _strDatabaseName;
                 builder.FailIfMissing = true;
-                m_pCn = new SqliteConnection(builder.ToString());
-                m_pCn.Open();
+                connection = new SqliteConnection(builder.ToString());
+                connection.Open();
                 Execute("PRAGMA foreign_keys=ON");
                 if (isText)
                 {
@@ -144,10 +144,10 @@ namespace Pelvera.Application.Data
             {
                 workbookPath = null;
                 workbookChanged = false;
-                if (m_pCn != null)
+                if (connection != null)
                 {
-                    m_pCn.Dispose();
-                    m_pCn = null;
+                    connection.Dispose();
+                    connection = null;
                 }
             }
         }
@@ -195,11 +195,11 @@ namespace Pelvera.Application.Data
         /// <summary>A command on the open connection with the values bound to @p0, @p1...</summary>
         internal SqliteCommand Command(string sql, params object[] values)
         {
-            if (m_pCn == null)
+            if (connection == null)
             {
                 throw new AdoConnectionException("Connection is not open");
             }
-            SqliteCommand command = m_pCn.CreateCommand();
+            SqliteCommand command = connection.CreateCommand();
             command.CommandText = sql;
             for (int i = 0; i < values.Length; i++)
             {
