@@ -25,12 +25,12 @@ namespace Pelvera.SharePoint.Administration
 		{
 			TopologyPortalSite portalSite		= null;
 			IEnumerator		 enumPortalSite	= null;
-			TopologyManager  tabMgr			= new TopologyManager();
+			TopologyManager  topologyManager	= new TopologyManager();
 			// No try block here, so enumeration errors reach the caller.
 			bool			 result			= false;
 
 			//This statement get the enumerator for portal site collection.
-			enumPortalSite = tabMgr.PortalSites.GetEnumerator();
+			enumPortalSite = topologyManager.PortalSites.GetEnumerator();
 
 			//This statement traverses each and every portal site.
 			if (enumPortalSite.MoveNext())
@@ -76,22 +76,22 @@ namespace Pelvera.SharePoint.Administration
 				if(null!=portalSite)
 				{
 										
-					SPGlobalAdmin globelAdmin = new SPGlobalAdmin();
+					SPGlobalAdmin admin = new SPGlobalAdmin();
 				
-					SPVirtualServerCollection virtualServers = globelAdmin.VirtualServers;
+					SPVirtualServerCollection virtualServers = admin.VirtualServers;
 				
 					if(null!=virtualServers)
 					{
 
 				
 						//This statement get the enumerator for virtual server collection.
-						IEnumerator enumVirtualSever = virtualServers.GetEnumerator();
+						IEnumerator enumVirtualServer = virtualServers.GetEnumerator();
 
 						//This statement traverses each and every virtual server.
-						while (enumVirtualSever.MoveNext()) 
+						while (enumVirtualServer.MoveNext()) 
 						{
 							
-						virtualServer = enumVirtualSever.Current as SPVirtualServer;
+						virtualServer = enumVirtualServer.Current as SPVirtualServer;
 						//This statement determines whethe the virtual server is accessible.
 						if(	virtualServer.State!=SPVirtualServerState.NeedExtend && 
 							virtualServer.State!=SPVirtualServerState.NeedUpgrade &&
@@ -111,16 +111,16 @@ namespace Pelvera.SharePoint.Administration
 						virtualServer=null;
 					}
 
-					enumVirtualSever=null;
+					enumVirtualServer=null;
 
 					//It is very important to call close and dispose methods of the SPGlobalAdmin object.
 					virtualServers = null;
 					}
 				
 					// Skipped when an exception occurs earlier, leaving the admin object open.
-					globelAdmin.Close();
-					globelAdmin.Dispose();
-					globelAdmin=null;
+					admin.Close();
+					admin.Dispose();
+					admin=null;
 
 				}
 				else

@@ -190,7 +190,7 @@ namespace Pelvera.SharePoint.Administration
 		{
 			SPWeb web=null;
 			SPSite site=null;
-			bool virutualServerExist=false;
+			bool virtualServerExists=false;
 
 			try
 			{
@@ -206,19 +206,19 @@ namespace Pelvera.SharePoint.Administration
 					web.Dispose();
 					web=null;
 
-					virutualServerExist=true;
+					virtualServerExists=true;
 				}
 				else
 				{
 					// A thrown exception, such as a null argument or an unreachable URL, also
 					// yields false.
-					virutualServerExist=false;
+					virtualServerExists=false;
 				}
 
 			}
 			catch(Exception )
 			{
-				virutualServerExist=false;
+				virtualServerExists=false;
 			}
 			finally
 			{
@@ -227,7 +227,7 @@ namespace Pelvera.SharePoint.Administration
 					site.Dispose();
 				}
 			}
-			return virutualServerExist;
+			return virtualServerExists;
 		}
 
 		/// <summary>
@@ -243,19 +243,19 @@ namespace Pelvera.SharePoint.Administration
 			{
 				// A private admin instance is used, so this works without Initializer but creates
 				// and closes one per call.
-				SPGlobalAdmin globelAdmin = new SPGlobalAdmin();
+				SPGlobalAdmin admin = new SPGlobalAdmin();
 
 				//This statement gets the Virtual server collection.
-				SPVirtualServerCollection virtualServers = globelAdmin.VirtualServers;
+				SPVirtualServerCollection virtualServers = admin.VirtualServers;
 				
 				//This statement get the enumerator for virtual server collection.
-				IEnumerator enumVirtualSever = virtualServers.GetEnumerator();
+				IEnumerator enumVirtualServer = virtualServers.GetEnumerator();
 
 				//This statement traverses each and every virtual server.
-				while (enumVirtualSever.MoveNext()) 
+				while (enumVirtualServer.MoveNext()) 
 				{
 					//This statement traverses each virtual server.
-					virtualServer = enumVirtualSever.Current as SPVirtualServer;
+					virtualServer = enumVirtualServer.Current as SPVirtualServer;
 
 					//This statement determines whethe the virtual server is accessible.
 					if(	virtualServer.State!=SPVirtualServerState.NeedExtend && 
@@ -274,13 +274,13 @@ namespace Pelvera.SharePoint.Administration
 					virtualServer=null;
 				}
 
-				enumVirtualSever=null;
+				enumVirtualServer=null;
 
 				//It is very important to call close and dispose methods of the SPGlobalAdmin object.
 				virtualServers = null;
-				globelAdmin.Close();
-				globelAdmin.Dispose();
-				globelAdmin=null;
+				admin.Close();
+				admin.Dispose();
+				admin=null;
 
 			}
 			catch(Exception exp)
@@ -302,7 +302,7 @@ namespace Pelvera.SharePoint.Administration
 		/// <returns>virtual server count</returns>
 		public static bool GetAvailableVirtualServerCount(out int availableWebSiteCount,out int availableVirtualServerCount)
 		{
-			SPGlobalAdmin gloabAdmin=null;
+			SPGlobalAdmin admin=null;
 			SPVirtualServer virtualServer=null;
 			IEnumerator	   enumVirtualServers;
 			bool result=false;
@@ -312,10 +312,10 @@ namespace Pelvera.SharePoint.Administration
 				//This statements initializes the out parameters.
 				availableWebSiteCount=0;
 				availableVirtualServerCount=0;
-				gloabAdmin=new SPGlobalAdmin();
+				admin=new SPGlobalAdmin();
 
 				//This statement gets the enumerator for virtual server collection.
-				enumVirtualServers = gloabAdmin.VirtualServers.GetEnumerator();
+				enumVirtualServers = admin.VirtualServers.GetEnumerator();
 
 				//This loop returns no. of virtual servers
 				while(enumVirtualServers.MoveNext())
@@ -363,10 +363,10 @@ namespace Pelvera.SharePoint.Administration
 			{
 				// The null check covers the case where the SPGlobalAdmin constructor itself
 				// throws.
-				if (null!=gloabAdmin)
+				if (null!=admin)
 				{
-					gloabAdmin.Close();
-					gloabAdmin.Dispose();
+					admin.Close();
+					admin.Dispose();
 				}
 			}
 			return result;
