@@ -177,7 +177,7 @@ namespace Pelvera.SharePoint.Administration
 			{
 				throw exp;
 			}
-			return  currentArea as object;
+			return  currentArea;
 		}
 
 		/// <summary>

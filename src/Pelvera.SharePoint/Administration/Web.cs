@@ -24,7 +24,7 @@ namespace Pelvera.SharePoint.Administration
 				// throws if it is null.
 				web.WebTemplate.Trim();
 				// A configuration of -1 marks the web as invalid; any other value counts as valid.
-				return -1!=web.Configuration?true:false;
+				return -1!=web.Configuration;
 			}
 			else
 			{
