@@ -203,7 +203,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		public override void AddNewMetadata()
 		{
 			int i;
-			string remarks;
+			string value;
 			object data;
 			bool result;
 
@@ -223,8 +223,8 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 						for (i = 1; i < defaultHeaders.Count; i++)
 						{
 							data = defaultProperties[defaultHeaders[i]];
-							remarks = (null != data) ? data.ToString() : "";
-							WriteMetadataValue(remarks, SPFieldType.Text);
+							value = (null != data) ? data.ToString() : "";
+							WriteMetadataValue(value, SPFieldType.Text);
 						}
 					}
 

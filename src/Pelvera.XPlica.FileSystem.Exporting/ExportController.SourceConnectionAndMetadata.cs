@@ -28,11 +28,11 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				throw new ConnectionFailedException(e.Message);
 			}
 
-			targetWeb = web;
-			targetList = GetList();
-			if (null == (object)targetList)
+			sourceWeb = web;
+			sourceList = GetList();
+			if (null == (object)sourceList)
 			{
-				targetWeb = null;
+				sourceWeb = null;
 				web.Close();
 				web.Dispose();
 				_strRemarks = string.Format("No file or folder of a library is found at '{0}'", SourceUrl);
@@ -57,7 +57,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			if (null != metadataFileWriter && CreateMetadataFile)
 			{
 				metadataFileWriter.Close();
-				metadataFileWriter.Open(ExportPath, targetList.Title, FileMode.Append, OverwriteExisting);
+				metadataFileWriter.Open(ExportPath, sourceList.Title, FileMode.Append, OverwriteExisting);
 			}
 		}
 

@@ -19,8 +19,8 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		private MetadataStatusUpdateEventHandler metadataStatusHandler;
 
 		private protected SPWeb rootWeb;
-		private protected SPWeb targetWeb;
-		private protected SPList targetList;
+		private protected SPWeb sourceWeb;
+		private protected SPList sourceList;
 		private protected IErrorLogWriter errorLogWriter;
 		private protected bool CanTrackExportProcess;
 		private protected string _strRemarks;
@@ -419,7 +419,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				string strReturnValue = null;
 				try
 				{
-					if (CreateParentFolder && null != (object)targetList)
+					if (CreateParentFolder && null != (object)sourceList)
 					{
 						strReturnValue = string.Concat(ExportPath, "\\", ListName);
 					}
@@ -443,9 +443,9 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			{
 				try
 				{
-					if (null != (object)targetList)
+					if (null != (object)sourceList)
 					{
-						return targetList.Title;
+						return sourceList.Title;
 					}
 					else
 					{
@@ -467,9 +467,9 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				string strExportUrl = null;
 				try
 				{
-					if (null != (object)targetList && null != (object)targetList.ParentWeb && null != targetList.ParentWeb.Url)
+					if (null != (object)sourceList && null != (object)sourceList.ParentWeb && null != sourceList.ParentWeb.Url)
 					{
-						strExportUrl = string.Concat(targetList.ParentWeb.Url, "/", targetList.RootFolder.Url);
+						strExportUrl = string.Concat(sourceList.ParentWeb.Url, "/", sourceList.RootFolder.Url);
 					}
 					else
 					{
@@ -501,7 +501,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		{
 			get
 			{
-				return targetList;
+				return sourceList;
 			}
 		}
 
@@ -515,9 +515,9 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			{
 				try
 				{
-					if (null != (object)targetList && null != (object)targetList.ParentWeb && null != targetList.ParentWeb.Url)
+					if (null != (object)sourceList && null != (object)sourceList.ParentWeb && null != sourceList.ParentWeb.Url)
 					{
-						return string.Concat(targetList.ParentWeb.Url, "/", targetList.RootFolder.Url, ListRelativeUrl);
+						return string.Concat(sourceList.ParentWeb.Url, "/", sourceList.RootFolder.Url, ListRelativeUrl);
 					}
 					else
 					{
@@ -591,12 +591,12 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			{
 				try
 				{
-					if (null != (object)targetWeb)
+					if (null != (object)sourceWeb)
 					{
-						targetWeb.Close();
-						targetWeb.Dispose();
-						targetWeb = null;
-						targetList = null;
+						sourceWeb.Close();
+						sourceWeb.Dispose();
+						sourceWeb = null;
+						sourceList = null;
 						rootWeb = null;
 						_isConnectionOpened = false;
 					}
@@ -621,12 +621,12 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				PercentageCompleted = 0;
 
 				OnPrepareExport();
-				// When the connection could not be opened, targetWeb stays null and the whole
+				// When the connection could not be opened, sourceWeb stays null and the whole
 				// block is skipped, so IsCompleted stays false, no final UI update is raised and
 				// the connection is not closed here.
-				if (null != (object)targetWeb)
+				if (null != (object)sourceWeb)
 				{
-					if (null != (object)targetList && SourceUrlType.Unknown != SourceType)
+					if (null != (object)sourceList && SourceUrlType.Unknown != SourceType)
 					{
 						// The metadata writer is rebuilt only when the list differs from the
 						// previous pass; otherwise the existing writer keeps appending to the same
@@ -688,7 +688,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		/// <summary>
 		/// Setting this stores the path and derives ListRelativeUrl as the part after the list root
 		/// folder. For example "/sites/a/Docs/f/x.txt" with root folder "Docs" gives "/f/x.txt". A
-		/// null targetList or value is caught and logged, leaving the previous ListRelativeUrl in
+		/// null sourceList or value is caught and logged, leaving the previous ListRelativeUrl in
 		/// place.
 		/// </summary>
 		protected virtual string ServerRelativeUrl
@@ -698,8 +698,8 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				try
 				{
 					_strServerRelativeUrl = value;
-					int nIndex = _strServerRelativeUrl.IndexOf(targetList.RootFolder.Url);
-					nIndex = targetList.RootFolder.Url.Length + nIndex;
+					int nIndex = _strServerRelativeUrl.IndexOf(sourceList.RootFolder.Url);
+					nIndex = sourceList.RootFolder.Url.Length + nIndex;
 					_strListRelativeUrl = _strServerRelativeUrl.Substring(nIndex);
 				}
 				catch (Exception e)
@@ -856,7 +856,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			bool blnFileCreated = false;
 			try
 			{
-				if (CreateMetadataFile && null != (object)targetList && null != (object)errorLogWriter)
+				if (CreateMetadataFile && null != (object)sourceList && null != (object)errorLogWriter)
 				{
 					// A new writer is created only when none exists yet or the list has changed;
 					// the old one is closed first so its file handle is released before a new file
@@ -895,11 +895,11 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 							// SpecificColumns is among the requested column kinds.
 							if (0 != (MetadataColumns & MetadataColumnType.SpecificColumns))
 							{
-								metadataColumnList.GenerateMetadataColumnList(MetadataColumns, targetList.Fields, SelectedInternalNames);
+								metadataColumnList.GenerateMetadataColumnList(MetadataColumns, sourceList.Fields, SelectedInternalNames);
 							}
 							else
 							{
-								metadataColumnList.GenerateMetadataColumnList(MetadataColumns, targetList.Fields);
+								metadataColumnList.GenerateMetadataColumnList(MetadataColumns, sourceList.Fields);
 							}
 							try
 							{
@@ -912,7 +912,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 								// A changed list starts a new file with CreateNew, while an
 								// unchanged list appends to the existing one. OverwriteExisting is
 								// passed through to the writer.
-								metadataFileWriter.Open(ExportPath, targetList.Title, (HasListChanged ? FileMode.CreateNew : FileMode.Append), OverwriteExisting);
+								metadataFileWriter.Open(ExportPath, sourceList.Title, (HasListChanged ? FileMode.CreateNew : FileMode.Append), OverwriteExisting);
 								blnFileCreated = true;
 							}
 							catch (ApplicationException ae)
@@ -922,7 +922,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 							catch (Exception e)
 							{
 								MetadataRemarks = "Could not open the metadata file.";
-								errorLogWriter.WriteToLog("ExportController", "OnBeginExport", string.Format("'{0}\\{1}.ext' - {2}", ExportPath, targetList.Title, e.Message));
+								errorLogWriter.WriteToLog("ExportController", "OnBeginExport", string.Format("'{0}\\{1}.ext' - {2}", ExportPath, sourceList.Title, e.Message));
 							}
 							finally
 							{

@@ -37,8 +37,8 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		/// Reset per pass to ExportPath and then to DestinationFolder.
 		/// </summary>
 		private string currentDestinationFolder;
-		private SPFolder targetFolder;
-		private SPFile targetFile;
+		private SPFolder sourceFolder;
+		private SPFile sourceFile;
 
 
 		public LibraryExportController(IErrorLogWriter errorLogWriter) : base(errorLogWriter)
@@ -374,13 +374,13 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 					// file or folder name, and the part before it is appended to ExportFolderPath.
 					// Forward slashes become backslashes so the result is a local path.
 					int iSlashIndex = ListRelativeUrl.LastIndexOf('/');
-					// n is never below zero because LastIndexOf returns -1 at the lowest. When
-					// there is no slash, the whole URL is used as the name.
-					int n = iSlashIndex + 1;
+					// fileNameStart is never below zero because LastIndexOf returns -1 at the
+					// lowest. When there is no slash, the whole URL is used as the name.
+					int fileNameStart = iSlashIndex + 1;
 			
-					if (n >= 0)
+					if (fileNameStart >= 0)
 					{
-						_strDestinationFileName = ListRelativeUrl.Substring(n); // for example, NewDocument.doc
+						_strDestinationFileName = ListRelativeUrl.Substring(fileNameStart); // for example, NewDocument.doc
 					}
 					else
 					{// to vanish the warning
@@ -504,17 +504,17 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		{
 			try
 			{
-				// This runs first because it sets targetFolder and SourceType, which both the list
+				// This runs first because it sets sourceFolder and SourceType, which both the list
 				// lookup and ExportProcess depend on.
 				GetListItem();
 
-				if (null != targetFolder && targetFolder.Exists)
+				if (null != sourceFolder && sourceFolder.Exists)
 				{
 					SPList list = null;
 					
-					Guid listId = targetFolder.ContainingDocumentLibrary;
+					Guid listId = sourceFolder.ContainingDocumentLibrary;
 					System.Guid id = listId;
-					list = targetWeb.Lists.GetList(id, false);
+					list = sourceWeb.Lists.GetList(id, false);
                     
 					if (null != list)
 					{
@@ -536,30 +536,30 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 
 		protected override void GetListItem()
 		{
-			targetFolder = null;
-			targetFile = null;
+			sourceFolder = null;
+			sourceFile = null;
 			SourceType = SourceUrlType.Unknown;
 	
 			try 
 			{
-				if (null != targetWeb)
+				if (null != sourceWeb)
 				{
                     // The URL is tried as a file first and then as a folder. If neither exists,
                     // SourceType stays Unknown and ExportProcess only logs.
-                    targetFile = targetWeb.GetFile(SourceUrl);
+                    sourceFile = sourceWeb.GetFile(SourceUrl);
 
-                    if (null != targetFile && targetFile.Exists)// Found a file
+                    if (null != sourceFile && sourceFile.Exists)// Found a file
                     {
                         SourceType = SourceUrlType.File;
                         // The parent folder is kept so that GetList can find the containing
                         // document library even when the source is a single file.
-                        targetFolder = targetFile.ParentFolder;
+                        sourceFolder = sourceFile.ParentFolder;
                     }
                     else
                     {
-                        targetFolder = targetWeb.GetFolder(SourceUrl);
+                        sourceFolder = sourceWeb.GetFolder(SourceUrl);
 
-                        if (null != targetFolder && targetFolder.Exists)// Found a folder
+                        if (null != sourceFolder && sourceFolder.Exists)// Found a folder
                         {
                             SourceType = SourceUrlType.Folder;
                         }
@@ -627,7 +627,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 
 				if (SourceType == SourceUrlType.File)
 				{
-					if (null != targetFile && targetFile.Exists)
+					if (null != sourceFile && sourceFile.Exists)
 					{
 						ProcessIndex = 0;
 						// A single file counts as one unit of progress and is passed a full share
@@ -637,7 +637,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 						// nothing is exported at all.
 						if (EvalRestrictor.GetAllowedFilesCount(TaskType.FileSystem) > 0)
 						{
- 							ExportFile(targetFile, 1);
+ 							ExportFile(sourceFile, 1);
 						}
 					}
 					else
@@ -647,15 +647,15 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				}
 				else if (SourceType == SourceUrlType.Folder)
 				{
-					if (null != targetFolder && targetFolder.Exists)
+					if (null != sourceFolder && sourceFolder.Exists)
 					{
 						ProcessIndex = 0;
 						// Progress is measured in the root's direct children. Each child's share
 						// is split further among its own children.
-						ProcessIndexMax = targetFolder.Files.Count + targetFolder.SubFolders.Count;
+						ProcessIndexMax = sourceFolder.Files.Count + sourceFolder.SubFolders.Count;
 						// This must be set before DestinationFile is read, because it is what
 						// points DestinationFile at the root folder.
-						ServerRelativeUrl = targetFolder.ServerRelativeUrl;
+						ServerRelativeUrl = sourceFolder.ServerRelativeUrl;
 						_strDestination = DestinationFile;
 
 						_nTotalFolders++;
@@ -677,7 +677,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 
 						if (EvalRestrictor.GetAllowedFilesCount(TaskType.FileSystem) > 0)
 						{
-							ExportFolder(targetFolder, 1);
+							ExportFolder(sourceFolder, 1);
 						}
 					}
 					else
@@ -732,7 +732,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			// The root keeps the share it was given. Any nested folder divides its parent's share
 			// among its own files and subfolders. For example, a share of 0.5 over 4 children
 			// gives 0.125 each.
-			if (rootFolder != targetFolder)
+			if (rootFolder != sourceFolder)
 			{
 				int nItemCount = rootFolder.Files.Count + rootFolder.SubFolders.Count;
 				if (nItemCount > 0)
@@ -755,11 +755,11 @@ namespace Pelvera.XPlica.FileSystem.Exporting
                 // so the export can stop between any two files.
                 while (EvalRestrictor.get_CanAllowFileExport(TaskType.FileSystem) && !CancelExport && CanContinueExport && enumFiles.MoveNext())
 				{
-                    targetFile = enumFiles.Current as SPFile;
-                    if (null != targetFile)
+                    sourceFile = enumFiles.Current as SPFile;
+                    if (null != sourceFile)
                     {
                         ActionResult = 0;
-                        ExportFile(targetFile, fInnerProcessIndex);
+                        ExportFile(sourceFile, fInnerProcessIndex);
                     }
 				}
 
@@ -795,7 +795,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 
                             // When the recursive call returns true, its own files have already
                             // moved progress forward; adding the share again would count it twice.
-                            if (ExportFolder(folder, fInnerProcessIndex) == false)// no files inside this folder, otherwise processindex and it's ui will be upadated in while loop of the control flow rootFolder cannot be equal to targetFolder, to avoid the repeated update of process index
+                            if (ExportFolder(folder, fInnerProcessIndex) == false)// no files inside this folder, otherwise processindex and it's ui will be upadated in while loop of the control flow rootFolder cannot be equal to sourceFolder, to avoid the repeated update of process index
                             {
                                 ProcessIndex += fInnerProcessIndex;
                                 UpdateExportProcessUI();
@@ -821,7 +821,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		{
 			try 
 			{
-                int nCode = 0;
+                int versionId = 0;
                 // Cleared so that paths built before a version is chosen point at the plain
                 // destination folder.
                 nDestinationFileVersionID = 0;
@@ -864,7 +864,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
                         fileVersion = enumFileVersions.Current as SPFileVersion;
                         if(null != fileVersion)
                         {
-                            nCode = fileVersion.ID;
+                            versionId = fileVersion.ID;
                             
 
                             // new int() is 0, which resets the path to the unversioned folder when
@@ -877,13 +877,13 @@ namespace Pelvera.XPlica.FileSystem.Exporting
                             // are inclusive.
                             if (ExportVersion == ExportVersionType.AllVersions || 
                             ExportVersion == ExportVersionType.SpecificVersions && 
-                            nCode >= ExportVersionIDStartingFrom && 
-                            nCode <= ExportVersionIDEndingTo)
+                            versionId >= ExportVersionIDStartingFrom && 
+                            versionId <= ExportVersionIDEndingTo)
                             {
                                 // This must be set before CreateFolder and WriteFile so that
                                 // DestinationPath includes the version subfolder.
-                                nDestinationFileVersionID = (int)nCode;
-                                _nFileVersionID = nCode;
+                                nDestinationFileVersionID = (int)versionId;
+                                _nFileVersionID = versionId;
                                 UpdateExportProcessUI();
 
                                 _nTotalFileVersions++;
@@ -912,7 +912,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				}
 
                 // The current version is matched by UIVersion, not by SPFileVersion.ID.
-                nCode = file.UIVersion;
+                versionId = file.UIVersion;
 
 				nDestinationFileVersionID = new int();
 
@@ -921,11 +921,11 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				if (ExportVersion == ExportVersionType.LatestVersion || 
 				ExportVersion == ExportVersionType.AllVersions || 
 				ExportVersion == ExportVersionType.SpecificVersions && 
-				nCode >= ExportVersionIDStartingFrom && 
-				nCode <= ExportVersionIDEndingTo)
+				versionId >= ExportVersionIDStartingFrom && 
+				versionId <= ExportVersionIDEndingTo)
 				{
-					nDestinationFileVersionID = (int)nCode;
-					_nFileVersionID = nCode;
+					nDestinationFileVersionID = (int)versionId;
+					_nFileVersionID = versionId;
 					UpdateExportProcessUI();
 
 					_nTotalFiles++;
@@ -1065,7 +1065,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			// No table is created without a log writer, and _metadataTable then stays null.
 			if (null != errorLogWriter)
 			{
-				_metadataTable = new LibraryMetadataTable(targetWeb, errorLogWriter, this as IMetadataTracker);
+				_metadataTable = new LibraryMetadataTable(sourceWeb, errorLogWriter, this as IMetadataTracker);
 				_metadataTable.TurnOffUTCConversion = true;
 
 				_metadataTable.MetadataColumnListEnumerator = GetMetadataColumnList().GetEnumerator();

@@ -19,7 +19,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		public string PropertyName;
 		public object ColumnValue;
 
-		public LibraryMetadataColumn(bool doesVersionAffect, bool isCustomColumn, SPFieldType columnType, string propertyName, string columnName)
+		public LibraryMetadataColumn(bool doesVersionAffect, bool isCustomColumn, SPFieldType columnType, string propertyName, string columnValue)
 		{
 			DoesVersionAffect = doesVersionAffect;
 			IsCustomColumn = isCustomColumn;
@@ -27,7 +27,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			PropertyName = propertyName;
 			// The five-argument overload stores its last argument as ColumnValue. No column name
 			// is kept.
-			ColumnValue = columnName;
+			ColumnValue = columnValue;
 		}
 
 		public LibraryMetadataColumn(bool doesVersionAffect, bool isCustomColumn, SPFieldType columnType, string propertyName)
@@ -57,40 +57,40 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 	/// </summary>
 	public class LibraryMetadataTable : Hashtable, IDisposable
 	{
-		private IEnumerator metadataColumnList;
+		private IEnumerator metadataColumnEnumerator;
 		private Hashtable fileProperties;
 		private SPListItem listItemProperties;
 		private IErrorLogWriter errorLogWriter;
 		private IMetadataTracker tracker;
-		private SPWeb targetWeb;
+		private SPWeb sourceWeb;
 		private string _strRemarks;
 		private bool _turnOffUTCConversion;
 
-		public LibraryMetadataTable(SPWeb targetWeb, IErrorLogWriter errorLogWriter, IMetadataTracker tracker)
+		public LibraryMetadataTable(SPWeb sourceWeb, IErrorLogWriter errorLogWriter, IMetadataTracker tracker)
 		{
-			this.targetWeb = targetWeb;
+			this.sourceWeb = sourceWeb;
 			this.errorLogWriter = errorLogWriter;
 			this.tracker = tracker;
 			_turnOffUTCConversion = false;
 		}
 
-		public LibraryMetadataTable(SPWeb targetWeb, IErrorLogWriter errorLogWriter)
+		public LibraryMetadataTable(SPWeb sourceWeb, IErrorLogWriter errorLogWriter)
 		{
-			this.targetWeb = targetWeb;
+			this.sourceWeb = sourceWeb;
 			this.errorLogWriter = errorLogWriter;
 			this.tracker = null;
 			_turnOffUTCConversion = false;
 		}
 		public IEnumerator MetadataColumnListEnumerator
 		{
-			get { return metadataColumnList; }
-			set { metadataColumnList = value; }
+			get { return metadataColumnEnumerator; }
+			set { metadataColumnEnumerator = value; }
 		}
 
 		public SPWeb Web
 		{
-			get { return targetWeb; }
-			set { targetWeb = value; }
+			get { return sourceWeb; }
+			set { sourceWeb = value; }
 		}
 
 		public Hashtable FileProperties
@@ -123,11 +123,11 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		public void CreateMetadataTable()
 		{
 			Clear();
-			if (null == metadataColumnList)
+			if (null == metadataColumnEnumerator)
 				return;
-			while (metadataColumnList.MoveNext())
+			while (metadataColumnEnumerator.MoveNext())
 			{
-				MetadataColumn column = (MetadataColumn) metadataColumnList.Current;
+				MetadataColumn column = (MetadataColumn) metadataColumnEnumerator.Current;
 				this[column.InternalName] = GetLibraryMetadataColumn(column);
 			}
 		}
@@ -151,8 +151,8 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 						column.ColumnValue = fileProperties[column.PropertyName];
 					else if (null != listItemProperties)
 						column.ColumnValue = listItemProperties[key];
-					if (column.ColumnValue is DateTime && _turnOffUTCConversion && null != targetWeb)
-						column.ColumnValue = targetWeb.RegionalSettings.TimeZone.UTCToLocalTime((DateTime) column.ColumnValue);
+					if (column.ColumnValue is DateTime && _turnOffUTCConversion && null != sourceWeb)
+						column.ColumnValue = sourceWeb.RegionalSettings.TimeZone.UTCToLocalTime((DateTime) column.ColumnValue);
 				}
 				catch (Exception e)
 				{
@@ -176,10 +176,10 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		public void Dispose()
 		{
 			Clear();
-			metadataColumnList = null;
+			metadataColumnEnumerator = null;
 			fileProperties = null;
 			listItemProperties = null;
-			targetWeb = null;
+			sourceWeb = null;
 		}
 
 		/// <summary>

@@ -59,7 +59,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				else
 				{
 					if( overwriteExisting )
-						success = TruncateTable();
+						success = DropContentTable();
 					else
 					{
 						SetCanWriteMetadata(false);
@@ -360,7 +360,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		/// <summary>
 		/// Drops tblContent rather than deleting its rows. A missing table still counts as success.
 		/// </summary>
-		private bool TruncateTable()
+		private bool DropContentTable()
 		{
 			bool success = false;
 			OpenDatabase();

@@ -43,7 +43,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				else			
 				{
 					if( overwriteExisting )
-						success = TruncateSheet();
+						success = DropContentSheet();
 					else
 					{
 						SetCanWriteMetadata(false);
@@ -264,7 +264,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		/// <summary>
 		/// Drops the whole ContentSheet table. A sheet that does not exist still counts as success.
 		/// </summary>
-		private bool TruncateSheet()
+		private bool DropContentSheet()
 		{
 			bool success = false;
 			// The result of OpenBook is not checked here. The connection state test below decides
