@@ -113,7 +113,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		}
 
 		[MethodImpl(MethodImplOptions.Synchronized)]
-		protected void raise_ExportUIUpdate(IExportStatus status)
+		protected void OnExportUIUpdate(IExportStatus status)
 		{
 			if (statusUpdateHandler != null)
 			{
@@ -136,7 +136,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		}
 
 		[MethodImpl(MethodImplOptions.Synchronized)]
-		protected void raise_MetadataTrack(IMetadataExportStatus status)
+		protected void OnMetadataTrack(IMetadataExportStatus status)
 		{
 			if (metadataStatusHandler != null)
 			{
@@ -244,7 +244,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		{
 			if (null != metadataStatusHandler)
 			{
-				raise_MetadataTrack(this as IMetadataExportStatus);
+				OnMetadataTrack(this as IMetadataExportStatus);
 			}
 		}
 
@@ -777,7 +777,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		{
 			if (null != statusUpdateHandler)
 			{
-				raise_ExportUIUpdate(this as IExportStatus);
+				OnExportUIUpdate(this as IExportStatus);
 			}
 		}
 
