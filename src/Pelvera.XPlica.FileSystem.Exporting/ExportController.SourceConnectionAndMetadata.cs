@@ -30,7 +30,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 
 			sourceWeb = web;
 			sourceList = GetList();
-			if (null == (object)sourceList)
+			if (null == sourceList)
 			{
 				sourceWeb = null;
 				web.Close();
@@ -68,7 +68,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		/// </summary>
 		public virtual void ExportMetadata(Hashtable properties)
 		{
-			if (null == metadataFileWriter || null == (object)metadataColumnList || !CreateMetadataFile)
+			if (null == metadataFileWriter || null == metadataColumnList || !CreateMetadataFile)
 			{
 				return;
 			}

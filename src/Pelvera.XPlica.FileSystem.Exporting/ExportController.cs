@@ -201,11 +201,11 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			{
 				try
 				{
-					if (null == (object)_selectedInternalNames)
+					if (null == _selectedInternalNames)
 					{
 						_selectedInternalNames = new StringCollection();
 					}
-					if (null != (object)_selectedInternalNames)
+					if (null != _selectedInternalNames)
 					{
 						_selectedInternalNames.Clear();
 						_selectedInternalNames.AddRange(value);
@@ -222,7 +222,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				try
 				{
 					int nCount = 0;
-					if (null != (object)_selectedInternalNames)
+					if (null != _selectedInternalNames)
 					{
 						nCount = _selectedInternalNames.Count;
 						if (nCount > 0)
@@ -244,7 +244,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		{
 			if (null != metadataStatusHandler)
 			{
-				OnMetadataTrack(this as IMetadataExportStatus);
+				OnMetadataTrack(this);
 			}
 		}
 
@@ -419,7 +419,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				string strReturnValue = null;
 				try
 				{
-					if (CreateParentFolder && null != (object)sourceList)
+					if (CreateParentFolder && null != sourceList)
 					{
 						strReturnValue = string.Concat(ExportPath, "\\", ListName);
 					}
@@ -443,7 +443,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			{
 				try
 				{
-					if (null != (object)sourceList)
+					if (null != sourceList)
 					{
 						return sourceList.Title;
 					}
@@ -467,7 +467,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				string strExportUrl = null;
 				try
 				{
-					if (null != (object)sourceList && null != (object)sourceList.ParentWeb && null != sourceList.ParentWeb.Url)
+					if (null != sourceList && null != sourceList.ParentWeb && null != sourceList.ParentWeb.Url)
 					{
 						strExportUrl = string.Concat(sourceList.ParentWeb.Url, "/", sourceList.RootFolder.Url);
 					}
@@ -515,7 +515,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			{
 				try
 				{
-					if (null != (object)sourceList && null != (object)sourceList.ParentWeb && null != sourceList.ParentWeb.Url)
+					if (null != sourceList && null != sourceList.ParentWeb && null != sourceList.ParentWeb.Url)
 					{
 						return string.Concat(sourceList.ParentWeb.Url, "/", sourceList.RootFolder.Url, ListRelativeUrl);
 					}
@@ -591,7 +591,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			{
 				try
 				{
-					if (null != (object)sourceWeb)
+					if (null != sourceWeb)
 					{
 						sourceWeb.Close();
 						sourceWeb.Dispose();
@@ -624,9 +624,9 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				// When the connection could not be opened, sourceWeb stays null and the whole
 				// block is skipped, so IsCompleted stays false, no final UI update is raised and
 				// the connection is not closed here.
-				if (null != (object)sourceWeb)
+				if (null != sourceWeb)
 				{
-					if (null != (object)sourceList && SourceUrlType.Unknown != SourceType)
+					if (null != sourceList && SourceUrlType.Unknown != SourceType)
 					{
 						// The metadata writer is rebuilt only when the list differs from the
 						// previous pass; otherwise the existing writer keeps appending to the same
@@ -777,7 +777,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		{
 			if (null != statusUpdateHandler)
 			{
-				OnExportUIUpdate(this as IExportStatus);
+				OnExportUIUpdate(this);
 			}
 		}
 
@@ -856,7 +856,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			bool blnFileCreated = false;
 			try
 			{
-				if (CreateMetadataFile && null != (object)sourceList && null != (object)errorLogWriter)
+				if (CreateMetadataFile && null != sourceList && null != errorLogWriter)
 				{
 					// A new writer is created only when none exists yet or the list has changed;
 					// the old one is closed first so its file handle is released before a new file
@@ -870,23 +870,23 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 						}
 						if (MetadataFileType.CSV == MetadataFileFormat)
 						{
-							metadataFileWriter = new CsvFileWriter(errorLogWriter, this as IMetadataTracker);
+							metadataFileWriter = new CsvFileWriter(errorLogWriter, this);
 						}
 						else if (MetadataFileType.MDB == MetadataFileFormat)
 						{
-							metadataFileWriter = new MdbFileWriter(errorLogWriter, this as IMetadataTracker);
+							metadataFileWriter = new MdbFileWriter(errorLogWriter, this);
 						}
 						else if (MetadataFileType.XLS == MetadataFileFormat)
 						{
-							metadataFileWriter = new XlsFileWriter(errorLogWriter, this as IMetadataTracker);
+							metadataFileWriter = new XlsFileWriter(errorLogWriter, this);
 						}
 						// Stays null for a MetadataFileType other than CSV, MDB or XLS, in which
 						// case no metadata file is written.
 						if (null != metadataFileWriter)
 						{
-							if (null == (object)metadataColumnList)
+							if (null == metadataColumnList)
 							{
-								metadataColumnList = new MetadataColumnList(errorLogWriter, this as IMetadataTracker);
+								metadataColumnList = new MetadataColumnList(errorLogWriter, this);
 							}
 							_strActionName = "Metadata Column List Generation";
 							_strActionDisplayName = "Generating metadata column list...";

@@ -708,7 +708,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 
 			if (null != UIUpdate)
 			{
-				UIUpdate(this as ILibraryExportStatus);
+				UIUpdate(this);
 			}
 		}
 
@@ -721,7 +721,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				// Cleared before the handler runs, so each tracked step fires at most once until
 				// CreateFolder sets the flag again.
 				CanTrackExportProcess = false;
-				Track(this as ILibraryExportStatus);
+				Track(this);
 			}
 		}
 
@@ -737,7 +737,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				int nItemCount = rootFolder.Files.Count + rootFolder.SubFolders.Count;
 				if (nItemCount > 0)
 				{
-					fInnerProcessIndex = fInnerProcessIndex/(float)nItemCount;
+					fInnerProcessIndex = fInnerProcessIndex/nItemCount;
 				}
 				else
 				{
@@ -851,7 +851,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 					int nInnerVersionsProcessMax = file.Versions.Count + 1;
 					if (nInnerVersionsProcessMax > 0)
 					{
-						fInnerProcessIndex = fInnerProcessIndex/(float)nInnerVersionsProcessMax;
+						fInnerProcessIndex = fInnerProcessIndex/nInnerVersionsProcessMax;
 					}
 
                     IEnumerator enumFileVersions = file.Versions.GetEnumerator();
@@ -867,9 +867,9 @@ namespace Pelvera.XPlica.FileSystem.Exporting
                             versionId = fileVersion.ID;
                             
 
-                            // new int() is 0, which resets the path to the unversioned folder when
-                            // a version is skipped.
-                            nDestinationFileVersionID = new int();
+                            // Zero resets the path to the unversioned folder when a version is
+                            // skipped.
+                            nDestinationFileVersionID = 0;
                             nVersionSize = fileVersion.Size;
 
                             // && binds tighter than ||, so the range check applies only to
@@ -882,7 +882,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
                             {
                                 // This must be set before CreateFolder and WriteFile so that
                                 // DestinationPath includes the version subfolder.
-                                nDestinationFileVersionID = (int)versionId;
+                                nDestinationFileVersionID = versionId;
                                 _nFileVersionID = versionId;
                                 UpdateExportProcessUI();
 
@@ -914,7 +914,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
                 // The current version is matched by UIVersion, not by SPFileVersion.ID.
                 versionId = file.UIVersion;
 
-				nDestinationFileVersionID = new int();
+				nDestinationFileVersionID = 0;
 
 				// LatestVersion always exports the current file. With SpecificVersions, the
 				// current file is exported only if its UIVersion is in the range.
@@ -924,7 +924,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				versionId >= ExportVersionIDStartingFrom && 
 				versionId <= ExportVersionIDEndingTo)
 				{
-					nDestinationFileVersionID = (int)versionId;
+					nDestinationFileVersionID = versionId;
 					_nFileVersionID = versionId;
 					UpdateExportProcessUI();
 
@@ -957,7 +957,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				UpdateExportProcessUI();
 
 				// Cleared so that later folder paths do not inherit this file's version subfolder.
-				nDestinationFileVersionID = new int();
+				nDestinationFileVersionID = 0;
 			}
 			catch (Exception exp)
 			{
@@ -986,12 +986,12 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 					Directory.CreateDirectory(folderPath);
 
 					ActionResult = 1001; // only this status just to show that folder created or not
-					_strRemarks = string.Format("Folder created successfully");
+					_strRemarks = "Folder created successfully";
 				}
 				else
 				{
 					ActionResult = 1002;
-					_strRemarks = string.Format("Folder already exists");
+					_strRemarks = "Folder already exists";
 				}
 			}
 			catch (System.ArgumentException exp)
@@ -1065,7 +1065,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			// No table is created without a log writer, and _metadataTable then stays null.
 			if (null != errorLogWriter)
 			{
-				_metadataTable = new LibraryMetadataTable(sourceWeb, errorLogWriter, this as IMetadataTracker);
+				_metadataTable = new LibraryMetadataTable(sourceWeb, errorLogWriter, this);
 				_metadataTable.TurnOffUTCConversion = true;
 
 				_metadataTable.MetadataColumnListEnumerator = GetMetadataColumnList().GetEnumerator();

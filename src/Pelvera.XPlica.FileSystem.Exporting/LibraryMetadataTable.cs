@@ -191,10 +191,10 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			_strRemarks = "";
 			bool isContentColumn;
 			LibraryMetadataColumn libColumn = new LibraryMetadataColumn();
-			string columnName = ((MetadataColumn) metadataColumn).InternalName;
+			string columnName = metadataColumn.InternalName;
 			string propertyName;
 
-			if( ((MetadataColumn) metadataColumn).IsCustomColumn == false )
+			if( metadataColumn.IsCustomColumn == false )
 			{
 				isContentColumn = true;
 				// Columns listed under this category are taken as the column headers in the SPListItemCollection. 
@@ -229,8 +229,8 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			}
 			// The first argument is isContentColumn, although the parameter it fills is named
 			// doesVersionAffect.
-			libColumn = new LibraryMetadataColumn(isContentColumn, ((MetadataColumn) metadataColumn).IsCustomColumn, 
-				((MetadataColumn) metadataColumn).ColumnType, propertyName);
+			libColumn = new LibraryMetadataColumn(isContentColumn, metadataColumn.IsCustomColumn, 
+				metadataColumn.ColumnType, propertyName);
 			return libColumn;
 		}
 	}
