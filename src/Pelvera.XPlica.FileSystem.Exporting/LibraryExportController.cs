@@ -510,11 +510,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 
 				if (null != sourceFolder && sourceFolder.Exists)
 				{
-					SPList list = null;
-					
-					Guid listId = sourceFolder.ContainingDocumentLibrary;
-					System.Guid id = listId;
-					list = sourceWeb.Lists.GetList(id, false);
+					SPList list = sourceWeb.Lists.GetList(sourceFolder.ContainingDocumentLibrary, false);
                     
 					if (null != list)
 					{

@@ -190,7 +190,6 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		{
 			_strRemarks = "";
 			bool isContentColumn;
-			LibraryMetadataColumn libColumn = new LibraryMetadataColumn();
 			string columnName = metadataColumn.InternalName;
 			string propertyName;
 
@@ -229,9 +228,8 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			}
 			// The first argument is isContentColumn, although the parameter it fills is named
 			// doesVersionAffect.
-			libColumn = new LibraryMetadataColumn(isContentColumn, metadataColumn.IsCustomColumn, 
+			return new LibraryMetadataColumn(isContentColumn, metadataColumn.IsCustomColumn, 
 				metadataColumn.ColumnType, propertyName);
-			return libColumn;
 		}
 	}
 }

@@ -120,10 +120,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		/// </summary>
 		public virtual void SetDefaultHeaderValue(string header, string value)
 		{
-			bool ret;
-			ret = true;
-
-			if (null != defaultHeaders && defaultHeaders.Contains(header) == ret)
+			if (null != defaultHeaders && defaultHeaders.Contains(header))
 			{
 				if (null == defaultProperties)
 					defaultProperties = new Hashtable();
