@@ -229,7 +229,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 						{
 							string val = value.ToString();
 							if( val.Trim().Length > 0 )
-								adoRsMetadataMdb.set_Fields(fieldIndex, val);
+								adoRsMetadataMdb.Fields[fieldIndex] = val;
 						}
 						// Counts as tracked even when the value was skipped as empty.
 						dataTracked = true;
@@ -368,7 +368,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			{
 				try
 				{
-					if(adoCnMetadataMdb.get_IsTableExists("tblContent"))
+					if(adoCnMetadataMdb.IsTableExists("tblContent"))
 						adoCnMetadataMdb.Execute("DROP TABLE tblContent");
 					success = true;
 					tracker.MetadataRemarks = "File overwritten";

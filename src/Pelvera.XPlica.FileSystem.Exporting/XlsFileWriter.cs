@@ -160,7 +160,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 						{
 							string val = value.ToString();
 							if( val.Trim().Length > 0 )
-								adoRsMetadataXls.set_Fields(fieldIndex, val);
+								adoRsMetadataXls.Fields[fieldIndex] = val;
 						}
 						dataTracked = true;
 					}
@@ -274,7 +274,7 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			{
 				try
 				{
-					if(adoCnMetadataXls.get_IsTableExists("ContentSheet"))
+					if(adoCnMetadataXls.IsTableExists("ContentSheet"))
 						adoCnMetadataXls.Execute("DROP TABLE ContentSheet");
 					success = true;
 					tracker.MetadataRemarks = "File overwritten";
