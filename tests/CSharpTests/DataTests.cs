@@ -58,7 +58,7 @@ public class DataTests : IDisposable
 		Assert.False(connection.IsTableExists("Tasks"));
 		connection.Execute(CreateTasks);
 		connection.Execute(CreateSources);
-		Assert.True(connection.get_IsTableExists("tasks"));
+		Assert.True(connection.IsTableExists("tasks"));
 
 		// 002/ExportSettings.vb UpdateTasks: AddNew when the task is missing.
 		AdoRecordset recordset = new AdoRecordset(connection);
@@ -147,8 +147,8 @@ public class DataTests : IDisposable
 
 		// A row found by a query is rewritten, not another one; C# callers write text by index.
 		recordset.Open("SELECT * FROM ListItemProcessCountLog WHERE [Library Index] = 2");
-		recordset.set_Fields(14, "done");
-		recordset.set_Fields(4, "7");
+		recordset.Fields[14] = "done";
+		recordset.Fields[4] = "7";
 		recordset.Update();
 		recordset.Open("SELECT * FROM ListItemProcessCountLog ORDER BY [Library Index]");
 		Assert.Equal(DBNull.Value, recordset.Fields["Remarks"]);

@@ -186,12 +186,6 @@ namespace Pelvera.Application.Data
             }
         }
 
-        /// <summary>The accessor form that C# callers use.</summary>
-        public bool get_IsTableExists(string tableName)
-        {
-            return IsTableExists(tableName);
-        }
-
         /// <summary>A command on the open connection with the values bound to @p0, @p1...</summary>
         internal SqliteCommand Command(string sql, params object[] values)
         {

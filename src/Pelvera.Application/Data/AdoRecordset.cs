@@ -176,12 +176,6 @@ namespace Pelvera.Application.Data
 			}
 		}
 
-		/// <summary>Sets a field of the current row by index; the accessor form C# callers use.</summary>
-		public void set_Fields(int index, object value)
-		{
-			fields[index] = value;
-		}
-
 		public void MoveNext()
 		{
 			if (EOF)
