@@ -23,31 +23,8 @@ Namespace AxVSFlex7U
         Public Height As Integer   ' pixels set by AutoSize; 0 means the default height
     End Class
 
-    ''' <summary>The accessor-method forms that callers use (get_X/set_X). VB code cannot call a
-    ''' property's accessor by name, and one class cannot declare both, so they live here.</summary>
-    <EditorBrowsable(EditorBrowsableState.Never)>
-    Public MustInherit Class AxVSFlexGridAccessors
-        Inherits Control
-
-        Public Function get_RowData(ByVal row As Integer) As Object
-            Return DirectCast(Me, AxVSFlexGrid).RowData(row)
-        End Function
-
-        Public Function get_IsSubtotal(ByVal row As Integer) As Boolean
-            Return DirectCast(Me, AxVSFlexGrid).IsSubtotal(row)
-        End Function
-
-        Public Sub set_ColAlignment(ByVal col As Integer, ByVal value As AlignmentSettings)
-            DirectCast(Me, AxVSFlexGrid).ColAlignment(col) = value
-        End Sub
-
-        Public Sub set_MergeCol(ByVal col As Integer, ByVal value As Boolean)
-            DirectCast(Me, AxVSFlexGrid).MergeCol(col) = value
-        End Sub
-    End Class
-
     Public Class AxVSFlexGrid
-        Inherits AxVSFlexGridAccessors
+        Inherits Control
         Implements ISupportInitialize
 
         Private Const TwipsPerPixel As Integer = 15
