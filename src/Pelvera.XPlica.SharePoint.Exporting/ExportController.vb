@@ -241,7 +241,7 @@ Public Class ExportController
     Private Sub EnumerateDestination()
         Dim DestinationLibs As DestinationLibraryCollection
         Try
-            Dim hadErrorsBefore As Boolean
+            Dim keptErrors As Boolean
             DestinationLibs = mobjLibrarySetting.DestinationLibraries
 
             For Each mobjDestinationLibrary In DestinationLibs
@@ -258,7 +258,7 @@ Public Class ExportController
                         ' written below reflects only this library. The earlier value is kept
                         ' aside and merged back afterwards, so BeginExport still sees an error
                         ' from any library.
-                        hadErrorsBefore = mblnHasErrors
+                        keptErrors = mblnHasErrors
                         mblnHasErrors = False
 
                         ' The empty placeholder in ExportFile is created through the object
@@ -304,11 +304,11 @@ Public Class ExportController
                         ErrorLogger.ActiveErrorLogWriter.WriteToLog(Me.GetType.ToString(), System.Reflection.MethodInfo.GetCurrentMethod.Name, Err.Erl, Err.Number, strErrDesc)
                         mobjActivityLogWriter.AddNonFileError("An error occurred while connecting to destination library", strErrDesc)
                         mobjActivityLogWriter.SetDestinationRemarks("The following error occurred while connecting to destination library: " & strErrDesc)
-                        hadErrorsBefore = True
+                        keptErrors = True
                     End Try
 
                     If mblnHasErrors = False Then
-                        mblnHasErrors = hadErrorsBefore
+                        mblnHasErrors = keptErrors
                     End If
                 End If
             Next
