@@ -76,10 +76,11 @@ Public Class Metadata
                     errPosition = 130
                     objSharePointColumn.ColumnValue = ColumnValue.ToString()
             End Select
-            ' If any earlier step throws, nothing is added and the partly filled structure is
-            ' returned.
+            ' If any earlier step throws, nothing is added and the exception is passed to the
+            ' caller.
             Me.InnerList.Add(objSharePointColumn)
         Catch Exp As Exception
+            Throw
         End Try
         Return objSharePointColumn
     End Function
@@ -91,7 +92,7 @@ Public Class Metadata
         ' Types starting with "T" take a DateTime in the system-field format. Any other type
         ' needs a value castable to String.
         If ColumnType.StartsWith("T") Then
-            objSharePointColumn.ColumnValue = CType(ColumnValue, DateTime).ToString("dd MMM yyyy HH':'mm':'ss '-0000'")
+            objSharePointColumn.ColumnValue = CType(ColumnValue, DateTime).ToString("dd MMM yyyy HH':'mm':'ss '-0000'", System.Globalization.CultureInfo.InvariantCulture)
         Else
             objSharePointColumn.ColumnValue = CType(ColumnValue, String)
         End If
@@ -176,7 +177,7 @@ Public Class DocumentUploader
         ' overwrite replaces an existing file, and createdir creates missing folders.
         ' migrationsemantics lets the supplied author and time fields be kept on the server.
         strPostData += "&put_option=overwrite,createdir,migrationsemantics"
-        strPostData += "&comment=" & comments
+        strPostData += "&comment=" & System.Web.HttpUtility.UrlEncode(comments)
         strPostData += "&keep_checked_out=false"
         strPostData += "&document=[document_name=" & System.Web.HttpUtility.UrlEncode(ReplaceInvalidCharacters(mstrFileURL))
 
@@ -257,6 +258,10 @@ Public Class DocumentUploader
             strResult = ex.Message
             Pelvera.Application.Logging.ErrorLogger.ActiveErrorLogWriter.WriteToLog("DocumentUploader", "Upload", "CUSTOM", ex.Message)
             Return False
+        Finally
+            If Not IsNothing(strm) Then strm.Close()
+            If Not IsNothing(reader) Then reader.Close()
+            If Not IsNothing(resp) Then resp.Close()
         End Try
 
         Pelvera.Application.Logging.ErrorLogger.ActiveErrorLogWriter.WriteToLog("DocumentUploader", "Upload", "CUSTOM", strResult)
@@ -311,6 +316,7 @@ Public Class DocumentUploader
             Dim retStream As IO.Stream = response.GetResponseStream()
             Dim sr As IO.StreamReader = New IO.StreamReader(retStream)
             Dim strResult As String = sr.ReadToEnd()
+            sr.Close()
             response.Close()
 
             ' If the reply has a "msg=" field, the version stays empty. Otherwise the four

@@ -248,6 +248,9 @@ Public Class SharePointExportTests
 
     <Fact>
     Public Sub FileArrivesWithItsVersionsCommentsAuthorsAndDates()
+        ' A comment holding "+" and "&" must reach the server as written.
+        Dim current As String = Path.Combine(farm, "47101", "Shared Documents", ".sp", "Welcome.txt.txt")
+        File.WriteAllText(current, File.ReadAllText(current).Replace("comment=Final wording", "comment=Final + wording & more"))
         AssertRun(RunTaskResult.Success, RunTask(NewSettings("/Welcome.txt")))
 
         Dim copied As SPFile = OpenDestinationWeb().GetFile("Archive/Welcome.txt")
@@ -260,7 +263,7 @@ Public Class SharePointExportTests
         Assert.Equal(New String() {"First draft", "Review changes"}, versions.Skip(1).Select(Function(v) v.CheckInComment).ToArray())
         Assert.Equal(New String() {"DEMO\alice", "DEMO\bob"}, versions.Skip(1).Select(Function(v) v.CreatedBy.LoginName).ToArray())
         Assert.Equal(New Date(2024, 2, 20, 11, 30, 0), versions(2).Created)
-        Assert.Equal("Final wording", copied.CheckInComment)
+        Assert.Equal("Final + wording & more", copied.CheckInComment)
         Assert.Equal("DEMO\alice", copied.Author.LoginName)
         Assert.Equal("DEMO\bob", copied.ModifiedBy.LoginName)
         Assert.Equal(New Date(2024, 1, 10, 9, 0, 0), copied.TimeCreated)
