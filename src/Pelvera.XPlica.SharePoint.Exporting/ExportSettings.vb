@@ -299,6 +299,11 @@ Public Class ExportSettings
     End If
    End If
    oADORecordset = Nothing
+   If Not IsNothing(oAdoConnection) Then
+    If oAdoConnection.IsConnectionStateOpened Then
+     oAdoConnection.Close()
+    End If
+   End If
    oAdoConnection = Nothing
   End Try
  End Sub
