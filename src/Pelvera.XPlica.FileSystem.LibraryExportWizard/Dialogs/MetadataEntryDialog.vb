@@ -136,10 +136,10 @@ Namespace Dialogs
         Protected Overrides Sub OnActivated(ByVal e As System.EventArgs)
             ' Activated fires each time the form regains focus; the static flag limits this setup
             ' to the first activation of this instance.
+            MyBase.OnActivated(e)
             Static activated As Boolean
             If Not activated Then
                 activated = True
-                MyBase.OnActivated(e)
                 Me.Refresh()
                 Me.Select()
 
