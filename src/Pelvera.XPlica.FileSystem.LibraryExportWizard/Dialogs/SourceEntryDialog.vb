@@ -27,11 +27,12 @@ Namespace Dialogs
                 Return Me._exportSourceEntries
             End Get
             Set(ByVal Value As ArrayList)
+                Dim newEntries As ArrayList = CType(Value.Clone, ArrayList)
                 Me._exportSourceEntries.Clear()
                 ' The old list is emptied before it is replaced, so any reference a caller took
                 ' from the getter is cleared too. Clone is shallow: the list is new but the
                 ' ExportSource objects are shared with the caller's list.
-                Me._exportSourceEntries = CType(Value.Clone, ArrayList)
+                Me._exportSourceEntries = newEntries
                 Me._exportSourceEntries.TrimToSize()
                 Me.LoadEntryView()
             End Set
