@@ -194,6 +194,16 @@ Namespace Dialogs
                         txtVersionNoEnd.SelectAll()
                         valid = False
                     End Try
+                ElseIf StartingVersionID < 0 Then
+                    MessageBox.Show("Specify valid version number", "Select file versions", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    txtVersionNoStart.Focus()
+                    txtVersionNoStart.SelectAll()
+                    valid = False
+                ElseIf EndingVersionID < 0 Then
+                    MessageBox.Show("Specify valid version number", "Select file versions", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    txtVersionNoEnd.Focus()
+                    txtVersionNoEnd.SelectAll()
+                    valid = False
                 ElseIf StartingVersionID > EndingVersionID Then
                     MessageBox.Show("End version range must be greater than Start version range", "Select file versions", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     txtVersionNoEnd.Focus()
