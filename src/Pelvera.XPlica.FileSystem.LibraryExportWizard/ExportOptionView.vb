@@ -23,8 +23,8 @@ Public Class ExportOptionView
             ' create a metadata file either.
             Me.optMetadataOnly.Checked = True
         End If
-        ' The navigator is marked dirty on every load, even if the user changes nothing.
-        Me.Navigator.IsDirty = True
+        ' Setting the options above marks the view dirty, so the flag is reset after loading.
+        Me.IsDirty = False
     End Sub
 
     ''' <summary>
@@ -70,7 +70,7 @@ Public Class ExportOptionView
     End Property
 
     ''' <summary>
-    ''' Setting Checked in code also raises this, so Initialize can mark the view dirty.
+    ''' Setting Checked in code also raises this, so Initialize resets the dirty flag afterwards.
     ''' </summary>
     Private Sub ExportOption_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optPhysicalAndMetadata.CheckedChanged, optMetadataOnly.CheckedChanged, optPhysicalOnly.CheckedChanged
         Me.IsDirty = True
