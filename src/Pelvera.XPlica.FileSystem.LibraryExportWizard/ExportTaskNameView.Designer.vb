@@ -201,10 +201,12 @@ Partial Public Class ExportTaskNameView
         '
         Me.nudMonthDay.Location = New System.Drawing.Point(64, 24)
         Me.nudMonthDay.Maximum = New Decimal(New Integer() {31, 0, 0, 0})
+        Me.nudMonthDay.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
         Me.nudMonthDay.Name = "nudMonthDay"
         Me.nudMonthDay.Size = New System.Drawing.Size(56, 21)
         Me.nudMonthDay.TabIndex = 1
         Me.nudMonthDay.Tag = "2"
+        Me.nudMonthDay.Value = New Decimal(New Integer() {1, 0, 0, 0})
         '
         'optDay
         '
