@@ -293,6 +293,7 @@ Partial Public Class TaskActivityViewer
                         'Add Errors, advanced logs
                         strQuery = "SELECT [Export Result], Remarks FROM ListItemProcessCountLog WHERE [Library Index] = " & CStr(libraryIndexSummaryLog)
                         hasLogs = False
+                        exportRemarks = ""
                         If adoRsActivityLogSubtotals.Open(strQuery) Then
                             If Not adoRsActivityLogSubtotals.EOF Then
                                 hasLogs = True
@@ -771,6 +772,7 @@ Partial Public Class TaskActivityViewer
             End If
         Catch exc As Exception
             ErrorLogger.ActiveErrorLogWriter.WriteToLog("TaskActivityViewer", "LoadErrorsActivityLog", exc)
+            Grid.OnEndGridLoad(Me.errorActivityView.ContentGrid, True)
         Finally
             If Not adoRsLibraries Is Nothing Then
                 If adoRsLibraries.IsRecordsetStateOpened Then
@@ -852,14 +854,14 @@ Partial Public Class TaskActivityViewer
         ' A cell counts as a link only when it is both underlined and exactly RGB(0, 0, 255),
         ' as the loaders set on library rows. The pointer is reset first, so it returns to the
         ' default when the mouse leaves a link.
-        If flexGrid.Cell(VSFlex7U.CellPropertySettings.flexcpFontUnderline, flexGrid.MouseRow, flexGrid.MouseCol) = True And flexGrid.Cell(VSFlex7U.CellPropertySettings.flexcpForeColor, flexGrid.MouseRow, flexGrid.MouseCol) = RGB(0, 0, 255) Then
+        If flexGrid.MouseRow >= 0 AndAlso flexGrid.MouseCol >= 0 AndAlso (flexGrid.Cell(VSFlex7U.CellPropertySettings.flexcpFontUnderline, flexGrid.MouseRow, flexGrid.MouseCol) = True And flexGrid.Cell(VSFlex7U.CellPropertySettings.flexcpForeColor, flexGrid.MouseRow, flexGrid.MouseCol) = RGB(0, 0, 255)) Then
             flexGrid.MousePointer = VSFlex7U.MousePointerSettings.flexHand
         End If
     End Sub
 
     Private Sub OnGridMouseDownEvent(ByVal sender As Object, ByVal e As AxVSFlex7U._IVSFlexGridEvents_MouseDownEvent)
         Dim flexGrid As AxVSFlex7U.AxVSFlexGrid = CType(sender, AxVSFlex7U.AxVSFlexGrid)
-        If flexGrid.Cell(VSFlex7U.CellPropertySettings.flexcpFontUnderline, flexGrid.MouseRow, flexGrid.MouseCol) = True And flexGrid.Cell(VSFlex7U.CellPropertySettings.flexcpForeColor, flexGrid.MouseRow, flexGrid.MouseCol) = RGB(0, 0, 255) Then
+        If flexGrid.MouseRow >= 0 AndAlso flexGrid.MouseCol >= 0 AndAlso (flexGrid.Cell(VSFlex7U.CellPropertySettings.flexcpFontUnderline, flexGrid.MouseRow, flexGrid.MouseCol) = True And flexGrid.Cell(VSFlex7U.CellPropertySettings.flexcpForeColor, flexGrid.MouseRow, flexGrid.MouseCol) = RGB(0, 0, 255)) Then
             ' Column 0 holds the library URL and column 1 the destination path, and both are
             ' marked as links.
             Dim libraryUrl As String = flexGrid.TextMatrix(flexGrid.MouseRow, flexGrid.MouseCol)
