@@ -258,12 +258,11 @@ Partial Public Class TaskRunner
         Try
             If Not fsActivityLog Is Nothing Then
                 If Not LibSourceListItem.SourceUrl Is Nothing Then
-                    ' Stripping the prefix assumes Source begins with LibraryUrl and is at
-                    ' least as long. A shorter string throws, the exception is logged, and the
-                    ' row and counts for that event are skipped. With a 30-character library
+                    ' Stripping the prefix assumes Source begins with LibraryUrl. A string no
+                    ' longer than the prefix is written as empty. With a 30-character library
                     ' URL and a 45-character source, the last 15 characters are kept.
-                    Dim strSource As String = If(status.Source Is Nothing, "", status.Source.Substring(LibSourceListItem.LibraryUrl.Length))
-                    Dim strDestination As String = If(status.Destination Is Nothing, "", status.Destination.Substring(LibSourceList.DestinationPath.Length))
+                    Dim strSource As String = If(status.Source Is Nothing OrElse status.Source.Length <= LibSourceListItem.LibraryUrl.Length, "", status.Source.Substring(LibSourceListItem.LibraryUrl.Length))
+                    Dim strDestination As String = If(status.Destination Is Nothing OrElse status.Destination.Length <= LibSourceList.DestinationPath.Length, "", status.Destination.Substring(LibSourceList.DestinationPath.Length))
                     strActivityLog.AppendFormat("{0},{1},{2},{3},", Text.DoubleQuotes(LibSourceListItem.LibraryIndex), Text.DoubleQuotes(LibSourceListItem.SourceIndex), Text.DoubleQuotes(strSource), Text.DoubleQuotes(strDestination))
                     strActivityLog.AppendFormat("{0},{1},{2},{3},{4}", Text.DoubleQuotes(status.Size), Text.DoubleQuotes(status.VersionID), Text.DoubleQuotes(status.ActionResult), Text.DoubleQuotes(IIf(status.Metadata Is Nothing, "", status.Metadata)), Text.DoubleQuotes(IIf(status.Remarks Is Nothing, "", status.Remarks)))
                     fsActivityLog.WriteLine(strActivityLog.ToString())
@@ -401,7 +400,7 @@ Partial Public Class TaskRunner
         Try
             If Not fsErrorActivityLog Is Nothing Then
                 ' Unlike the other CSV files, the two indexes are written without quotes.
-                strActivityLog.AppendFormat("{0},{1},{2},{3},{4},{5},", libraryIndex, sourceIndex, Text.DoubleQuotes(source), Text.DoubleQuotes(destination), Text.DoubleQuotes(versionID), Text.DoubleQuotes(remarks))
+                strActivityLog.AppendFormat("{0},{1},{2},{3},{4},{5}", libraryIndex, sourceIndex, Text.DoubleQuotes(source), Text.DoubleQuotes(destination), Text.DoubleQuotes(versionID), Text.DoubleQuotes(remarks))
                 fsErrorActivityLog.WriteLine(strActivityLog.ToString())
                 fsErrorActivityLog.Flush()
             End If
