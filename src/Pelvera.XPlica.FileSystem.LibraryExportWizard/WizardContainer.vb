@@ -455,6 +455,7 @@ Public Class WizardContainer
     ''' With no current view, Navigate shows the first view whatever direction it is given.
     ''' </summary>
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
+        MyBase.OnLoad(e)
         Navigate(NAVIGATE_NEXT)
     End Sub
 
@@ -467,6 +468,7 @@ Public Class WizardContainer
             Me.Text = WizardName & " - " & model.ExportTaskName
             model.LoadExportSources()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, WizardName, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
 
