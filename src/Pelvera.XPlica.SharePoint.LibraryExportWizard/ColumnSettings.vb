@@ -140,6 +140,7 @@ Public Class ColumnSettings
                 Next
                 GrdDetails.AutoSize(0, GrdDetails.Cols - 1)
             End If
+            lfrmColumnSettings.Dispose()
             lfrmColumnSettings = Nothing
         End If
     End Sub
