@@ -43,9 +43,11 @@ Partial Public Class CustomMessageBoxdlg
 
 	Protected Overrides Sub OnActivated(ByVal e As System.EventArgs)
 		MyBase.OnActivated(e)
-		' Requires the default button index to match a button, so that AcceptButton is set by
-		' the time the dialog activates.
-		CType(Me.AcceptButton, Button).Focus()
+		' Focuses the default button when the default button index matched a button, so that
+		' AcceptButton is set by the time the dialog activates.
+		If Me.AcceptButton IsNot Nothing Then
+			CType(Me.AcceptButton, Button).Focus()
+		End If
 	End Sub
 
 	'show the dialog with the specified parameters
