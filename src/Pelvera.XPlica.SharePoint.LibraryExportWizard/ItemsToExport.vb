@@ -112,6 +112,7 @@ Public Class ItemsToExport
             RaiseEvent StatusChanged(frm.HasLibraryItemsChanged)
 
         End If
+        frm.Dispose()
         frm = Nothing
 
 
