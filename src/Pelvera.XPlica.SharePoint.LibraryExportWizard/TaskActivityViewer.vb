@@ -28,10 +28,10 @@ Public Class TaskActivityViewer : Inherits TaskActivityViewerBase
     Private Const TabTitleErrors As String = "Errors"
     Private Const TabTitleSettings As String = "Task Settings"
 
-    Private Const TabDescSummary As String = "Displays the export settings of this task at the time of export"
-    Private Const TabDescDetails As String = "Displays the summary of the export process"
+    Private Const TabDescSummary As String = "Displays the summary of the export process"
+    Private Const TabDescDetails As String = "Displays a detailed report of the exprot process"
     Private Const TabDescErrors As String = "Displays the errors occurred in the export"
-    Private Const TabDescSettings As String = "Displays a detailed report of the exprot process"
+    Private Const TabDescSettings As String = "Displays the export settings of this task at the time of export"
 
 #End Region
 
@@ -260,9 +260,9 @@ Public Class TaskActivityViewer : Inherits TaskActivityViewerBase
     ''' </summary>
     Private Sub LoadExportSummary()
 
-        Dim adoConn As Pelvera.Application.Data.AdoConnection
-        Dim rsSource As Pelvera.Application.Data.AdoRecordset
-        Dim rsColumns As Pelvera.Application.Data.AdoRecordset
+        Dim adoConn As Pelvera.Application.Data.AdoConnection = Nothing
+        Dim rsSource As Pelvera.Application.Data.AdoRecordset = Nothing
+        Dim rsColumns As Pelvera.Application.Data.AdoRecordset = Nothing
         Dim dblCounter As Double
         Dim dblCount As Double
         Dim strSQL As String = ""
@@ -429,6 +429,28 @@ Public Class TaskActivityViewer : Inherits TaskActivityViewerBase
         Catch excp As Exception
             ErrorLogger.ActiveErrorLogWriter.WriteToLog(Me.GetType.ToString, System.Reflection.MethodInfo.GetCurrentMethod.Name, "Exception", Err.Number, Err.Description)
         Finally
+            If Not IsNothing(rsSource) Then
+                If rsSource.IsRecordsetStateOpened Then
+                    rsSource.Close()
+                End If
+            End If
+
+            If Not IsNothing(rsColumns) Then
+                If rsColumns.IsRecordsetStateOpened Then
+                    rsColumns.Close()
+                End If
+            End If
+
+            If Not IsNothing(adoConn) Then
+                If adoConn.IsConnectionStateOpened Then
+                    adoConn.Close()
+                End If
+            End If
+
+            rsSource = Nothing
+            rsColumns = Nothing
+            adoConn = Nothing
+
             UpdateProgress("Loading summary...", 100)
             ' Turned back on here so that a failure part way through does not leave the grid
             ' unpainted.
@@ -984,14 +1006,14 @@ MoveNextRecord:
 
         ' A cell counts as a link only when its text starts with "http" and its fore color is
         ' exactly RGB(0, 0, 255). Both conditions are also checked in OnGridMouseDownEvent.
-        If (Grid.TextMatrix(Grid.MouseRow, Grid.MouseCol).StartsWith("http") And Grid.Cell(flexcpForeColor, Grid.MouseRow, Grid.MouseCol) = RGB(0, 0, 255)) Then
+        If Grid.MouseRow >= 0 AndAlso Grid.MouseCol >= 0 AndAlso (Grid.TextMatrix(Grid.MouseRow, Grid.MouseCol).StartsWith("http") And Grid.Cell(flexcpForeColor, Grid.MouseRow, Grid.MouseCol) = RGB(0, 0, 255)) Then
             Grid.MousePointer = MousePointerSettings.flexHand
         End If
     End Sub
 
     Private Sub OnGridMouseDownEvent(ByVal sender As Object, ByVal e As AxVSFlex7U._IVSFlexGridEvents_MouseDownEvent)
-        If sender.TextMatrix(sender.MouseRow, sender.MouseCol).StartsWith("http") And _
-                CType(sender, AxVSFlex7U.AxVSFlexGrid).Cell(flexcpForeColor, sender.MouseRow, sender.MouseCol) = RGB(0, 0, 255) Then
+        If sender.MouseRow >= 0 AndAlso sender.MouseCol >= 0 AndAlso (sender.TextMatrix(sender.MouseRow, sender.MouseCol).StartsWith("http") And _
+                CType(sender, AxVSFlex7U.AxVSFlexGrid).Cell(flexcpForeColor, sender.MouseRow, sender.MouseCol) = RGB(0, 0, 255)) Then
             ' Opens the cell text with the shell's default handler for it.
             Process.Start(sender.TextMatrix(sender.MouseRow, sender.MouseCol))
         End If
