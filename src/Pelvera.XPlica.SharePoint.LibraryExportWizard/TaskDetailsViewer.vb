@@ -70,15 +70,19 @@ Public Class TaskDetailsViewer
         ' The row count is taken from the settings before Load fills the grid, so Count is
         ' known in advance.
         Me._count = CInt(ExportManager.GetRowsRequired(LObjExportSettings, 3))
+        RemoveHandler ContentGrid.BeforeRowColChange, AddressOf OnGridBeforeRowColChange
         AddHandler ContentGrid.BeforeRowColChange, AddressOf OnGridBeforeRowColChange
     End Sub
 
     Public Overrides Sub Load()
         MyBase.Load()
-        ExportManager.FillData(LObjExportSettings, ContentGrid, True, Me.processStatusUpdater, Me.StartProcessIndex, Me.TotalProcessCount)
-        ' The settings are released here, so running Load again needs a new Initialize.
-        LObjExportSettings.Dispose()
-        LObjExportSettings = Nothing
+        Try
+            ExportManager.FillData(LObjExportSettings, ContentGrid, True, Me.processStatusUpdater, Me.StartProcessIndex, Me.TotalProcessCount)
+        Finally
+            ' The settings are released here, so running Load again needs a new Initialize.
+            LObjExportSettings.Dispose()
+            LObjExportSettings = Nothing
+        End Try
     End Sub
 
 #End Region
@@ -96,13 +100,15 @@ Public Class TaskDetailsViewer
                     sender.Row = e.newRow + 1
                 End If
             Else
-                sender.Row = e.newRow - 1
+                If e.newRow - 1 >= 0 Then
+                    sender.Row = e.newRow - 1
 
-                ' Going up, this keeps stepping past hidden rows so the selection lands on a
-                ' visible one.
-                While sender.get_RowHidden(sender.Row)
-                    sender.Row -= 1
-                End While
+                    ' Going up, this keeps stepping past hidden rows so the selection lands on a
+                    ' visible one.
+                    While sender.Row > 0 AndAlso sender.get_RowHidden(sender.Row)
+                        sender.Row -= 1
+                    End While
+                End If
             End If
         End If
     End Sub
