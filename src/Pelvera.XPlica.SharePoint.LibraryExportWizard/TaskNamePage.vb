@@ -529,6 +529,8 @@ Public Class TaskNamePage
             Case 0, 1, 2 ' Daily, Weekly, Monthly
                 ExportSettings.ScheduleSettings.StartDate = Today
                 ExportSettings.ScheduleSettings.StartTime = dtpStartTime.Value.ToString("HH:mm")
+            Case 3 ' Once
+                ExportSettings.ScheduleSettings.StartTime = dtpStartTime.Value.ToString("HH:mm")
         End Select
     End Sub
 
