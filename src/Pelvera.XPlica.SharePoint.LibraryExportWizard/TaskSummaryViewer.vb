@@ -61,10 +61,13 @@ Public Class TaskSummaryViewer
 
     Public Overrides Sub Load()
         MyBase.Load()
-        ExportManager.FillData(LObjExportSettings, ContentGrid, True, Me.processStatusUpdater, Me.StartProcessIndex, Me.TotalProcessCount)
-        ' The settings are released once the grid is filled.
-        LObjExportSettings.Dispose()
-        LObjExportSettings = Nothing
+        Try
+            ExportManager.FillData(LObjExportSettings, ContentGrid, True, Me.processStatusUpdater, Me.StartProcessIndex, Me.TotalProcessCount)
+        Finally
+            ' The settings are released once the grid is filled or filling fails.
+            LObjExportSettings.Dispose()
+            LObjExportSettings = Nothing
+        End Try
     End Sub
 
 #End Region
