@@ -62,6 +62,7 @@ Partial Public Class VersionSettings
                     GrdDetails.AutoSize(0, GrdDetails.Cols - 1)
                 End If
             End If
+            .Dispose()
         End With
     End Sub
 End Class
