@@ -853,7 +853,6 @@ Public Class frmAddItems
         strDestinationLibrary = Me.GrdDetails.TextMatrix(intSourceLibraryRow, 1)
         If strLocationPath <> "" Then
             strLocationPath = Mid(strLocationPath, Len(strDestinationLibrary) + 1)
-            If strLocationPath = "/" Then strDestinationLibrary = ""
         End If
 
         If byDeletionLevel = 2 Then
@@ -871,7 +870,7 @@ Public Class frmAddItems
         If byDeletionLevel = 1 Then
             If Me.ExportSettings.Items.Item(strSourceLibrary).DestinationLibraries.Item(strDestinationLibrary).Locations.Count > 1 Then
                 Me.ExportSettings.Items.Item(strSourceLibrary).DestinationLibraries.Item(strDestinationLibrary).Locations.Remove(strLocationPath)
-                Me.GrdDetails.GetNode(Me.GrdDetails.Row).RemoveNode()
+                Me.GrdDetails.GetNode(intRowToRemove).RemoveNode()
             Else
                 byDeletionLevel = 0
             End If
