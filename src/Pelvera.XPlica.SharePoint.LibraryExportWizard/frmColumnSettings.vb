@@ -220,6 +220,7 @@ Public Class frmColumnSettings
             Next
             mblnHasDataChanged = True
         End If
+        frmDlgApplyTo.Dispose()
     End Sub
 
     Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOK.Click
