@@ -209,6 +209,9 @@ Partial Public Class frmLibraryExportWizard
             ' Err.Erl reports the last numbered label reached in the Try block. This shows whether
             ' SaveAs, Save or the RunTaskNow update failed.
             ErrorLogger.ActiveErrorLogWriter.WriteToLog(Me.GetType().ToString(), System.Reflection.MethodInfo.GetCurrentMethod.Name, Err.Erl, Err.Number, Err.Description)
+            Cursor.Current = Cursors.Default
+            MessageBox.Show(Me, "The export task could not be saved." & ControlChars.NewLine & ControlChars.NewLine & _
+                Ex.Message, "Export Task Wizard (To SharePoint Library)", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         Cursor.Current = Cursors.Default
     End Sub
