@@ -150,6 +150,7 @@ Public Class AboutDialog
         v = New LicenseViewer
         v.LoadLicense()
         v.ShowDialog(Me)
+        v.Dispose()
 
     End Sub
 
