@@ -138,6 +138,14 @@ Public Class StartTests
 
         Dim cleaner As New XPlica.Dialogs.TaskHistoryCleaner
         cleaner.Show()
+        ' A pasted negative day count is refused; it would put the cutoff in the future.
+        FormDriver.Find(Of CheckBox)(cleaner, "chkRetainByDays").Checked = True
+        FormDriver.Find(Of TextBox)(cleaner, "txtRetainByDays").Text = "-1"
+        Using closer As New FormDriver
+            FormDriver.Find(Of Button)(cleaner, "cmdCleanup").PerformClick()
+            Assert.Equal({"MessageBoxForm"}, closer.Opened.ToArray())
+        End Using
+        Assert.False(cleaner.IsDirty)
         FormDriver.Find(Of CheckBox)(cleaner, "chkRetainByRuns").Checked = True
         FormDriver.Find(Of CheckBox)(cleaner, "chkRetainByDays").Checked = False
         FormDriver.Find(Of TextBox)(cleaner, "txtRetainByRuns").Text = "1"

@@ -129,6 +129,7 @@ Public Class TaskHistoryCleaner
         If chkRetainByRuns.Checked Then
             Try
                 RetainRecordCount = Convert.ToInt32(txtRetainByRuns.Text)
+                If RetainRecordCount < 0 Then Throw New System.FormatException()
             Catch objException
                 MessageBox.Show("Specify valid number of runs", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 bIsValid = False
@@ -143,6 +144,7 @@ Public Class TaskHistoryCleaner
             Dim dRetainFactor As Int32
             Try
                 dRetainFactor = Convert.ToInt32(txtRetainByDays.Text)
+                If dRetainFactor < 0 Then Throw New System.FormatException()
                 ' With 7 days, the cutoff is midnight seven days before today, and runs that
                 ' started before that midnight are removed.
                 RetainRecordDate = DateTime.Today.AddDays(dRetainFactor * -1)
@@ -177,7 +179,7 @@ Public Class TaskHistoryCleaner
             ' they cannot change meanwhile.
             bRetainByRunCount = chkRetainByRuns.Checked
             bRetainByDays = chkRetainByDays.Checked
-            Cursor = Cursors.WaitCursor
+            Me.Invoke(New BooleanCallback(AddressOf SetWaitCursor), New Object() {True})
             OnProcessStatusUpdate("Preparing to clean...", 0)
             'Connect to the xplicaglobalsettings
             adoCnGlobalSettings = New AdoConnection("XPlicaGlobalSettings.mdb")
@@ -217,6 +219,8 @@ Public Class TaskHistoryCleaner
             ErrorLogger.ActiveErrorLogWriter.WriteToLog("TaskHistoryCleaner", "CleanupTaskHistory", objAdoConnectionException.Message)
         Catch objAdoRecordsetException As AdoRecordsetException
             ErrorLogger.ActiveErrorLogWriter.WriteToLog("TaskHistoryCleaner", "CleanupTaskHistory", objAdoRecordsetException.Message)
+        Catch objException As System.Exception
+            ErrorLogger.ActiveErrorLogWriter.WriteToLog("TaskHistoryCleaner", "CleanupTaskHistory", objException.Message)
 
         Finally
             If adoRecordset Is Nothing = False AndAlso _
@@ -236,7 +240,7 @@ Public Class TaskHistoryCleaner
             OnProcessStatusUpdate("Completed.", 0)
 
             Me.Invoke(invalidateControlsCallBack, New Object() {True})
-            Me.Cursor = Cursors.Default
+            Me.Invoke(New BooleanCallback(AddressOf SetWaitCursor), New Object() {False})
         End Try
     End Sub
 
@@ -328,9 +332,21 @@ Public Class TaskHistoryCleaner
     End Sub
 
     Private Sub updatableObject_ProcessStatusUpdate(ByVal sender As Object, ByVal e As ProcessStatusUpdateEventArgs) Handles updatableObject.ProcessStatusUpdate
+        If Me.InvokeRequired Then
+            Me.Invoke(New StatusUpdateCallback(AddressOf updatableObject_ProcessStatusUpdate), New Object() {sender, e})
+            Exit Sub
+        End If
         lblTaskName.Text = e.StatusText
         lblTaskName.Refresh()
         CleanupProgress.Value = e.PercentageCompleted
+    End Sub
+
+    Private Sub SetWaitCursor(ByVal value As Boolean)
+        If value Then
+            Cursor = Cursors.WaitCursor
+        Else
+            Cursor = Cursors.Default
+        End If
     End Sub
 
 #End Region
@@ -342,6 +358,7 @@ Public Class TaskHistoryCleaner
     Private RetainRecordDate As Date
     Private invalidateControlsCallBack As BooleanCallback
     Private Delegate Sub BooleanCallback(ByVal value As Boolean)
+    Private Delegate Sub StatusUpdateCallback(ByVal sender As Object, ByVal e As ProcessStatusUpdateEventArgs)
 
 #End Region
 
