@@ -526,15 +526,16 @@ Public Class TaskHistoryViewer
                     ' Jet reads a #...# date literal month first, hence the MM-dd-yyyy format.
                     If taskHistoryFinder.Open("SELECT * FROM TaskHistory WHERE [Unlock] = TRUE AND [Start Time] >= #" & Format(fromDate, "MM-dd-yyyy") & "# ORDER BY [Start Time] DESC") Then
                         TaskHistoryIndex = 0
-                        ' This starts as the number of runs in the date window; each task node
-                        ' added below adds one, so it ends as the count of grid body rows.
-                        TaskHistoryCount = taskHistoryFinder.RecordCount
+                        ' This starts at 0; each task node and run row added below adds one, so
+                        ' it ends as the count of grid body rows.
+                        TaskHistoryCount = 0
 
                         'Initialize progress bar 
                         processIndex = 0
-                        processCount = TaskHistoryCount
+                        processCount = taskHistoryFinder.RecordCount
 
                         TaskHistoryItems.Clear()
+                        TaskHistoryGrid.Rows = TaskHistoryGrid.FixedRows
 
                         'Process start
                         processStatusUpdater.OnProcessStatusUpdate("Loading task history...")
@@ -583,7 +584,7 @@ Public Class TaskHistoryViewer
                                 dataItem.Append(ControlChars.Tab)
                                 dataItem.Append(historyEndTime)
                                 dataItem.Append(ControlChars.Tab)
-                                dataItem.Append(String.Format("{0:00}:{1:00}:{2:00}", historyElapsedTime.Hours, historyElapsedTime.Minutes, historyElapsedTime.Seconds))
+                                dataItem.Append(String.Format("{0:00}:{1:00}:{2:00}", historyElapsedTime.Days * 24 + historyElapsedTime.Hours, historyElapsedTime.Minutes, historyElapsedTime.Seconds))
                                 dataItem.Append(ControlChars.Tab)
                                 dataItem.Append(taskHistoryFinder.Fields("Remarks"))
 
@@ -598,6 +599,7 @@ Public Class TaskHistoryViewer
                                 'Add data item to grid
                                 TaskHistoryGrid.AddItem(dataItem.ToString)
                                 index = TaskHistoryGrid.Rows - 1
+                                TaskHistoryCount += 1
                                 If historyUnread Then
                                     'Indicates unread item 
                                     TaskHistoryGrid.Cell(CellPropertySettings.flexcpFontBold, index, 1, index, 4) = True
@@ -690,6 +692,7 @@ Public Class TaskHistoryViewer
         Dim removeDate As DateTime
         Dim totalRowCount As Integer
         Dim currentProcessCount As Integer
+        Dim removedCount As Integer
         Dim activeSql As String
         Dim parentRowIndex As Integer
 
@@ -731,7 +734,9 @@ Public Class TaskHistoryViewer
 
                         ' A run's database row is deleted only after its folder was deleted.
                         If DeleteTaskHistoryFolder(CStr(taskHistoryFinder.Fields("Activity Log Path")), False) Then
-                            DeleteTaskHistory(historyTaskName, historyStartTime, settingsConnection)
+                            If DeleteTaskHistory(historyTaskName, historyStartTime, settingsConnection) Then
+                                removedCount += 1
+                            End If
                         End If
 
                         currentProcessCount += 1
@@ -742,7 +747,11 @@ Public Class TaskHistoryViewer
                         taskHistoryFinder.MoveNext()
                     End While
 
-                    If bRemoveAll Then
+                    If removedCount < totalRowCount Then
+                        ' Some runs were kept, so the list is loaded again from the table.
+                        _cancelLoad = False
+                        LoadTaskHistory()
+                    ElseIf bRemoveAll Then
                         ' Setting Rows to 1 keeps only the header row.
                         TaskHistoryGrid.Rows = 1
                         TaskHistoryIndex = 0
@@ -874,6 +883,7 @@ Public Class TaskHistoryViewer
                 ' SetFlagAsRead; logViewer is only set while it is open.
                 logViewer = New ActivityLogViewer(Me, activeTaskActivityViewer)
                 logViewer.ShowDialog(Me)
+                logViewer.Dispose()
                 activeTaskActivityViewer = Nothing
                 logViewer = Nothing
             End If
