@@ -106,10 +106,11 @@ Partial Public Class ExportTaskCopier
                 Cursor.Current = Cursors.WaitCursor
                 OnProcessStatusUpdate("Coping task settings into " & Pelvera.Application.Text.Quotes(DestinationName) & "...")
                 Me._taskManager.CopyTask(SourceName, DestinationName, UserName, Password)
+                Me.DialogResult = DialogResult.OK
             Catch ex As Exception
                 ErrorLogger.ActiveErrorLogWriter.WriteToLog("ExportTaskCopier", "cmdOK_Click", SourceName, ex.Message)
-            Finally
-                Me.DialogResult = DialogResult.OK
+                Cursor.Current = Cursors.Default
+                MessageBox.Show(Me, "Unable to copy the task." & ControlChars.CrLf & ControlChars.CrLf & ex.Message, "Copy Task", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
     End Sub
