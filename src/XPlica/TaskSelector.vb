@@ -32,7 +32,8 @@ Public Class TaskSelector : Inherits System.Windows.Forms.Form
     End Sub
 #Region "Event Handlers"
     Private Sub TaskView_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TaskView.SelectedIndexChanged
-        Dim item As ListViewItem = TaskView.FocusedItem
+        Dim item As ListViewItem = Nothing
+        If TaskView.SelectedItems.Count > 0 Then item = TaskView.SelectedItems(0)
         If Not item Is Nothing Then
             If Not item.Tag Is Nothing AndAlso TypeOf item.Tag Is TaskType Then
                 _taskType = CType(item.Tag, TaskType)
