@@ -768,6 +768,8 @@ Partial Public Class ExportTaskNameView
             Case 0, 1, 2
                 InternalModel.ScheduleSettings.StartDate = Date.Today
                 InternalModel.ScheduleSettings.StartTime = dtpStartTime.Value.ToString("HH:mm")
+            Case 3 ' Once
+                InternalModel.ScheduleSettings.StartTime = dtpStartTime.Value.ToString("HH:mm")
         End Select
     End Sub
 
