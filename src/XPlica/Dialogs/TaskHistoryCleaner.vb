@@ -333,7 +333,7 @@ Public Class TaskHistoryCleaner
 
     Private Sub updatableObject_ProcessStatusUpdate(ByVal sender As Object, ByVal e As ProcessStatusUpdateEventArgs) Handles updatableObject.ProcessStatusUpdate
         If Me.InvokeRequired Then
-            Me.Invoke(New StatusUpdateCallback(AddressOf updatableObject_ProcessStatusUpdate), New Object() {sender, e})
+            Me.Invoke(New IProcessStatusUpdatable.ProcessStatusUpdateEventHandler(AddressOf updatableObject_ProcessStatusUpdate), New Object() {sender, e})
             Exit Sub
         End If
         lblTaskName.Text = e.StatusText
@@ -358,7 +358,6 @@ Public Class TaskHistoryCleaner
     Private RetainRecordDate As Date
     Private invalidateControlsCallBack As BooleanCallback
     Private Delegate Sub BooleanCallback(ByVal value As Boolean)
-    Private Delegate Sub StatusUpdateCallback(ByVal sender As Object, ByVal e As ProcessStatusUpdateEventArgs)
 
 #End Region
 
