@@ -248,17 +248,22 @@ Public Class SPTreeView
 
     Private Sub LoadAreaContent(ByVal areaNode As SPTreeNode)
         Dim portalContext As PortalContext
+        Dim site As SPSite = Nothing
         Dim web As SPWeb = Nothing
         Dim tempArea As Area
+        Dim currentSite As SPSite = Nothing
         Dim currentWeb As SPWeb = Nothing
         If (Not areaNode Is Nothing AndAlso areaNode.Type = SPTreeNodeType.Area) Then
             processStatusUpdater.OnProcessStatusUpdate("Loading '" & areaNode.Url & "'")
             Try
                 ' The portal site and its context are opened from the node's Guid, while the
-                ' area's own web is opened from its Url. Both webs are closed in Finally.
-                web = New SPSite(areaNode.Guid).OpenWeb
+                ' area's own web is opened from its Url. Both webs and their sites are closed in
+                ' Finally.
+                site = New SPSite(areaNode.Guid)
+                web = site.OpenWeb
                 portalContext = PortalApplication.GetContext(areaNode.Guid)
-                currentWeb = New SPSite(CStr(areaNode.Url)).OpenWeb
+                currentSite = New SPSite(CStr(areaNode.Url))
+                currentWeb = currentSite.OpenWeb
                 currentWeb.Lists.IncludeRootFolder = True
                 tempArea = AreaManager.GetArea(portalContext, currentWeb.ID)
 
@@ -282,18 +287,24 @@ Public Class SPTreeView
                 portalContext = Nothing
                 If Not currentWeb Is Nothing Then currentWeb.Close()
                 currentWeb = Nothing
+                If Not currentSite Is Nothing Then currentSite.Dispose()
+                currentSite = Nothing
                 If Not web Is Nothing Then web.Close()
                 web = Nothing
+                If Not site Is Nothing Then site.Dispose()
+                site = Nothing
             End Try
         End If
     End Sub
 
     Private Sub LoadSiteContent(ByVal siteNode As SPTreeNode)
         If (Not siteNode Is Nothing AndAlso (siteNode.Type = SPTreeNodeType.Site Or siteNode.Type = SPTreeNodeType.Web)) Then
+            Dim site As SPSite = Nothing
             Dim web As SPWeb = Nothing
             processStatusUpdater.OnProcessStatusUpdate("Loading '" & siteNode.Url & "'")
             Try
-                web = New SPSite(siteNode.Url).OpenWeb
+                site = New SPSite(siteNode.Url)
+                web = site.OpenWeb
                 If (Not web Is Nothing) Then
                     web.Lists.IncludeRootFolder = True
                     ' The progress total covers subwebs plus lists, and the libraries step is
@@ -323,6 +334,8 @@ Public Class SPTreeView
             Finally
                 If Not web Is Nothing Then web.Close()
                 web = Nothing
+                If Not site Is Nothing Then site.Dispose()
+                site = Nothing
             End Try
         End If
     End Sub
@@ -330,13 +343,15 @@ Public Class SPTreeView
     Private Sub LoadLibraryContent(ByVal libraryNode As SPTreeNode, Optional ByVal filesOnly As Boolean = False)
         If (Not libraryNode Is Nothing AndAlso (libraryNode.Type = SPTreeNodeType.Library Or libraryNode.Type = SPTreeNodeType.Folder)) Then
 
+            Dim site As SPSite = Nothing
             Dim web As SPWeb = Nothing
             Dim folder As SPFolder = Nothing
             Dim list As SPList = Nothing
 
             processStatusUpdater.OnProcessStatusUpdate("Loading '" & libraryNode.Url & "'")
             Try
-                web = New SPSite(libraryNode.Url).OpenWeb
+                site = New SPSite(libraryNode.Url)
+                web = site.OpenWeb
                 If (Not web Is Nothing) Then
                     ' Supporting folders are excluded, and the root folder is included so the
                     ' library's own folder can be resolved.
@@ -381,6 +396,8 @@ Public Class SPTreeView
                     web.Dispose()
                 End If
                 web = Nothing
+                If Not site Is Nothing Then site.Dispose()
+                site = Nothing
             End Try
         End If
     End Sub
@@ -529,6 +546,7 @@ Public Class SPTreeView
     Private Sub LoadAllAreas(ByVal areaNode As SPTreeNode, ByVal portalWeb As SPWeb, ByVal parentArea As Area, ByVal areaWeb As SPWeb)
         ' The members of an area are read late-bound: only the portal server defines them.
         Dim subArea As Object
+        Dim subAreaSite As SPSite = Nothing
         Dim subAreaWeb As SPWeb = Nothing
         Dim currentNode As SPTreeNode
         Dim processIndex As Integer = startProcessIndex
@@ -537,7 +555,8 @@ Public Class SPTreeView
             Try
                 ' An area is a web of the portal site. Its web URL may be server-relative, so it
                 ' is resolved against the portal web.
-                subAreaWeb = New SPSite(New Uri(New Uri(portalWeb.Url), CStr(subArea.WebUrl)).ToString()).OpenWeb
+                subAreaSite = New SPSite(New Uri(New Uri(portalWeb.Url), CStr(subArea.WebUrl)).ToString())
+                subAreaWeb = subAreaSite.OpenWeb
                 processStatusUpdater.OnProcessStatusUpdate("Loading area '" & subAreaWeb.Url & "'", processIndex / (totalProcessCount) * 100)
                 ' Area nodes keep the portal site id, which LoadAreaContent needs.
                 currentNode = New SPTreeNode(SPTreeNodeType.Area, GetNodeText(subAreaWeb), areaNode.Guid, subAreaWeb.Url)
@@ -552,6 +571,8 @@ Public Class SPTreeView
                     subAreaWeb.Dispose()
                 End If
                 subAreaWeb = Nothing
+                If Not subAreaSite Is Nothing Then subAreaSite.Dispose()
+                subAreaSite = Nothing
             End Try
         Next
     End Sub
@@ -780,8 +801,6 @@ Public Class SPTreeView
                 Case Keys.F5
                     ' F5 reloads the selected node's children from the server.
                     Me.Reload(SelectedNode)
-                Case Else
-                    MyBase.OnKeyUp(e)
             End Select
         Catch ex As Exception
             ErrorLogger.ActiveErrorLogWriter.WriteToLog("SPTreeView", "OnKeyUp", ex.Message)

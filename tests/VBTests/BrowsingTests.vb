@@ -89,6 +89,12 @@ Public Class BrowsingTests
 
         Assert.Equal(New String() {"2024|Folder", "Summary.txt|File"}, Rows(tree))
         Assert.Equal("http://localhost:47101/Shared Documents/Reports", folder.Url)
+
+        ' A key other than F5 reaches the tree's KeyUp subscribers once.
+        Dim keyUps As Integer = 0
+        AddHandler tree.KeyUp, Sub(sender, e) keyUps += 1
+        GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tree, New Object() {New KeyEventArgs(Keys.Down)})
+        Assert.Equal(1, keyUps)
         Assert.Empty(log.Entries)
     End Sub
 
