@@ -148,6 +148,7 @@ namespace Pelvera.SharePoint.Administration
 		{
 			// The GUID passed to PortalApplication.GetContext is also used to open the site, so it
 			// must satisfy both calls.
+			SPSite				siteObj = null;
 			SPWeb				webObj = null;
 			PortalContext		context=null;	
 			Area				currentArea=null;
@@ -158,7 +159,8 @@ namespace Pelvera.SharePoint.Administration
 				context = PortalApplication.GetContext(areaGuid);
 
 				// This statement gets the root web of the site.
-				webObj = new SPSite(areaGuid).OpenWeb();
+				siteObj = new SPSite(areaGuid);
+				webObj = siteObj.OpenWeb();
 
 				// The area is looked up by the root web id, so the result is the area for that
 				// root web.
@@ -166,7 +168,6 @@ namespace Pelvera.SharePoint.Administration
 				
 				//It is very important to call Dispose and close methods of the opened SPWeb object once done.
 				webObj.Close();		
-				// Not reached if GetArea throws, leaving the web open.
 				webObj.Dispose();
 				webObj=null;
 
@@ -176,6 +177,17 @@ namespace Pelvera.SharePoint.Administration
 			catch(Exception exp)
 			{
 				throw exp;
+			}
+			finally
+			{
+				// If GetArea throws, the web is still open here.
+				if(null!=webObj)
+				{
+					webObj.Close();
+					webObj.Dispose();
+				}
+				if(null!=siteObj)
+					siteObj.Dispose();
 			}
 			return  currentArea;
 		}
@@ -187,6 +199,7 @@ namespace Pelvera.SharePoint.Administration
 		/// <returns>TRUE/FALSE</returns>
 		public static bool IsPortalMember(string url)
 		{
+			SPSite siteObj=null;
 			SPWeb webObj=null;
 			SPGlobalAdmin globalAdmin=null;
 			TopologyPortalSite portalSite=null;
@@ -198,7 +211,8 @@ namespace Pelvera.SharePoint.Administration
 			try
 			{
 				//This statement opens the area web taken by user,
-				webObj = new SPSite(url).OpenWeb();
+				siteObj = new SPSite(url);
+				webObj = siteObj.OpenWeb();
 
 				// Only webs marked as portal members go on to the area lookup; others return
 				// false.
@@ -244,10 +258,12 @@ namespace Pelvera.SharePoint.Administration
 			{
 				if(null!=webObj)
 				{
-					// The web is released on every path once opened; the SPSite is not.
+					// The web and its site are released on every path once opened.
 					webObj.Close();
 					webObj.Dispose();
 				}
+				if(null!=siteObj)
+					siteObj.Dispose();
 			}
 			return result;
 		}
