@@ -197,8 +197,8 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 		}
 
 		/// <summary>
-		/// Begins a new row and fills the default columns; nothing is written when no default
-		/// values were set, leaving the row unstarted.
+		/// Begins a new row and fills the default columns; without default values the row is
+		/// begun with no fields.
 		/// </summary>
 		public override void AddNewMetadata()
 		{
@@ -214,9 +214,9 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 			{
 				try
 				{
+					metaStreamWriter.WriteLine();
 					if (null != defaultHeaders && defaultHeaders.Count > 0 && null != defaultProperties)
 					{
-						metaStreamWriter.WriteLine();
 						// A header without a stored value gives null here, and it is written as an
 						// empty field.
 						metaStreamWriter.Write(Text.DoubleQuotes(defaultProperties[defaultHeaders[0]]));

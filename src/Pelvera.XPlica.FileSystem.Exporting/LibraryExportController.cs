@@ -625,10 +625,10 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				{
 					if (null != sourceFile && sourceFile.Exists)
 					{
-						ProcessIndex = 0;
 						// A single file counts as one unit of progress and is passed a full share
 						// of 1.
 						ProcessIndexMax = 1;
+						ProcessIndex = 0;
 						// Checked once up front. If the evaluation limit is already used up,
 						// nothing is exported at all.
 						if (EvalRestrictor.GetAllowedFilesCount(TaskType.FileSystem) > 0)
@@ -645,10 +645,10 @@ namespace Pelvera.XPlica.FileSystem.Exporting
 				{
 					if (null != sourceFolder && sourceFolder.Exists)
 					{
-						ProcessIndex = 0;
 						// Progress is measured in the root's direct children. Each child's share
 						// is split further among its own children.
 						ProcessIndexMax = sourceFolder.Files.Count + sourceFolder.SubFolders.Count;
+						ProcessIndex = 0;
 						// This must be set before DestinationFile is read, because it is what
 						// points DestinationFile at the root folder.
 						ServerRelativeUrl = sourceFolder.ServerRelativeUrl;

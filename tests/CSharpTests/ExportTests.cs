@@ -108,9 +108,14 @@ public class ExportTests : IDisposable
 	[Fact]
 	public void ExportsALibraryWithItsFoldersAndAllVersions()
 	{
-		ExportResult result = Controller(Library, ExportVersionType.AllVersions).Export();
+		LibraryExportController controller = Controller(Library, ExportVersionType.AllVersions);
+		List<int> percentages = new List<int>();
+		controller.Track += status => percentages.Add(status.PercentageCompleted);
+		ExportResult result = controller.Export();
 
 		Assert.Equal(ExportResult.Complete, result);
+		// From the first step of the first pass on, progress stays a percentage.
+		Assert.All(percentages, percentage => Assert.InRange(percentage, 0, 100));
 		Assert.Equal("Welcome.", Exported("Shared Documents/v1/Welcome.txt"));
 		Assert.Equal("Welcome to the site.", Exported("Shared Documents/v2/Welcome.txt"));
 		Assert.StartsWith("Welcome to the team site.", Exported("Shared Documents/v3/Welcome.txt"));
