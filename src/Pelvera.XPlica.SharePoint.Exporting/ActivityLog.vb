@@ -582,14 +582,15 @@ Public Class ActivityLog
     End Sub
 
     ''' <summary>
-    ''' Reduces an RPC reply to its message text. A reply without "&lt;p&gt;status=" is returned
-    ''' unchanged. Otherwise the text runs from just after "&lt;li&gt;msg=" up to the next
-    ''' "&lt;li&gt;", minus the one character in front of it. For example, "...&lt;li&gt;msg=Access
-    ''' denied" &amp; vbLf &amp; "&lt;li&gt;..." gives "Access denied".
+    ''' Reduces an RPC reply to its message text. A reply without "&lt;p&gt;status=" or without
+    ''' "&lt;li&gt;msg=" is returned unchanged. Otherwise the text runs from just after
+    ''' "&lt;li&gt;msg=" up to the next "&lt;li&gt;", minus the one character in front of it, or to
+    ''' the end when no "&lt;li&gt;" follows. For example, "...&lt;li&gt;msg=Access denied" &amp;
+    ''' vbLf &amp; "&lt;li&gt;..." gives "Access denied".
     ''' </summary>
     Private Function ParseRPCResult(ByVal RPCResult As String) As String
 
-        If InStr(RPCResult, "<p>status=") = 0 Then
+        If InStr(RPCResult, "<p>status=") = 0 Or InStr(RPCResult, "<li>msg=") = 0 Then
             ParseRPCResult = RPCResult
             Exit Function
         End If
@@ -598,7 +599,7 @@ Public Class ActivityLog
         ParseRPCResult = Mid(ParseRPCResult, InStr(ParseRPCResult, "=") + 1)
 
         ' The -2 drops both the "<li>" and the single separator character before it.
-        ParseRPCResult = Mid(ParseRPCResult, 1, InStr(ParseRPCResult, "<li>") - 2)
+        If InStr(ParseRPCResult, "<li>") > 0 Then ParseRPCResult = Mid(ParseRPCResult, 1, Math.Max(InStr(ParseRPCResult, "<li>") - 2, 0))
 
     End Function
 

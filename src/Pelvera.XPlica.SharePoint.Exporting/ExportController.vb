@@ -825,11 +825,12 @@ Public Class ExportController
                             ErrorLogger.ActiveErrorLogWriter.WriteToLog("ExportController", "ExportFile", "CUSTOM 4a", "Zero byte file created")
                         Else
                             Dim byteStream As IO.Stream
+                            Dim strPlaceholderResult As String
                             byteStream = New IO.MemoryStream(New Byte() {})
 
                             ' A Nothing createdBy or modifiedBy makes this call throw, and the
                             ' catch below logs it.
-                            mobjDocumentUploader.Upload(byteStream, createdBy.LoginName, modifiedBy.LoginName, dtTimeCreated.ToLocalTime, dtTimeCreated.ToLocalTime, strComments, strRemarks, strResult)
+                            mobjDocumentUploader.Upload(byteStream, createdBy.LoginName, modifiedBy.LoginName, dtTimeCreated.ToLocalTime, dtTimeCreated.ToLocalTime, strComments, strRemarks, strPlaceholderResult)
                             ErrorLogger.ActiveErrorLogWriter.WriteToLog("ExportController", "ExportFile", "CUSTOM 4b", "Zero byte file created")
                         End If
 
